@@ -12,7 +12,6 @@ Imports Microsoft.VisualBasic.Interaction
 
 Partial Public Module BaseDeDonnees
 
-    Public Property objConnSEMAPHORE As OleDbConnection
 
     ''' <summary>
     ''' Last refresh date of each reference table. Each one stays DateTime.MinValue until it is

@@ -20,24 +20,6 @@ Partial Public Module BaseDeDonnees
     Public Property objConnCONNEXION As System.Data.OleDb.OleDbConnection
     Public Property objConnBPEURO As System.Data.OleDb.OleDbConnection
     Public Property objConnBPBQUEAG As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPCPVille As System.Data.OleDb.OleDbConnection
-    Public Property objConnPAYSDEVISE As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPBQUEINT As System.Data.OleDb.OleDbConnection
-    Public Property objConnSWIFT_BICPlusIBAN As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPBICSEPA As System.Data.OleDb.OleDbConnection
-    Public Property objConnREFBIP As System.Data.OleDb.OleDbConnection
-    Public Property objConnCOFACERATING As System.Data.OleDb.OleDbConnection
-    Public Property objConnRELEVELCR As System.Data.OleDb.OleDbConnection
-    Public Property objConnSEMAPHORE As System.Data.OleDb.OleDbConnection
-    Public Property objConnSCT As System.Data.OleDb.OleDbConnection
-    Public Property objConnSMR As System.Data.OleDb.OleDbConnection
-    Public Property objConnSDD As System.Data.OleDb.OleDbConnection
-    Public Property objConnSDD_B2B As System.Data.OleDb.OleDbConnection
-    Public Property objConnLOG As System.Data.OleDb.OleDbConnection
-    Public Property objConnZALVINIA As System.Data.OleDb.OleDbConnection
-    Public Property objConnCUSTOM As System.Data.OleDb.OleDbConnection
-    Public Property objConnMANDATS As System.Data.OleDb.OleDbConnection
-    Public Property objConnPJ_SMR As System.Data.OleDb.OleDbConnection
 
     ''' <summary>
     ''' These are the SQL Server counterparts. Only the areas listed here can be routed to SQL

@@ -5,7 +5,6 @@
 ''' </summary>
 Public Module BaseDeDonnees
     'maximum de transaction
-    Public LIMIT_NB_TRANSACTION As Integer
     ''' <summary>
     ''' Const, so an assembly that reads it keeps the value it was built with; changing 60 here only
     ''' reaches callers that are recompiled.
@@ -26,44 +25,10 @@ Public Module BaseDeDonnees
     Private sConnection As String
 
     Private strNomFichier As String
-    Private strNomMachine As String
 
 #Region "1 - Variable pour construire dynamiquement les déclarations SQL"
 
 
-    ''' <summary>
-    ''' SQL Server connection per payment database. Each one has a matching OLE DB field in the next
-    ''' region and a transaction, counter and date field in the regions after it, all linked only by
-    ''' the shared name suffix. Adding a database means adding its field in every region.
-    ''' </summary>
-    Private _objConnPORT_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnVIR_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnVIRINT_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnPREL_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnREL_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnTRANS_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSOC_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnCONNEXION_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnBPEURO_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnBPBQUEAG_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnBPCPVille_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnPAYSDEVISE_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnBPBQUEINT_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSWIFT_BICPlusIBAN_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnBPBICSEPA_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnREFBIPSQL As System.Data.SqlClient.SqlConnection
-    Private _objConnCOFACERATING_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnRELEVELCR_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSEMAPHORE_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSCT_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSMR_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSDD_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnSDD_B2B_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnLOG_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnZALVINIA_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnCUSTOM_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnMANDATS_SQL As System.Data.SqlClient.SqlConnection
-    Private _objConnPJ_SMR_SQL As System.Data.SqlClient.SqlConnection
 #End Region
 
 #Region "2 - Variable pour la gestion des BDD classique dans l'architecture"
@@ -72,16 +37,6 @@ Public Module BaseDeDonnees
     ''' OLE DB counterparts of the SQL Server connections above, one per database, same suffixes.
     ''' Each field is Nothing until a connection object is assigned.
     ''' </summary>
-    Private _objConnPORT As OleDb.OleDbConnection
-    Private _objConnVIR As OleDb.OleDbConnection
-    Private _objConnVIRINT As OleDb.OleDbConnection
-    Private _objConnPREL As OleDb.OleDbConnection
-    Private _objConnREL As OleDb.OleDbConnection
-    Private _objConnTRANS As OleDb.OleDbConnection
-    Private _objConnSOC As OleDb.OleDbConnection
-    Private _objConnCONNEXION As OleDb.OleDbConnection
-    Private _objConnBPEURO As OleDb.OleDbConnection
-    Private _objConnBPBQUEAG As OleDb.OleDbConnection
     Private _objConnBPCPVille As OleDb.OleDbConnection
     Private _objConnPAYSDEVISE As OleDb.OleDbConnection
     Private _objConnBPBQUEINT As OleDb.OleDbConnection
@@ -207,11 +162,6 @@ Public Module BaseDeDonnees
 #End Region
 
 #Region "5 - Variable de controle de l'état des base de données"
-    ''' <summary>
-    ''' Starts at 0 until assigned, and 0 is also a valid index value.
-    ''' </summary>
-    Public intIndiceBaseCourantMANDATS As Integer
-    Public intIndiceBaseCourantPJ_SMR As Integer
 #End Region
 
 #Region "6 - Variables propres au SEV1"
@@ -239,163 +189,19 @@ Public Module BaseDeDonnees
     Private _DataView_SOC_DOMICILIATION As DataView
     Private _DataView_SOC_NO_EMETTEUR As DataView
     Private _DataView_VIR_SOCIETE_BENEFICAIRE As DataView
-    Private _DataView_VIR_DOMICILIATION_BENEFICIAIRE As DataView
-    Private _DataView_VIREUR_SOCIETE_BENEFICAIRE As DataView
-    Private _DataView_VIREUR_DOMICILIATION_BENEFICIAIRE As DataView
-    Private _DataView_ETEW_SIGN_SERVICE As DataView
-    Private _DataView_ETEW_SIGN_SUPER_SIGNATAIRE As DataView
-    Private _DataView_ETEW_SIGN_PROFIL As DataView
-    Private _DataView_ETEW_SIGN_P2P As DataView
-    Private _DataView_ETEW_SIGN_PANIER As DataView
-    Private _DataView_ETEW_SIGN_COLLEGE As DataView
-    Private _DataView_ZALVINIA_SMARTPHONES As DataView
-    Private _DataView_ZALVINIA_VALID_PROFIL As DataView
-    Private _DataView_ZALVINIA_SYNC_FILE_ZALVINIA As DataView
-    Private _DataView_ZALVINIA_SYNC_REL_ZALVINIA As DataView
-    Private _DataView_ZALVINIA_LISTEUR_FILE_ZALVINIA As DataView
-    Private _DataView_ZALVINIA_VALID_SERVICE As DataView
-    Private _DataView_ZALVINIA_VALID_VALIDEUR As DataView
-    Private _DataView_ZALVINIA_AUTH_SEV2 As DataView
-    Private _DataView_SE_REL_RELEVE As DataView
-    Private _DataView_SDD_DOMICILIATION_DESTINATAIRE As DataView
-    Private _DataView_SDD_HISTO_MANDAT As DataView
-    Private _DataView_SCT_DOMICILIATION_BENEFICIAIRE As DataView
-    Private _DataView_SCT_BENEFICIAIRE As DataView
-    Private _DataView_SCT_SOCIETE_BENEFICIAIRE As DataView
-    Private _DataView_SCT_BANQUE As DataView
-    Private _DataView_SCT_REPERE_BENEFICIAIRE As DataView
-    Private _DataView_SMR_DOMICILIATION_DESTINATAIRE As DataView
-    Private _DataView_SMR_DESTINATAIRE As DataView
-    Private _DataView_LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER As DataView
-    Private _DataView_SMR_DEMANDE_REGLEMENT As DataView
-    Private _DataView_SMR_SMR_DEMANDE_REGLEMENT_MSGID_MSVID As DataView
-    Private _DataView_SMR_REMISE_DRE As DataView
-    Private _DataView_SMR_PARAMS_DIVERS As DataView
-    Private _DataView_SMR_HISTO_DRE As DataView
-    Private _DataView_SMR_SOCIETE_DESTINATAIRE As DataView
-    Private _DataView_SMR_BANQUE As DataView
-    Private _DataView_SMR_REPERE_DESTINATAIRE As DataView
-    Private _DataView_PRE_DESTINATAIRE As DataView
-    Private _DataView_PRE_DOMICILIATION_DESTINATAIRE As DataView
-    Private _DataView_PRE_SOCIETE_DESTINATAIRE As DataView
-    Private _DataView_PRE_REPERE_DESTINATAIRE As DataView
-    Private _DataView_VIR_BENEFICIAIRE As DataView
-    Private _DataView_VIR_REPERE_BENEFICIAIRE As DataView
-    Private _DataView_SDD_DESTINATAIRE As DataView
-    Private _DataView_SDD_DESTINATAIRE_LEFT_JOIN_DOMICILIATION_DESTINATAIRE As DataView
-    Private _DataView_SDD_BANQUE As DataView
-    Private _DataView_SDD_MANDAT As DataView
-    Private _DataView_SDD_MANDAT_REF As DataView
-    Private _DataView_SDD_SOCIETE_DESTINATAIRE As DataView
-    Private _DataView_SDD_B2B_DOMICILIATION_DESTINATAIRE As DataView
-    Private _DataView_SDD_B2B_DESTINATAIRE As DataView
-    Private _DataView_SDD_B2B_BANQUE As DataView
-    Private _DataView_SDD_B2B_MANDAT As DataView
-    Private _DataView_SDD_B2B_HISTO_MANDAT As DataView
-    Private _DataView_SDD_B2B_SOCIETE_DESTINATAIRE As DataView
-    Private _DataView_COURS_DEVISES As DataView
 
-    ''' <summary>
-    ''' Refresh date for each cached view, paired with the view by name suffix. While still
-    ''' Date.MinValue, any age check against these times treats the view as long out of date.
-    ''' </summary>
-    Private _Date_Maj_300_BANQUE As Date
-    Private _Date_Maj_300_AGENCE As Date
-    Private _Date_Maj_1000_BANQUE As Date
-    Private _Date_Maj_1000_LISTE_BIC_SEPA As Date
-    Private _Date_Maj_1400_REFBIP As Date
-    Private _Date_Maj_1100_LISTE_BIC_SEPA As Date
-    Private _Date_Maj_1000_TAILLE_CODE_BANQUE As Date
-    Private _Date_Maj_SOC As Date
-    Private _Date_Maj_SOC_DOMICILIATION As Date
-    Private _Date_Maj_SOC_NO_EMETTEUR As Date
-    Private _Date_Maj_VIREUR_SOCIETE_BENEFICAIRE As Date
-    Private _Date_Maj_VIREUR_DOMICILIATION_BENEFICIAIRE As Date
-    Private _Date_Maj_ETEW_SIGN_SERVICE As Date
-    Private _Date_Maj_ETEW_SIGN_SUPER_SIGNATAIRE As Date
-    Private _Date_Maj_ETEW_SIGN_PROFIL As Date
-    Private _Date_Maj_ETEW_SIGN_P2P As Date
-    Private _Date_Maj_ETEW_SIGN_PANIER As Date
-    Private _Date_Maj_ETEW_SIGN_COLLEGE As Date
-    Private _Date_Maj_ZALVINIA_SMARTPHONES As Date
-    Private _Date_Maj_ZALVINIA_VALID_PROFIL As Date
-    Private _Date_Maj_ZALVINIA_SYNC_FILE_ZALVINIA As Date
-    Private _Date_Maj_ZALVINIA_SYNC_REL_ZALVINIA As Date
-    Private _Date_Maj_ZALVINIA_LISTEUR_FILE_ZALVINIA As Date
-    Private _Date_Maj_ZALVINIA_VALID_SERVICE As Date
-    Private _Date_Maj_ZALVINIA_VALID_VALIDEUR As Date
-    Private _Date_Maj_ZALVINIA_AUTH_SEV2 As Date
-    Private _Date_Maj_SE_REL_RELEVE As Date
-    Private _Date_Maj_SDD_DOMICILIATION_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_HISTO_MANDAT As Date
-    Private _Date_Maj_SCT_DOMICILIATION_BENEFICIAIRE As Date
-    Private _Date_Maj_SCT_BENEFICIAIRE As Date
-    Private _Date_Maj_SCT_SOCIETE_BENEFICIAIRE As Date
-    Private _Date_Maj_SCT_BANQUE As Date
-    Private _Date_Maj_SCT_REPERE_BENEFICIAIRE As Date
-    Private _Date_Maj_SMR_DOMICILIATION_DESTINATAIRE As Date
-    Private _Date_Maj_SMR_DESTINATAIRE As Date
-    Private _Date_Maj_LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER As Date
-    Private _Date_Maj_SMR_DEMANDE_REGLEMENT As Date
-    Private _Date_Maj_SMR_SMR_DEMANDE_REGLEMENT_MSGID_MSVID As Date
-    Private _Date_Maj_SMR_REMISE_DRE As Date
-    Private _Date_Maj_SMR_PARAMS_DIVERS As Date
-    Private _Date_Maj_SMR_HISTO_DRE As Date
-    Private _Date_Maj_SMR_SOCIETE_DESTINATAIRE As Date
-    Private _Date_Maj_SMR_BANQUE As Date
-    Private _Date_Maj_SMR_REPERE_DESTINATAIRE As Date
-    Private _Date_Maj_PRE_DESTINATAIRE As Date
-    Private _Date_Maj_PRE_DOMICILIATION_DESTINATAIRE As Date
-    Private _Date_Maj_PRE_SOCIETE_DESTINATAIRE As Date
-    Private _Date_Maj_PRE_REPERE_DESTINATAIRE As Date
-    Private _Date_Maj_VIR_BENEFICIAIRE As Date
-    Private _Date_Maj_SE_VIR_DOMICILIATION_BENEFICIAIRE As Date
-    Private _Date_Maj_SE_VIR_SOCIETE_BENEFICIAIRE As Date
-    Private _Date_Maj_VIR_REPERE_BENEFICIAIRE As Date
-    Private _Date_Maj_SDD_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_DESTINATAIRE_LEFT_JOIN_DOMICILIATION_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_BANQUE As Date
-    Private _Date_Maj_SDD_MANDAT As Date
-    Private _Date_Maj_SDD_SOCIETE_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_B2B_DOMICILIATION_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_B2B_DESTINATAIRE As Date
-    Private _Date_Maj_SDD_B2B_BANQUE As Date
-    Private _Date_Maj_SDD_B2B_MANDAT As Date
-    Private _Date_Maj_SDD_B2B_HISTO_MANDAT As Date
-    Private _Date_Maj_SDD_B2B_SOCIETE_DESTINATAIRE As Date
-    Private _Date_Maj_COURS_DEVISES As Date
 #End Region
 
     ''' <summary>
     ''' Public globals start at their type defaults, False for Boolean, Nothing for String and
     ''' objects, and 0 for Integer, until the host assigns them.
     ''' </summary>
-    Public gblnCheckConnectionState As Boolean
-    Public gblnRapprocherMandatAvecCompteBancaire As Boolean
     Public gstrCheminDonnees As String
     Public gstrConnectionString As String
 
-    ''' <summary>
-    ''' Nothing until a list is created; calling Add before that throws NullReferenceException.
-    ''' </summary>
-    Public glstBddSql As List(Of String)
 
-    ''' <summary>
-    ''' Nothing until assigned, so any member access before setup throws NullReferenceException.
-    ''' </summary>
-    Public ListeBDD As clsListeTypeBDD
-    Public ListeBDDMemoire As clsListeTypeBDDInMemory
 
-    ''' <summary>
-    ''' False unless set, so the in-memory views are off by default.
-    ''' </summary>
-    Public gblnAccesMemoireSiDispo As Boolean
 
-    Private BPEuroIni As GestionDesFichiersIni.GestionFichierIni
 
-    ''' <summary>
-    ''' Stays 0 unless the host sets it.
-    ''' </summary>
-    Public gintDureeLimiteConnexion As Integer
 
 End Module

@@ -204,14 +204,6 @@ Partial Public Module Releve
 
     End Function
 
-    ' Double les apostrophes d'une valeur insérée dans une chaîne SQL
-    Private Function EchapperSql(ByVal strValeur As String) As String
-        ' Nothing is returned as Nothing, which string concatenation turns into an empty value
-        ' between the quotes.
-        If strValeur Is Nothing Then Return Nothing
-        Return strValeur.Replace("'", "''")
-    End Function
-
     ' ----------------------------------------------------------------------------------------
     ' Processus d'integration d'un releve de Banque
     ' Paramètres :

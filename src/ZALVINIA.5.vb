@@ -395,7 +395,6 @@ Partial Public Module ZALVINIA
     End Class
 
     Partial Public Class Graphique
-        Property Points As List(Of Point_Evolution)
     End Class
 
 End Module

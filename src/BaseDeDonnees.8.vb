@@ -21,30 +21,6 @@ Partial Public Module BaseDeDonnees
     Public Property objConnBPEURO As System.Data.OleDb.OleDbConnection
     Public Property objConnBPBQUEAG As System.Data.OleDb.OleDbConnection
 
-    ''' <summary>
-    ''' These are the SQL Server counterparts. Only the areas listed here can be routed to SQL
-    ''' Server.
-    ''' </summary>
-    Public Property objConnPORT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnVIR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnVIRINT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPREL_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnREL_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnTRANS_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSOC_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnCONNEXION_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPAYSDEVISE_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnCOFACERATING_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnRELEVELCR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSEMAPHORE_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSCT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSMR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSDD_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSDD_B2B_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnLOG_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnZALVINIA_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnMANDATS_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPJ_SMR_SQL As System.Data.SqlClient.SqlConnection
 #End Region
 
     ''' <summary>

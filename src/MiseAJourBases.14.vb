@@ -305,7 +305,7 @@ Partial Public Module MiseAJourBases
                     ' Opening the compacted file with the password and running a query on VERSION
                     ' checks that the replacement can be read. A failure here marks the base as
                     ' failed.
-                    strChaineConnexionSMR = "Provider=Microsoft.ACE.OLEDB.12.0;Jet OLEDB:Database Password=" & General.getBddPass() & ";Data Source=" & Path.Combine(BaseDeDonnees.gstrCheminDonnees, UCase(fi.Name)) & ";Mode=" & ConnectionModeEnum.adModeReadWrite & ";Persist Security Info=False"
+                    strChaineConnexionSMR = "Provider=Microsoft.ACE.OLEDB.12.0;Jet OLEDB:Database Password=" & General.getBddPass() & ";Data Source=" & Path.Combine(BaseDeDonnees.gstrCheminDonnees, UCase(fi.Name)) & ";Mode=" & ConnectModeEnum.adModeReadWrite & ";Persist Security Info=False"
 
                     Try
 
@@ -378,7 +378,7 @@ Partial Public Module MiseAJourBases
                     MajNumVersion(AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD(), 1)
 
                     Dim strChaineConnexion As String = Nothing
-                    strChaineConnexion = "Provider=Microsoft.ACE.OLEDB.12.0;Jet OLEDB:Database Password=" & General.getBddPass() & ";Data Source=" & Path.Combine(BaseDeDonnees.gstrCheminDonnees, "SE_PJ_SMR.ACCDB") & ";Mode=" & ConnectionModeEnum.adModeReadWrite & ";Persist Security Info=False"
+                    strChaineConnexion = "Provider=Microsoft.ACE.OLEDB.12.0;Jet OLEDB:Database Password=" & General.getBddPass() & ";Data Source=" & Path.Combine(BaseDeDonnees.gstrCheminDonnees, "SE_PJ_SMR.ACCDB") & ";Mode=" & ConnectModeEnum.adModeReadWrite & ";Persist Security Info=False"
 
                     ' The shared PJ_SMR connection is reopened on the compacted file before its
                     ' version is recorded.

@@ -243,7 +243,7 @@ Partial Public Module ZALVINIA
         ''' <summary>
         ''' Left out of XML so the account object is not serialized with the operation.
         ''' </summary>
-        <Xml.Serialization.XmlIgnore()> _
+        <System.Xml.Serialization.XmlIgnore()> _
         Public Property Compte_Destinataire() As Compte_Emetteur
         Public Property Extrait_Numero_Compte() As String
         Public Property Reference_Mandat As String
@@ -302,7 +302,7 @@ Partial Public Module ZALVINIA
         ''' <summary>
         ''' Only Order_Data, the byte form, is serialized. The typed object stays in memory.
         ''' </summary>
-        <Xml.Serialization.XmlIgnore()> _
+        <System.Xml.Serialization.XmlIgnore()> _
         Public orderDataClair As ZALVINIA.Defaut_Message_ZALVINIA = Nothing
         Public Property Destinataire_Ids() As String
         Public Property Roles() As List(Of ZALVINIA.RoleZALVINIA)

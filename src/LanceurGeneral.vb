@@ -402,6 +402,26 @@ Module LanceurGeneral
     End Function
 
     ''' <summary>
+    ''' Point d'entrée : SoldeLia.exe [PROFIL] [/MODULE ...]. Le premier argument sans "/" nomme le profil, le
+    ''' premier "/" le traitement du module lancé après le chargement de la configuration et la mise à jour des bases.
+    ''' </summary>
+    Public Sub Main(ByVal args As String())
+        Dim strNomProfil As String = args.FirstOrDefault(Function(a) Not a.StartsWith("/"))
+        Dim strSlashModule As String() = args.Where(Function(a) a.StartsWith("/")).ToArray()
+        strModuleALancer = strSlashModule.Select(Function(a) a.Substring(1).ToUpper).FirstOrDefault()
+        gstrNomUtilisateurProfilEnCours = strNomProfil
+
+        If Not ChargementConfigXML(strNomProfil) OrElse Not LanceurGeneralMainZALVINIA(strSlashModule) Then
+            Environment.ExitCode = 1
+            Exit Sub
+        End If
+        MiseAJourBases.MiseAJourBasesDeDonnees(False)
+
+        Select Case strModuleALancer
+        End Select
+    End Sub
+
+    ''' <summary>
     ''' DonneesManquantes is 0, so a default-initialized value of this enum reads as missing data,
     ''' never as Correcte.
     ''' </summary>

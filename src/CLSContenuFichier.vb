@@ -365,7 +365,7 @@ Public Class CLSContenuFichier
     Public Function IntegrationEnPrevisionnel() As Boolean
         If Not (Me.FullDetail _
                     AndAlso IO.File.Exists(Me.Chemin_Fichier) _
-                    AndAlso Not (Releve.IsFichierDejaIntegre(Me.Chemin_Fichier)) _
+                    AndAlso Releve.IsFichierDejaIntegre(Me.Chemin_Fichier) Is Nothing _
                     AndAlso Me.TypeExceptionAnalyse Is Nothing) OrElse Me.RemiseCollection.Count = 0 Then Return False
 
         Dim blnErreurBloquante As Boolean = False

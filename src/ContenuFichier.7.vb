@@ -24,7 +24,7 @@ Partial Public Module ContenuFichier
         Dim ListeCommentaires As New List(Of String)
         Dim strMessageError As String = ""
 
-        Dim FichierXML As New GestionDesFichiers.GestionFichier(System.IO.Path.GetDirectoryName(Nom_fichier), System.IO.Path.GetFileName(Nom_fichier), , )
+        Dim FichierXML As New GestionDesFichiers.GestionFichier(System.IO.Path.GetDirectoryName(Nom_fichier), System.IO.Path.GetFileName(Nom_fichier))
 
         Dim Document As SoldeLia.SCTv4.Document = CreditTransfert.DeserialiserXMLCreditTransferSCTv4(FichierXML.RecupererCheminFichierRemise, strMessageError)
 
@@ -57,7 +57,7 @@ Partial Public Module ContenuFichier
             If Document.CstmrCdtTrfInitn.PmtInfCollection(0).DbtrAcct.Ccy IsNot Nothing Then
                 strDevise = Document.CstmrCdtTrfInitn.PmtInfCollection(0).DbtrAcct.Ccy
             End If
-            tmpContenuFichier.Compte_Emetteur = Connexion.Recuperation_Info_Compte(Document.CstmrCdtTrfInitn.PmtInfCollection(0).DbtrAcct.Id.IBAN, strDevise, "")
+            tmpContenuFichier.Compte_Emetteur = Recuperation_Info_Compte(Document.CstmrCdtTrfInitn.PmtInfCollection(0).DbtrAcct.Id.IBAN, strDevise, "")
             ' The BIC from the file is used only when the account lookup returned none.
             ' "NOTPROVIDED" marks that neither source had one.
             If tmpContenuFichier.Compte_Emetteur.Code_Bic Is Nothing Then
@@ -80,7 +80,7 @@ Partial Public Module ContenuFichier
                 uneRemise.Nombre_Operations = IIf(monPaymentInstructionInformation.CdtTrfTxInfCollection IsNot Nothing, monPaymentInstructionInformation.CdtTrfTxInfCollection.Count, 0)
                 ' At batch level the account currency is passed as read, with no EUR default. The
                 ' BIC from the file, when present, replaces whatever the lookup returned.
-                uneRemise.Compte_Emetteur = Connexion.Recuperation_Info_Compte(monPaymentInstructionInformation.DbtrAcct.Id.IBAN, monPaymentInstructionInformation.DbtrAcct.Ccy, "")
+                uneRemise.Compte_Emetteur = Recuperation_Info_Compte(monPaymentInstructionInformation.DbtrAcct.Id.IBAN, monPaymentInstructionInformation.DbtrAcct.Ccy, "")
                 If (monPaymentInstructionInformation.DbtrAgt IsNot Nothing AndAlso monPaymentInstructionInformation.DbtrAgt.FinInstnId IsNot Nothing AndAlso monPaymentInstructionInformation.DbtrAgt.FinInstnId.BIC IsNot Nothing) Then
                     uneRemise.Compte_Emetteur.Code_Bic = General.TransformeCStr(monPaymentInstructionInformation.DbtrAgt.FinInstnId.BIC, False, True)
                 Else
@@ -288,8 +288,8 @@ Partial Public Module ContenuFichier
                     ' The account key is three fixed-width fields at 1-based positions 77, 82 and
                     ' 87, of 5, 5 and 11 characters. Every header overwrites the file-level
                     ' account, so the last batch wins.
-                    tmpContenuFichier.Compte_Emetteur = Connexion.Recuperation_Info_Compte(Mid(NewLine, 77, 5) & Mid(NewLine, 82, 5) & Mid(NewLine, 87, 11), "EUR", "")
-                    maRemise.Compte_Emetteur = Connexion.Recuperation_Info_Compte(Mid(NewLine, 77, 5) & Mid(NewLine, 82, 5) & Mid(NewLine, 87, 11), "EUR", "")
+                    tmpContenuFichier.Compte_Emetteur = Recuperation_Info_Compte(Mid(NewLine, 77, 5) & Mid(NewLine, 82, 5) & Mid(NewLine, 87, 11), "EUR", "")
+                    maRemise.Compte_Emetteur = Recuperation_Info_Compte(Mid(NewLine, 77, 5) & Mid(NewLine, 82, 5) & Mid(NewLine, 87, 11), "EUR", "")
                     maRemise.Reference_Remise = Trim(Mid(NewLine, 17, 8))
                     maRemise.DateExecution = Transmission.TransmissionFormaterDates(Mid(NewLine, 11, 6))
 
@@ -360,7 +360,7 @@ Partial Public Module ContenuFichier
 
         Dim strMessageError As String = ""
 
-        Dim FichierXML As New GestionDesFichiers.GestionFichier(System.IO.Path.GetDirectoryName(Nom_fichier), System.IO.Path.GetFileName(Nom_fichier), , )
+        Dim FichierXML As New GestionDesFichiers.GestionFichier(System.IO.Path.GetDirectoryName(Nom_fichier), System.IO.Path.GetFileName(Nom_fichier))
 
         Try
             Dim objFileStream As FileStream = Nothing

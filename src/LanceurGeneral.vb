@@ -418,6 +418,9 @@ Module LanceurGeneral
         MiseAJourBases.MiseAJourBasesDeDonnees(False)
 
         Select Case strModuleALancer
+            Case "REMISES" : Dim dtRemises As DataTable = Transmission.TransmissionVerifierLesFichiersDeRemise() ' conformité puis contenu des fichiers de remise du profil
+                For Each strFichier As String In IO.Directory.GetFiles(gstrCheminRemises) : Dim objContenu As New CLSContenuFichier(strFichier), strLimites As String = Nothing : Console.WriteLine(String.Join(" | ", IO.Path.GetFileName(strFichier), objContenu.Type_Fichier, objContenu.RemiseCollection.Count & " remise(s) de " & String.Join("/", objContenu.RemiseCollection.Select(Function(r) r.Nombre_Operations & " opération(s) " & r.Montant_Remise.Value & " " & r.Montant_Remise.Currency)), "total " & objContenu.Montant_Global.Value & " " & objContenu.Montant_Global.Currency, "compte " & objContenu.Compte_Emetteur.Numero_Compte, objContenu.Commentaire, "limites " & Acceuil.isFichierAutorise(objContenu, strLimites) & " " & strLimites, "conformité " & String.Join(" ", dtRemises.Rows.Cast(Of DataRow).Where(Function(r) r("CHEMIN_COMPLET_FICHIER") = strFichier).Select(Function(r) r("CODE_ENREGISTREMENT") & If(r("RAPPORT_CONFORMITE_REMISE") = "", "", ":" & r("RAPPORT_CONFORMITE_REMISE")))))) : Next
+            Case "ENVOI" : Transmission.EnvoyerToutFichiers(strNomProfil)
         End Select
     End Sub
 

@@ -504,4 +504,12 @@ Public Class Remise
 
 
 End Class
+
+''' <summary>
+''' Remises d'un fichier analysé (CLSContenuFichier), sérialisées en éléments Remise.
+''' </summary>
+<Serializable()> _
+Public Class RemiseCollection
+    Inherits List(Of Remise)
+End Class
 #End Region

@@ -125,15 +125,15 @@ Partial Public Module Transmission
                         If strErreur <> "" Then
                             strErreur = "Erreur " & strErreur & " Dans le fichier à la ligne " & inti & "."
                             ' The record code sent with the error depends on the format. "VC" uses
-                            ' "H ". "VCEF" uses "UNB" with an empty message. Every other format
-                            ' uses "03".
+                            ' "H ". "VCEF" (EDIFACT) loads its messages into the table instead.
+                            ' Every other format uses "03".
                             Select Case strCodeOperation
                                 Case "VC"
                                     TransmissionErreurFichierRemise(strErreur, "H ", inti, lngIdRemise, oFichier)
 
 
                                 Case "VCEF"
-                                    TransmissionErreurFichierRemise("", "UNB", inti, lngIdRemise, oFichier)
+                                    LoadEdifactDansTransmission(oFichier.FullName, TableDetailFichierDeRemise)
 
 
                                 Case Else

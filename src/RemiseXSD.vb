@@ -220,7 +220,7 @@ Public Class Compte_Emetteur
                 Dim strCodePaysPourControleIbanConforme As String = Numero_Compte.Substring(0, 2)
                 Dim IbanSaisiSansCodePays As String = Numero_Compte.Substring(4)
 
-                Dim strControleIbanSansCodeBic As String = GeneralControlerIban(Numero_Compte)
+                Dim strControleIbanSansCodeBic As String = CalculerClefIban(Numero_Compte)
                 ' Only the result "97" counts as a valid IBAN key; any other value, including
                 ' Nothing, returns the invalid-key message.
                 If strControleIbanSansCodeBic <> "97" Then Return "La clef de contrôle n'est pas valide pour l'IBAN saisi."

@@ -253,9 +253,10 @@ Partial Public Module General
         Return sb.ToString
     End Function
 
-    ''' <summary>Inverse de Crypter ; une valeur vide ou qui n'est pas sous cette forme donne "".</summary>
-    Public Function DeCrypter(ByVal strTexteCrypte As String) As String
+    ''' <summary>Inverse de Crypter ; une valeur vide, DBNull ou qui n'est pas sous cette forme donne "".</summary>
+    Public Function DeCrypter(ByVal objTexteCrypte As Object) As String
         Try
+            Dim strTexteCrypte As String = TransformeCStr(objTexteCrypte)
             Dim btCrypte(strTexteCrypte.Length \ 3 - 1) As Byte
             For i As Integer = 0 To btCrypte.Length - 1
                 btCrypte(i) = Byte.Parse(strTexteCrypte.Substring(i * 3, 3), CultureInfo.InvariantCulture)

@@ -1,3 +1,4 @@
+Imports SoldeLia.SQLHelper
 Public Module GestionLogs
 
     ''' <summary>

@@ -221,14 +221,12 @@ Public Module Internet
             Dim WebR As System.Net.HttpWebRequest = DirectCast(System.Net.HttpWebRequest.Create(DestURL), System.Net.HttpWebRequest)
             WebR.Method = "POST"
             WebR.ContentType = "multipart/form-data; boundary=" & boundary
-            ' Character count equals the byte count written only while the Default code page uses
-            ' one byte per character.
-            WebR.ContentLength = postContents.Length
             'Allez je l'envoie....
             Dim unicodeEnc As New UnicodeEncoding()
             Dim bytes As Byte() = unicodeEnc.GetBytes(postContents)
 
             bytes = System.Text.Encoding.Convert(System.Text.Encoding.Unicode, System.Text.Encoding.Default, bytes)
+            WebR.ContentLength = bytes.Length
             Dim postStream As System.IO.Stream = WebR.GetRequestStream()
             postStream.Write(bytes, 0, bytes.Length)
             postStream.Close()

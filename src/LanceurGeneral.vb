@@ -415,9 +415,11 @@ Module LanceurGeneral
             Environment.ExitCode = 1
             Exit Sub
         End If
+        gblnEnvoiStats = (strModuleALancer = "STATISTIQUES")
         MiseAJourBases.MiseAJourBasesDeDonnees(False)
 
         Select Case strModuleALancer
+            Case "STATISTIQUES" : gCurrentStatistic = New StatisticClient : gCurrentStatistic.Load() : UploadStatistic()
         End Select
     End Sub
 

@@ -170,7 +170,7 @@ Partial Public Module ZALVINIA
 
         ' The log is written before the update runs, so it is recorded even when no row matches
         ' strOrderId. Any action other than ACCEPTED or REFUSED is logged as Aucun.
-        GestionLog.InsertLog(ModuleZALVINIA.ValeurModule, If(tsX.Action = "ACCEPTED", CodeActionLog.ValidationSEM, If(tsX.Action = "REFUSED", CodeActionLog.RefusSEM, CodeActionLog.Aucun)), TypeElementLog.Fichier,
+        GestionLog.InsertLog(ModuleZALVINIA.ValeurModule, If(tsX.Action = "ACCEPTED", CodeActionLog.ValidationSEM, If(tsX.Action = "REFUSED", CodeActionLog.RefusSEM, CodeActionLog.Inconnu)), TypeElementLog.Fichier,
                              CStr(BaseDeDonnees.RecupererDonneeChamp(ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "NOM_FICHIER", "HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'", "", Nothing, Nothing)),
                              True, Nothing, True, strOrderId, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(tsX.Id_Emetteur) & " " & RecupererCommentaireSmartphone(tsX.Id_Emetteur, True),
                              Nothing, True, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(tsX.Id_Emetteur), Nothing)

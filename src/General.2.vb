@@ -746,6 +746,7 @@ Partial Public Module General
 	Public Sub LireFichierIniBpeuro()
 		Dim strInifile As String = My.Application.Info.DirectoryPath & "\Bpeuro.ini"
 		Dim oIni As New GestionDesFichiersIni.GestionFichierIni(strInifile)
+		ZALVINIA.gstrServeurZALVINIA = oIni.LireINI("ZALVINIA", "ServeurZALVINIA", ZALVINIA.gstrServeurZALVINIA)
 		Dim strProfil As String = "_DEFAULT_"
 		' The "_DEFAULT_" profile is used when no user profile is set or when its name is not
 		' found in the configuration.

@@ -10,7 +10,7 @@ Partial Public Module ZALVINIA
 
 			Dim dtSoldes As DataTable
 
-			Dim lgProfondeur_J As Integer = General.TransformeCInt(BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "PROFONDEUR_J_GRAPHIQUE"))
+			Dim lgProfondeur_J As Integer = General.TransformeCInt(BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "PROFONDEUR_J_GRAPHIQUE", Nothing, Nothing))
 
 			dtSoldes = BaseDeDonnees.RecupererDonneesBase("SELECT TOP " & (If(lgProfondeur_J < 10, 10, lgProfondeur_J)) & " DATE_COMPTABLE, SOLDE_COMPTABLE FROM TRESO_GENERALE WHERE DOS_CODE = " & strDosCode & " AND DATE_COMPTABLE <= (SELECT MAX(REL_DATE_FIN) FROM RELEVE WHERE DOS_CODE = " & strDosCode & ") ORDER BY DATE_COMPTABLE DESC",
 																	  AccesModules.ListeModule.ModuleReleve.BDD())

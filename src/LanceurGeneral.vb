@@ -418,6 +418,7 @@ Module LanceurGeneral
         MiseAJourBases.MiseAJourBasesDeDonnees(False)
 
         Select Case strModuleALancer
+            Case "ZALVINIA" : gstrId = RecupererID() : Environment.ExitCode = If(SynchronisationSEM(), 0, 1)
         End Select
     End Sub
 

@@ -42,7 +42,7 @@ Partial Public Module ZALVINIA
                             If Not FluxEnvoyeExist(fluxData.Hash_Fichier) Then
                                 ' SQL Server stamps with the database clock, while the other
                                 ' backend gets this machine's clock through FormaterDate.
-                                If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+                                If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
                                     strRequete = "INSERT INTO SYNC_FILE_ZALVINIA (HASH_B64, NOM_FICHIER, DATE_DERNIER_ENVOI) VALUES ( '" & fluxData.Hash_Fichier & "', '" & Replace(fluxData.Nom_Fichier, "'", "''") & "', CURRENT_TIMESTAMP)"
                                 Else
                                     strRequete = "INSERT INTO SYNC_FILE_ZALVINIA (HASH_B64, NOM_FICHIER, DATE_DERNIER_ENVOI) VALUES ( '" & fluxData.Hash_Fichier & "', '" & Replace(fluxData.Nom_Fichier, "'", "''") & "', " & FormaterDate(Now, True) & ")"
@@ -52,10 +52,10 @@ Partial Public Module ZALVINIA
                                 ' the end, because its ID is read back just below to link
                                 ' recipients and listeurs. Updates to an existing row are only
                                 ' queued.
-                                BaseDeDonnees.ExecuterRequete(strRequete, ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+                                BaseDeDonnees.ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
                             Else
 
-                                If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+                                If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
                                     strRequete = "UPDATE SYNC_FILE_ZALVINIA SET DATE_DERNIER_ENVOI = CURRENT_TIMESTAMP WHERE HASH_B64 = '" & fluxData.Hash_Fichier & "'"
                                 Else
                                     strRequete = "UPDATE SYNC_FILE_ZALVINIA SET DATE_DERNIER_ENVOI = " & FormaterDate(Now, True) & "  WHERE HASH_B64 = '" & fluxData.Hash_Fichier & "'"
@@ -68,12 +68,12 @@ Partial Public Module ZALVINIA
                             Dim idFlux As String
                             ' This ID is concatenated unquoted into the queued inserts, so it must
                             ' be the numeric key of the row inserted or found above.
-                            idFlux = BaseDeDonnees.RecupererDonneeChamp(ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "ID", "HASH_B64='" & fluxData.Hash_Fichier & "'", "", Nothing, Nothing)
+                            idFlux = BaseDeDonnees.RecupererDonneeChamp(ListeModule.ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "ID", "HASH_B64='" & fluxData.Hash_Fichier & "'", "", Nothing, Nothing)
 
                             For Each strID_SEM In lstDestinataires
 
                                 'Enregistrement des destinataires Flux 
-                                If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+                                If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
                                     strRequete = "INSERT INTO DESTINATAIRE_FILE_ZALVINIA ( DATE_ENVOI, ID_SMARTPHONE,ID_DONNEE)" &
                                                         " VALUES(CURRENT_TIMESTAMP,'" & Replace(strID_SEM, "'", "''") & "'," & idFlux & ")"
                                 Else
@@ -123,7 +123,7 @@ Partial Public Module ZALVINIA
                         ' Delete then insert in the same transaction, so each smartphone keeps a
                         ' single SYNC_REL_ZALVINIA row holding the latest hash.
                         ListeRequetesEnvoi.Add("DELETE FROM SYNC_REL_ZALVINIA WHERE ID_SMARTPHONE = '" & Replace(destinataire, "'", "''") & "'")
-                        If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
                             strRequete = "INSERT INTO SYNC_REL_ZALVINIA (HASH_B64, ID_SMARTPHONE, " &
                                                  " DATE_ENVOI) VALUES ('" & strHash & "', '" & Replace(destinataire, "'", "''") & "', CURRENT_TIMESTAMP)"
                         Else
@@ -136,7 +136,7 @@ Partial Public Module ZALVINIA
 
             End If
 
-            Dim iNbModificationTransaction As Integer = BaseDeDonnees.ExecuterTransaction(ListeRequetesEnvoi, ModuleZALVINIA.BDD, Nothing)
+            Dim iNbModificationTransaction As Integer = BaseDeDonnees.ExecuterTransaction(ListeRequetesEnvoi, ListeModule.ModuleZALVINIA.BDD, Nothing)
 
 
         Catch ex As Exception
@@ -159,9 +159,9 @@ Partial Public Module ZALVINIA
         ' The first action wins. Once ETAT is set, later accept or refuse messages for the same
         ' hash return False without logging or updating.
         Dim strRequete As String = "SELECT * FROM SYNC_FILE_ZALVINIA WHERE ETAT IS NOT NULL AND HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'"
-        If BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing).Rows.Count > 0 Then Return False
+        If BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing).Rows.Count > 0 Then Return False
 
-        If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
             ' CDate throws if Timestamp is not a date, and nothing in this function catches it.
             strRequete = "UPDATE SYNC_FILE_ZALVINIA SET ETAT = '" & Replace(tsX.Action, "'", "''") & "', DATE_ACTION = " & SQLFormaterDate(CDate(tsX.Timestamp)) & ", ACTEUR = '" & Replace(tsX.Id_Emetteur, "'", "''") & "' WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'"
         Else
@@ -170,12 +170,12 @@ Partial Public Module ZALVINIA
 
         ' The log is written before the update runs, so it is recorded even when no row matches
         ' strOrderId. Any action other than ACCEPTED or REFUSED is logged as Aucun.
-        GestionLog.InsertLog(ModuleZALVINIA.ValeurModule, If(tsX.Action = "ACCEPTED", CodeActionLog.ValidationSEM, If(tsX.Action = "REFUSED", CodeActionLog.RefusSEM, CodeActionLog.Aucun)), TypeElementLog.Fichier,
-                             CStr(BaseDeDonnees.RecupererDonneeChamp(ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "NOM_FICHIER", "HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'", "", Nothing, Nothing)),
+        GestionLog.InsertLog(ListeModule.ModuleZALVINIA.ValeurModule, If(tsX.Action = "ACCEPTED", CodeActionLog.ValidationSEM, If(tsX.Action = "REFUSED", CodeActionLog.RefusSEM, CodeActionLog.Aucun)), TypeElementLog.Fichier,
+                             CStr(BaseDeDonnees.RecupererDonneeChamp(ListeModule.ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "NOM_FICHIER", "HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'", "", Nothing, Nothing)),
                              True, Nothing, True, strOrderId, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(tsX.Id_Emetteur) & " " & RecupererCommentaireSmartphone(tsX.Id_Emetteur, True),
                              Nothing, True, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(tsX.Id_Emetteur), Nothing)
 
-        Return BaseDeDonnees.ExecuterRequete(strRequete, ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing) > 0
+        Return BaseDeDonnees.ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing) > 0
 
     End Function
 
@@ -186,9 +186,9 @@ Partial Public Module ZALVINIA
 
         ' Child rows go first because their subqueries find the flux ID through the SYNC_FILE_ZALVINIA
         ' row deleted last. The three deletes are separate statements, not one transaction.
-        BaseDeDonnees.ExecuterRequete("DELETE FROM DESTINATAIRE_FILE_ZALVINIA WHERE ID_DONNEE IN (SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "')", ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
-        BaseDeDonnees.ExecuterRequete("DELETE FROM LISTEUR_FILE_ZALVINIA WHERE ID_DONNEE IN (SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "')", ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
-        BaseDeDonnees.ExecuterRequete("DELETE FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'", ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+        BaseDeDonnees.ExecuterRequete("DELETE FROM DESTINATAIRE_FILE_ZALVINIA WHERE ID_DONNEE IN (SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "')", ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+        BaseDeDonnees.ExecuterRequete("DELETE FROM LISTEUR_FILE_ZALVINIA WHERE ID_DONNEE IN (SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "')", ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+        BaseDeDonnees.ExecuterRequete("DELETE FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strOrderId, "'", "''") & "'", ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
 
     End Sub
 
@@ -274,7 +274,7 @@ Partial Public Module ZALVINIA
     ''' </summary>
     Public Function ReleveEnvoyeExist(strHashB64 As String, strID_SMARTPHONE As String) As Boolean
         Dim strRequete As String = "SELECT ID FROM SYNC_REL_ZALVINIA WHERE HASH_B64 = '" & Replace(strHashB64, "'", "''") & "' AND ID_SMARTPHONE = '" & Replace(strID_SMARTPHONE, "'", "''") & "'"
-        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         ' A Nothing table is treated as not found.
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True
@@ -285,7 +285,7 @@ Partial Public Module ZALVINIA
     ''' </summary>
     Public Function FluxEnvoyeExist(strHashB64 As String) As Boolean
         Dim strRequete As String = "SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = '" & Replace(strHashB64, "'", "''") & "'"
-        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True
     End Function
@@ -295,7 +295,7 @@ Partial Public Module ZALVINIA
     ''' </summary>
     Public Function CompteEnvoyeExist(strDosCompte As Integer) As Boolean
         Dim strRequete As String = "SELECT ID FROM SYNC_REL_ZALVINIA WHERE DOS_COMPTE = " & strDosCompte
-        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True
     End Function
@@ -307,7 +307,7 @@ Partial Public Module ZALVINIA
         ' Val reads leading digits and gives 0 for text. "12abc" queries DOS_COMPTE = 12 and "abc"
         ' queries DOS_COMPTE = 0.
         Dim strRequete As String = "SELECT ID FROM SYNC_REL_ZALVINIA WHERE ID_SMARTPHONE = '" & Replace(strID_SMARTPHONE, "'", "''") & "' AND DOS_COMPTE = " & Val(strDosCode)
-        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True
     End Function
@@ -320,7 +320,7 @@ Partial Public Module ZALVINIA
         ' the text True or False.
         Dim strRequete As String = "SELECT ID FROM SYNC_FLUX_TS WHERE ID_SMARTPHONE = '" & Replace(strID_SMARTPHONE, "'", "''") & _
                                     "' AND NOM_FICHIER = '" & Replace(strNomFichier, "'", "''") & "' AND VALIDATION = " & blnValidation
-        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True
     End Function
@@ -353,17 +353,17 @@ Partial Public Module ZALVINIA
 
 
         ' ON REMET LA DATE D'ENVOI A NULL POUR ENVOYER TOUTES LES SIGNATURES SUPPLEMENTAIRES ULTERIEUEMNT
-        If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
             ' ACTEUR receives the refusal text instead of a smartphone ID. Its length keeps these
             ' rows out of the MaintenanceBaseZALVINIA purge.
             BaseDeDonnees.ExecuterRequete("UPDATE SYNC_FILE_ZALVINIA SET DATE_DERNIER_ENVOI = NULL, ETAT = 'REFUSED', DATE_ACTION = CURRENT_TIMESTAMP, ACTEUR = '" & Replace(strCommentaireRefus, "'", "''") & "' WHERE HASH_B64 = '" & Convert.ToBase64String(btHashB64) & "'" _
-                                             , ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+                                             , ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
         Else
             BaseDeDonnees.ExecuterRequete("UPDATE SYNC_FILE_ZALVINIA SET DATE_DERNIER_ENVOI = NULL, ETAT = 'REFUSED', DATE_ACTION = " & FormaterDate(Now, True) & ", ACTEUR = '" & Replace(strCommentaireRefus, "'", "''") & "' WHERE HASH_B64 = '" & Convert.ToBase64String(btHashB64) & "'" _
-                                   , ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+                                   , ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
         End If
         ' The log holds only the generic text, not the country or amount detail.
-        GestionLog.InsertLog(ModuleZALVINIA.ValeurModule, CodeActionLog.RefusSEM, TypeElementLog.Fichier, Path.GetFileName(strCheminFichier), True, Nothing, True, Convert.ToBase64String(btHashB64), "le contrôle anti-fraude", Nothing, True, Nothing, Nothing)
+        GestionLog.InsertLog(ListeModule.ModuleZALVINIA.ValeurModule, CodeActionLog.RefusSEM, TypeElementLog.Fichier, Path.GetFileName(strCheminFichier), True, Nothing, True, Convert.ToBase64String(btHashB64), "le contrôle anti-fraude", Nothing, True, Nothing, Nothing)
 
     End Sub
 
@@ -393,7 +393,7 @@ Partial Public Module ZALVINIA
         listeRequetes.Add("DELETE FROM SYNC_FILE_ZALVINIA WHERE ETAT IS NOT NULL AND LEN(ACTEUR) = 15 AND ACTEUR NOT LIKE '%(Suite Entreprise)%' AND ACTEUR NOT IN (SELECT ID_ZALVINIA FROM SMARTPHONES WHERE ID_ZALVINIA IS NOT NULL AND STATE = 'OK')")
 
         ' The report entry is added only when the transaction returns more than zero.
-        If BaseDeDonnees.ExecuterTransaction(listeRequetes, ModuleZALVINIA.BDD, Nothing) > 0 Then
+        If BaseDeDonnees.ExecuterTransaction(listeRequetes, ListeModule.ModuleZALVINIA.BDD, Nothing) > 0 Then
             AddEntreeRapport("Maintenance des bases effectuées", Nothing, False, False, False)
         End If
 
@@ -411,7 +411,7 @@ Partial Public Module ZALVINIA
     Public Function LoadListeOTA(Optional blnOnlyActivated As Boolean = False) As List(Of Sem)
         ' Without blnOnlyActivated, WAITING phones are included as well. CStr throws on a NULL
         ' OTP.
-        Dim dtResTS As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT OTP FROM SMARTPHONES WHERE " & If(blnOnlyActivated, "", "STATE = 'WAITING' OR ") & "STATE = 'OK'", ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtResTS As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT OTP FROM SMARTPHONES WHERE " & If(blnOnlyActivated, "", "STATE = 'WAITING' OR ") & "STATE = 'OK'", ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         Dim lstSigleSem As New List(Of Sem)
         For Each dr As DataRow In dtResTS.Rows
             lstSigleSem.Add(New Sem(CStr(dr("OTP"))))
@@ -420,7 +420,7 @@ Partial Public Module ZALVINIA
     End Function
 
     Public Function LoadListeSmartId(Optional blnOnlyActivated As Boolean = False) As List(Of Sem)
-        Dim dtResTS As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT ID_ZALVINIA FROM SMARTPHONES WHERE " & If(blnOnlyActivated, "", "STATE = 'WAITING' OR ") & "STATE = 'OK'", ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
+        Dim dtResTS As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT ID_ZALVINIA FROM SMARTPHONES WHERE " & If(blnOnlyActivated, "", "STATE = 'WAITING' OR ") & "STATE = 'OK'", ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         Dim lstSigleSem As New List(Of Sem)
         For Each dr As DataRow In dtResTS.Rows
             ' CStr throws on a NULL ID_ZALVINIA, so every selected row needs one.
@@ -459,7 +459,7 @@ Partial Public Module ZALVINIA
                                         Optional ByRef strCommentaire As String = Nothing, _
                                         Optional ByRef btDataPieceJointe As Byte() = Nothing) As Byte()
 
-            ' Attachments are read from the LOG database, not from ModuleZALVINIA.BDD.
+            ' Attachments are read from the LOG database, not from ListeModule.ModuleZALVINIA.BDD.
             Dim drResTS As DataRow = BaseDeDonnees.RecupererDonneesDataRow("SELECT NOM_PIECE,DATA_PIECE,TEXTE_PIECE FROM PIECE_JOINTE WHERE HASH_FICHIER = '" & Replace(strB64HashFichier, "'", "''") & "' AND PATH_FICHIER = '" & Replace(strFichier, "'", "''") & "'", BaseDeDonnees.ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
 
             ' A row counts when it has a name or data, or a text.
@@ -491,17 +491,17 @@ Partial Public Module ZALVINIA
             If AccesModule.NumeroSerie.ZALVINIA Then
                 ' Runs only when the serial number enables ZALVINIA. SQL Server gets 1 or 0, while the
                 ' other backend gets the Boolean as the text True or False.
-                If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
-                    BaseDeDonnees.ExecuterRequete("UPDATE AUTH_SEV2 SET ENVOI_RELEVE_NECESSAIRE = " & If(blnActiver, "1", "0"), ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
+                    BaseDeDonnees.ExecuterRequete("UPDATE AUTH_SEV2 SET ENVOI_RELEVE_NECESSAIRE = " & If(blnActiver, "1", "0"), ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
                 Else
-                    BaseDeDonnees.ExecuterRequete("UPDATE AUTH_SEV2 SET ENVOI_RELEVE_NECESSAIRE = " & blnActiver, ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+                    BaseDeDonnees.ExecuterRequete("UPDATE AUTH_SEV2 SET ENVOI_RELEVE_NECESSAIRE = " & blnActiver, ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
                 End If
             End If
 
         End Sub
 
         Public Function IsSmartphoneCapableZip(strIdSmartphone As String) As Boolean
-            Dim strInfos As String = BaseDeDonnees.RecupererDonneeChamp(ModuleZALVINIA.BDD, "SMARTPHONES", "APP_VERS", "ID_ZALVINIA = '" & Replace(strIdSmartphone, "'", "''") & "'", "", Nothing, Nothing)
+            Dim strInfos As String = BaseDeDonnees.RecupererDonneeChamp(ListeModule.ModuleZALVINIA.BDD, "SMARTPHONES", "APP_VERS", "ID_ZALVINIA = '" & Replace(strIdSmartphone, "'", "''") & "'", "", Nothing, Nothing)
             ' The match is a case-sensitive substring of APP_VERS. A phone without APP_VERS
             ' returns False.
             Return Not strInfos Is Nothing AndAlso strInfos.Contains("ZIP=True")
@@ -513,7 +513,7 @@ Partial Public Module ZALVINIA
         Public Sub EnleverTouteSignatureZALVINIA()
 
             ' Only rows with no ENVOYEUR lose their signatures.
-            BaseDeDonnees.ExecuterRequete("UPDATE SYNC_FILE_ZALVINIA SET SIGNATURES = NULL WHERE ENVOYEUR IS NULL", ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
+            BaseDeDonnees.ExecuterRequete("UPDATE SYNC_FILE_ZALVINIA SET SIGNATURES = NULL WHERE ENVOYEUR IS NULL", ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, Nothing)
 
         End Sub
 

@@ -207,7 +207,7 @@ Partial Public Module ZALVINIA
             ' When this setting is true, only signed files are kept: the filter below requires
             ' FluxSigne, and the log says "signed flows only". The variable name reads the other
             ' way, so go by this behaviour.
-            Dim blnCeProfileAccepteFluxNonSigne As Boolean = CType(BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "SYNCHRONISATION_FLUX_SIGNE"), Boolean)
+            Dim blnCeProfileAccepteFluxNonSigne As Boolean = CType(BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "SYNCHRONISATION_FLUX_SIGNE", Nothing, Nothing), Boolean)
             If blnCeProfileAccepteFluxNonSigne Then
                 AddEntreeRapport("Synchronisation des flux signés uniquement")
             Else

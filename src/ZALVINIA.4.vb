@@ -47,7 +47,7 @@ Partial Public Module ZALVINIA
         If Not strDestinataire Is Nothing Then
             Dim strIdSmartphone As String = Nothing
             For Each strIdSmartphone In strDestinataire.Split(";"c)
-                Dim dateSynchroReleveASmartphone As DateSynchroReleve = glstDateSynchro.Find(Function(dateSynchro) dateSynchro.IdSmartphone = strIdSmartphone)
+                Dim dateSynchroReleveASmartphone As DateSynchroReleve = glstDateSynchro.Find(Function(dateSynchro) dateSynchro.IdSem = strIdSmartphone)
                 Dim _dataRow As DataRowView
                 _dataRow = RecupererDonneesDataRowMemoire(New Object() {strB64H, strIdSmartphone}, New String() {"HASH_B64", "ID_SMARTPHONE"}, BaseDeDonnees.ListeBDDMemoire.ZALVINIA_SYNC_REL_ZALVINIA)
                 ' A device is kept when nothing was recorded as sent to it for this hash, when its

@@ -114,7 +114,7 @@ Partial Public Module ZALVINIA
                 Dim yh As SHA1Managed = New SHA1Managed()
                 Dim hash As Byte() = yh.ComputeHash(msVerification)
                 Dim str2 As String = New System.Text.UTF8Encoding().GetString(msVerification.ToArray())
-                Return RSA.VerifyHash(hash, "SHA1", Auth_Signature)
+                Return RSA.VerifyHash(hash, CryptoConfig.MapNameToOID("SHA1"), Auth_Signature)
 
             Catch ex As Exception
                 General.AddErreurSev2ToLog(String.Format("VerificationAutenticite > Erreur > {0} {1}", ex.Message, ex.StackTrace))
@@ -162,7 +162,7 @@ Partial Public Module ZALVINIA
             Dim hash As Byte() = yh.ComputeHash(memstr)
 
             Dim Certif As X509Certificate2 = RecupererP12SuiteZALVINIA(Nothing, "")
-            Auth_Signature = CType(Certif.PrivateKey, RSACryptoServiceProvider).SignHash(hash, "SHA1")
+            Auth_Signature = CType(Certif.PrivateKey, RSACryptoServiceProvider).SignHash(hash, CryptoConfig.MapNameToOID("SHA1"))
         End Sub
 
         Public Function Serialize() As MemoryStream

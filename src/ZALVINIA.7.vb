@@ -10,7 +10,6 @@ Imports System.Security.Cryptography
 Imports System.Linq
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Windows.Forms
-Imports System.Text.UTF8Encoding
 Imports System.Runtime.InteropServices
 
 Partial Public Module ZALVINIA
@@ -208,7 +207,7 @@ Partial Public Module ZALVINIA
         Property Timestamp As String
         Property Id_Sev2 As String = Nothing
         Property Id_Sem As String = Nothing
-        Property Sev2_Public_Key As List(Of PublicKey)
+        Property Sev2_Public_Key As List(Of PublicY)
         Property Code_Banque As String = Nothing
         Property Ota As String = Nothing
         Property Autorisation_Admin_SEv2 As Byte()

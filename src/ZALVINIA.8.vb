@@ -326,4 +326,52 @@ Partial Public Module ZALVINIA
         End Function
     End Class
 
+    ''' <summary>
+    ''' Type du message échangé avec ZALVINIA, transmis par son nom (Type_Order_Data)
+    ''' </summary>
+    Public Enum Type_Message_ZALVINIA
+        CREATION_OTA
+        ENROLLMENT_SEM
+        ENROLLMENT_SEV2
+        SYNC_SEM
+        RECEPTION_RELEVE
+        SYNC_FLUX
+        SYNC_ACTION_FLUX
+        ACTION_FLUX
+        ENVOI_FLUX
+        RECEPTION_FLUX
+        ENVOI_RELEVE
+        DATE_RECEPTION_RELEVE
+        ACK_ACTION_FLUX
+        DELETE_OTA
+        TEST
+        SYNCHRO_COMPLETE
+    End Enum
+
+    ''' <summary>
+    ''' Type de la clef publique d'un smartphone, stocké par son nom dans SMARTPHONES.TYPE_CRYPTAGE
+    ''' </summary>
+    Public Enum TypeCryptage
+        None
+        XML_KEY
+        PEM_KEY
+        X509
+    End Enum
+
+    Public Enum TypeRoleZALVINIA
+        VALIDATION
+    End Enum
+
+    Public Enum TypeRefusControleAntiFraude
+        Pays
+        Montant
+    End Enum
+
+    Public Enum Action
+        NONE
+    End Enum
+
+    Public Class LogZalvinia
+    End Class
+
 End Module

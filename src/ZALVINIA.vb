@@ -86,7 +86,7 @@ Partial Public Module ZALVINIA
 
 
     Public Function RecupererID() As String
-        RecupererID = RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ID")
+        RecupererID = RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ID", Nothing, Nothing)
     End Function
 
     Public Function InsertionInformationEnvoiFlux(ByVal strHashAValide As String, _
@@ -213,7 +213,7 @@ Partial Public Module ZALVINIA
     ''' -> Combinaison avec la pièce jointe éventuelle
     ''' </summary>
     Public Function CalculHashFichierAValider(ByVal strFichier As String, _
-                                              ByRef blnIsPieceJointe As Boolean, _
+                                              Optional ByRef blnIsPieceJointe As Boolean = False, _
                                               Optional ByRef strFileName As String = Nothing, _
                                               Optional ByRef strCommentaire As String = Nothing, _
                                               Optional ByRef btDataPieceJointe As Byte() = Nothing _
@@ -292,14 +292,14 @@ Partial Public Module ZALVINIA
                 Return False
             Else
                 ' CBool throws if ACTIF is not convertible to a Boolean.
-                Return (AccesModules.AccesModule.NumeroSerie.Smartphone AndAlso CBool(RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ACTIF")))
+                Return (AccesModules.AccesModule.NumeroSerie.Smartphone AndAlso CBool(RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ACTIF", Nothing, Nothing)))
             End If
         ElseIf objConn.GetType Is GetType(SqlConnection) Then
             Dim ObjConnSQL As SqlConnection = objConn
             If ObjConnSQL.State <> ConnectionState.Open Then
                 Return False
             Else
-                Return (AccesModules.AccesModule.NumeroSerie.Smartphone AndAlso CBool(RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ACTIF")))
+                Return (AccesModules.AccesModule.NumeroSerie.Smartphone AndAlso CBool(RecupererDonneeChampMemoire(ListeBDDMemoire.ZALVINIA_AUTH_SEV2, "ACTIF", Nothing, Nothing)))
             End If
         End If
     End Function
@@ -379,7 +379,7 @@ Partial Public Module ZALVINIA
             End If
         Next
 
-        For Each drSmartphone In RecupererDonneesBaseMemoire(, , ListeBDDMemoire.ZALVINIA_SMARTPHONES)
+        For Each drSmartphone In RecupererDonneesBaseMemoire(Nothing, Nothing, ListeBDDMemoire.ZALVINIA_SMARTPHONES)
             'Zalvinia non récupéré, mais l'état du smartphone est valide
             If drSmartphone("ID_ZALVINIA") IsNot DBNull.Value Then
                 ' A local smartphone missing from the server's list and not already KO is marked

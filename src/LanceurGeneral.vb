@@ -420,6 +420,7 @@ Module LanceurGeneral
 
         Select Case strModuleALancer
             Case "STATISTIQUES" : gCurrentStatistic = New StatisticClient : gCurrentStatistic.Load() : UploadStatistic()
+            Case "ZALVINIA" : gstrId = RecupererID() : Environment.ExitCode = If(SynchronisationSEM(), 0, 1)
         End Select
     End Sub
 

@@ -498,7 +498,7 @@ Partial Public Module ContenuFichier
 
             ' SQL Server takes the hash as a parameter. The other engine gets it inline in the
             ' statement text.
-            If IsBaseSQL(BaseDeDonnees.ListeBDD.LOG) Then
+            If SQLHelper.IsBaseSQL(BaseDeDonnees.ListeBDD.LOG) Then
                 Dim lstParam As New List(Of SqlParameter)
                 lstParam.Add(New SqlParameter("@HASH", strSHA1))
                 Dim srequete As String = "DELETE FROM Contenu_Fichier WHERE HASH = @HASH;"

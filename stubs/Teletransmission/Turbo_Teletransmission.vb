@@ -3,7 +3,7 @@
 ' EnvoyerToutFichiers wrote (Scenario_Fichier.XML in its log folder: bp_etew.ini beside it, [LOG]
 ' PATH_LOG_TECHNIQUE, else log beside it) and records each file it was asked to send: a line in Envois.log beside
 ' that list, and, as the program does after a send, a row of the flow tracking (SuiviFlux.AjoutSuiviFlux, SUIVI_FLUX
-' of the LOG base) under an order number that follows the lines of Envois.log.
+' of the LOG base) under the order numbers A001, A002... in the order of the list.
 Imports System.IO
 Imports SoldeLia
 
@@ -22,11 +22,10 @@ Module Turbo_Teletransmission
         If Not GestionFichierXML.ConfigXMLSe.Deserialize() Then Environment.Exit(1)
         Dim intProfil As Integer = GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)
         SQLHelper.GetParametresSQLServer(If(intProfil < 0, Nothing, GestionFichierXML.ConfigXMLSe.PROFILSCollection(intProfil)))
-        Dim strEnvois As String = Path.Combine(strLog, "Envois.log")
-        For Each objFichier As ListeFichier.Fichier In objListe.FichierCollection
-            Dim strOrderId As String = "A" & ((If(File.Exists(strEnvois), File.ReadAllLines(strEnvois).Length, 0) + 1) Mod 1000).ToString("000")
-            File.AppendAllText(strEnvois, String.Join(vbTab, Now.ToString("s"), strOrderId, strProfil, objFichier.Value) & vbCrLf)
-            SuiviFlux.AjoutSuiviFlux(objFichier.Value, strOrderId, Nothing, Nothing, strProfil, ZALVINIA.SigToListOfZALVINIASignature(objFichier.Value), args.Contains("/FromZalvinia+"))
+        For i As Integer = 0 To objListe.Count - 1
+            Dim strFichier As String = objListe(i).Value, strOrderId As String = "A" & (i + 1).ToString("000")
+            File.AppendAllText(Path.Combine(strLog, "Envois.log"), String.Join(vbTab, Now.ToString("s"), strOrderId, strProfil, strFichier) & vbCrLf)
+            SuiviFlux.AjoutSuiviFlux(strFichier, strOrderId, Nothing, Nothing, strProfil, ZALVINIA.SigToListOfZALVINIASignature(strFichier), args.Contains("/FromZalvinia+"))
         Next
     End Sub
 

@@ -224,7 +224,7 @@ Partial Public Module ContenuFichier
                     Info_Fichier = ExtractionDetailCAMT054(Nom_Fichier, blnFullDetail, blnAddDomicialiationOperation)
                     If Not blnFullDetail AndAlso TransformeCStr(Info_Fichier.Commentaire, False, True).Trim.Length = 0 Then
                         Dim objValidation As New GestionFichierXML.ValidationFichierXML
-                        objValidation.ValidationXML(Nom_Fichier, Path.Combine(My.Application.Info.DirectoryPath, "camt.054.001.02.xsd"), "urn:iso:std:iso:20022:tech:xsd:camt.054.001.02.xsd")
+                        objValidation.ValidationXML(Nom_Fichier, Path.Combine(My.Application.Info.DirectoryPath, "camt.054.001.02.xsd"), "urn:iso:std:iso:20022:tech:xsd:camt.054.001.02")
                         If objValidation.ListMessageErreur.Count > 0 Then Info_Fichier.Commentaire = objValidation.ListMessageErreur.Item(0)
                     End If
                     System.GC.Collect()

@@ -40,7 +40,7 @@ Partial Public Module ContenuFichier
             ' The file type comes from the first missive only. The loops below read every missive
             ' through the same path, so they assume all missives in the file are of that kind.
             Select Case Fichier_.MsvCollection.Item(0).sepamail_missive_001.MsvTyp
-                Case smr.MissiveType.Request
+                Case smr.MissiveType.Nominal
                     Select Case Fichier_.MsvCollection.Item(0).sepamail_missive_001.MsvBdy.sepamail_message_001.MsgHdr.MsgTyp
                         Case smr.MessageType.activationrequestpaymentactivation
                             If Not Fichier_.MsvCollection.Item(0).sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationRequest Is Nothing Then
@@ -98,7 +98,7 @@ Partial Public Module ContenuFichier
                         Case Else
                             retour.Type_Fichier = "INCONNU"
                     End Select
-                Case smr.MissiveType.Report, smr.MissiveType.Acknowledgement
+                Case smr.MissiveType.Acquittement, smr.MissiveType.Acknowledgement
                     ' Reports and acknowledgements only give a type and reference. No batch is
                     ' built.
                     retour.Type_Fichier = Traduire("Missive Acquittement")

@@ -373,11 +373,11 @@ Partial Public Module Releve
                 ' later missives are checked under that type.
                 If Not type.HasValue Then
                     type = msv.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgHdr.MsgTyp
-                    If type = smr.MessageType.sepamail_enroll_response Then
+                    If type = smr.MessageType.activationreportpaymentactivation Then
                         libelletype = "SEPAmail - Report"
-                    ElseIf type = smr.MessageType.sepamail_data_request Then
+                    ElseIf type = smr.MessageType.activationrequestpaymentactivation Then
                         libelletype = "SEPAmail - Request"
-                    ElseIf type = smr.MessageType.sepamail_data_enroll_requestV01 Then
+                    ElseIf type = smr.MessageType.activationenrollpaymentactivation Then
                         libelletype = "SEPAmail - Enroll"
                     Else
                         libelletype = "SEPAmail - " & type.Value.ToString
@@ -389,7 +389,7 @@ Partial Public Module Releve
                 Dim cpte As Compte_Emetteur = Nothing
                 Dim idmissive As String = msv.sepamail_missive_001.MsvId
 
-                If type = smr.MessageType.sepamail_enroll_response Then
+                If type = smr.MessageType.activationreportpaymentactivation Then
                     Dim rprt As SoldeLia.pain014.CreditorPaymentActivationRequestStatusReportV01 = msv.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationReport.sepamail_message_payment_activation_report_001.RepCompl.Report
                     Dim xt_OldesCrdte As DateTime = rprt.OrgnlGrpInfAndSts.OrgnlCreDtTm
                     daterefus = xt_OldesCrdte

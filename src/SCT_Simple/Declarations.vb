@@ -1,6 +1,6 @@
 Imports Microsoft.VisualBasic
 
-Namespace SCT_Simple
+Namespace SCT
 #Region " ESPACE DE NOM-schema symétrique pain.001.001.02 "
     ''' <remarks>
     ''' Document XSD original : pain.001.001.02.xsd

@@ -1,3 +1,4 @@
+Imports SoldeLia.SCTv4_Simple
 Namespace SCTv4
 ''' <summary>
 '''Liste des objets d'information réglementaire de type "RegulatoryReporting3" déclarés dans le module SCT 

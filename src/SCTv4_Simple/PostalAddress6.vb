@@ -1,3 +1,4 @@
+Imports SoldeLia.SCTv4
 Namespace SCTv4_Simple
 ''' <summary>
 ''' Serialized shape of PostalAddress6. XmlSerializer uses the public Obj_ fields. The XmlIgnore

@@ -1,3 +1,4 @@
+Imports SoldeLia.SCTv4
 Namespace SCTv4_Simple
 ''' <summary>
 ''' Serialized shape of the RemittanceAmount1 type. XmlSerializer reads and writes the public Obj_

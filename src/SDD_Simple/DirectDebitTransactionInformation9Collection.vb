@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports SoldeLia.SDD
 
 Namespace SDD_Simple
 ''' <summary>

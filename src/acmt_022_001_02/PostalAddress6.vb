@@ -1,6 +1,7 @@
 Imports System.Xml.Serialization
 Imports System.ComponentModel
 
+Imports AddressType2Code = SoldeLia.pain014.AddressType2Code
 Namespace acmt_022_001_02
     
     ''' <summary>

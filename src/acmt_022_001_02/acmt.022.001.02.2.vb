@@ -1,3 +1,4 @@
+Imports NamePrefix1Code = SoldeLia.pain014.NamePrefix1Code
 Namespace acmt_022_001_02
 
     ''' <summary>

@@ -1,6 +1,7 @@
 Option Explicit On
 Option Strict On
 
+Imports CreditDebitCode = SoldeLia.pain014.CreditDebitCode
 Namespace acmt_02z_001_01
 	
 '''<summary>

@@ -1,6 +1,7 @@
 Imports System.Xml
 Imports System.Xml.Serialization
 
+Imports AddressType2Code = SoldeLia.pain014.AddressType2Code
 Namespace acmt_02z_001_01
 
     ''' <summary>

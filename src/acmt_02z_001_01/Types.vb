@@ -2,6 +2,7 @@
 Imports System.ComponentModel
 Imports System.Xml.Serialization
 
+Imports NamePrefix1Code = SoldeLia.pain014.NamePrefix1Code
 Namespace acmt_02z_001_01
 
     ''' <summary>

@@ -1,3 +1,7 @@
+Imports CashAccountType4Code = SoldeLia.pain014.CashAccountType4Code
+Imports CreditDebitCode = SoldeLia.pain014.CreditDebitCode
+Imports DocumentType3Code = SoldeLia.pain014.DocumentType3Code
+Imports DocumentType5Code = SoldeLia.pain014.DocumentType5Code
 Namespace acmt_02z_001_01
 
 

@@ -1,5 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Xml.Serialization
+Imports NamePrefix1Code = SoldeLia.pain014.NamePrefix1Code
 
 Namespace camt_052_001_02
 ''' <summary>
@@ -49,10 +50,10 @@ Public Class AccountReport11
 	Private intrstField() As AccountInterest2
 	
 	''' <summary>
-	''' The serializer reads and writes this public field, not BalCollection. Each balance becomes a
-	''' sibling Bal element with no wrapper element.
+	''' The serializer ignores this field and goes through BalCollection, so that Bal keeps its
+	''' place between Intrst and TxsSummry (fields are written before properties).
 	''' </summary>
-	<System.Xml.Serialization.XmlElementAttribute("Bal", Type:=GetType(CashBalance3), IsNullable:=false, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="urn:iso:std:iso:20022:tech:xsd:camt.052.001.02"),  _
+	<System.Xml.Serialization.XmlIgnoreAttribute(),  _
 	 System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
 	Public objBalCollection As CashBalance3Collection
 	
@@ -191,11 +192,11 @@ Public Class AccountReport11
 	End Property
 	
 	''' <summary>
-	''' The serializer ignores this property so that Bal is not written twice. The getter creates an
+	''' Each balance becomes a sibling Bal element with no wrapper element. The getter creates an
 	''' empty collection on first read, so callers can Add without a null check. An empty collection
 	''' writes no Bal elements.
 	''' </summary>
-	<System.Xml.Serialization.XmlIgnoreAttribute()>  _
+	<System.Xml.Serialization.XmlElementAttribute("Bal", Type:=GetType(CashBalance3), IsNullable:=false, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="urn:iso:std:iso:20022:tech:xsd:camt.052.001.02")>  _
 	Public Property BalCollection() As CashBalance3Collection
 		Get
 			If objBalCollection Is Nothing Then

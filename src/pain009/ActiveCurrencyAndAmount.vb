@@ -18,7 +18,7 @@ Namespace pain009
 		 System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
 		Public __Ccy As String
 		
-		<XmlText(DataType:="Decimal"), _
+		<XmlText(DataType:="decimal"), _
 		 System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
 		Public __Value As Decimal
 		

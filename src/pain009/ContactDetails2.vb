@@ -4,6 +4,7 @@ Option Explicit On
 Imports System
 
 
+Imports NamePrefix1Code = SoldeLia.pain014.NamePrefix1Code
 Namespace pain009
     
     ''' <summary>

@@ -2,6 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports System.Xml.Serialization
+Imports Frequency1Code = SoldeLia.pain014.Frequency1Code
 Namespace pain009
 	''' <summary>
 	''' How often and over what span a mandate is collected; each enum and date is written only

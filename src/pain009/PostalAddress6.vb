@@ -2,6 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports System.Xml.Serialization
+Imports AddressType2Code = SoldeLia.pain014.AddressType2Code
 Namespace pain009
 	''' <summary>
 	''' Postal address. The backing fields are public because XmlSerializer only writes public

@@ -1,6 +1,7 @@
 Imports System.Xml.Serialization
 Imports System.ComponentModel
 
+Imports CashAccountType4Code = SoldeLia.pain014.CashAccountType4Code
 Namespace pain009
 
 ''' <summary>

@@ -2,6 +2,7 @@ Imports System.Xml.Serialization
 Imports System.ComponentModel
 
 
+Imports AddressType2Code = SoldeLia.pain014.AddressType2Code
 Namespace pain013
 
 

@@ -4,6 +4,7 @@ Option Explicit On
 Imports System.Xml.Serialization
 
 
+Imports NamePrefix1Code = SoldeLia.pain014.NamePrefix1Code
 Namespace pain013
 ''' <summary>
 ''' Maps the XML type of the same name. The __ fields carry serialization and the properties wrap

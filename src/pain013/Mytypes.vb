@@ -3,6 +3,9 @@ Imports System.Xml.Serialization
 Imports System.ComponentModel
 Imports System.Xml.Schema
 
+Imports CashAccountType4Code = SoldeLia.pain014.CashAccountType4Code
+Imports Priority2Code = SoldeLia.pain014.Priority2Code
+Imports ChequeType2Code = SoldeLia.SCTv4_Simple.ChequeType2Code
 Namespace pain013
 
 

@@ -1,3 +1,5 @@
+Imports DocumentType3Code = SoldeLia.pain014.DocumentType3Code
+Imports ChequeDelivery1Code = SoldeLia.SCTv4_Simple.ChequeDelivery1Code
 Namespace pain013
 
     ''' <summary>

@@ -3,6 +3,8 @@ Option Explicit On
 
 Imports System.Xml.Serialization
 
+Imports DocumentType5Code = SoldeLia.pain014.DocumentType5Code
+Imports Priority2Code = SoldeLia.pain014.Priority2Code
 Namespace pain013
 
 

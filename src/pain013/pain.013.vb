@@ -1,5 +1,6 @@
 Imports System.Xml.Serialization
 
+Imports CreditDebitCode = SoldeLia.pain014.CreditDebitCode
 Namespace pain013
 
     ''' <summary>

@@ -20,49 +20,7 @@ Partial Public Module BaseDeDonnees
     Public Property objConnCONNEXION As System.Data.OleDb.OleDbConnection
     Public Property objConnBPEURO As System.Data.OleDb.OleDbConnection
     Public Property objConnBPBQUEAG As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPCPVille As System.Data.OleDb.OleDbConnection
-    Public Property objConnPAYSDEVISE As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPBQUEINT As System.Data.OleDb.OleDbConnection
-    Public Property objConnSWIFT_BICPlusIBAN As System.Data.OleDb.OleDbConnection
-    Public Property objConnBPBICSEPA As System.Data.OleDb.OleDbConnection
-    Public Property objConnREFBIP As System.Data.OleDb.OleDbConnection
-    Public Property objConnCOFACERATING As System.Data.OleDb.OleDbConnection
-    Public Property objConnRELEVELCR As System.Data.OleDb.OleDbConnection
-    Public Property objConnSEMAPHORE As System.Data.OleDb.OleDbConnection
-    Public Property objConnSCT As System.Data.OleDb.OleDbConnection
-    Public Property objConnSMR As System.Data.OleDb.OleDbConnection
-    Public Property objConnSDD As System.Data.OleDb.OleDbConnection
-    Public Property objConnSDD_B2B As System.Data.OleDb.OleDbConnection
-    Public Property objConnLOG As System.Data.OleDb.OleDbConnection
-    Public Property objConnZALVINIA As System.Data.OleDb.OleDbConnection
-    Public Property objConnCUSTOM As System.Data.OleDb.OleDbConnection
-    Public Property objConnMANDATS As System.Data.OleDb.OleDbConnection
-    Public Property objConnPJ_SMR As System.Data.OleDb.OleDbConnection
 
-    ''' <summary>
-    ''' These are the SQL Server counterparts. Only the areas listed here can be routed to SQL
-    ''' Server.
-    ''' </summary>
-    Public Property objConnPORT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnVIR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnVIRINT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPREL_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnREL_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnTRANS_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSOC_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnCONNEXION_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPAYSDEVISE_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnCOFACERATING_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnRELEVELCR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSEMAPHORE_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSCT_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSMR_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSDD_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnSDD_B2B_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnLOG_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnZALVINIA_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnMANDATS_SQL As System.Data.SqlClient.SqlConnection
-    Public Property objConnPJ_SMR_SQL As System.Data.SqlClient.SqlConnection
 #End Region
 
     ''' <summary>

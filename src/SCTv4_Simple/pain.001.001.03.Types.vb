@@ -155,29 +155,10 @@ Namespace SCTv4_Simple
         Public AddtlInf As String
     End Class
 
-    <XmlType([Namespace]:=NS)> Public Class DatePeriodDetails
-        <XmlElement(DataType:="date")> Public FrDt As Date
-        <XmlElement(DataType:="date")> Public ToDt As Date
-    End Class
-
-    <XmlType([Namespace]:=NS)> Public Class TaxPeriod1
-        <XmlElement(DataType:="gYear")> Public Yr As String
-        Public Tp As String
-        Public FrToDt As DatePeriodDetails
-    End Class
-
-    <XmlType([Namespace]:=NS)> Public Class TaxRecordDetails1
-        Public Prd As TaxPeriod1
-        Public Amt As ActiveOrHistoricCurrencyAndAmount
-    End Class
-
-    <XmlType([Namespace]:=NS)> Public Class TaxAmount1
-        Public Rate As Decimal
-        <XmlIgnore()> Public RateSpecified As Boolean
-        Public TaxblBaseAmt As ActiveOrHistoricCurrencyAndAmount
-        Public TtlAmt As ActiveOrHistoricCurrencyAndAmount
-        <XmlElement("Dtls", GetType(TaxRecordDetails1))> Public DtlsCollection As SCTv4.TaxRecordDetails1Collection
-    End Class
+    ''' <summary>Types des informations fiscales (TaxRecord1) : aucun élément n'est repris.</summary>
+    <XmlType([Namespace]:=NS)> Public Class TaxPeriod1 : End Class
+    <XmlType([Namespace]:=NS)> Public Class TaxAmount1 : End Class
+    <XmlType([Namespace]:=NS)> Public Class TaxRecordDetails1 : End Class
 
     <XmlType([Namespace]:=NS)> Public Class RegulatoryAuthority2
         Public Nm As String

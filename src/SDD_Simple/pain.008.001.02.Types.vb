@@ -218,21 +218,8 @@ Namespace SDD_Simple
         Public RmtdAmt As ActiveOrHistoricCurrencyAndAmount
     End Class
 
-    <XmlType([Namespace]:=NS)> Public Class DatePeriodDetails
-        <XmlElement(DataType:="date")> Public FrDt As Date
-        <XmlElement(DataType:="date")> Public ToDt As Date
-    End Class
-
-    <XmlType([Namespace]:=NS)> Public Class TaxPeriod1
-        <XmlElement(DataType:="gYear")> Public Yr As String
-        Public Tp As String
-        Public FrToDt As DatePeriodDetails
-    End Class
-
-    <XmlType([Namespace]:=NS)> Public Class TaxRecordDetails1
-        Public Prd As TaxPeriod1
-        Public Amt As ActiveOrHistoricCurrencyAndAmount
-    End Class
+    ''' <summary>Détail fiscal (TaxRecordDetails1Collection) : aucun élément n'est repris.</summary>
+    <XmlType([Namespace]:=NS)> Public Class TaxRecordDetails1 : End Class
 
     <XmlType([Namespace]:=NS)> Public Class CreditorReferenceType2
         Public CdOrPrtry As CodeOuProprietaire

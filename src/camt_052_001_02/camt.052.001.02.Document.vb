@@ -19,7 +19,6 @@ Namespace camt_052_001_02
     <XmlType([Namespace]:=NS)> Public Class GroupHeader42
         Public MsgId As String
         Public CreDtTm As Date
-        Public MsgPgntn As Pagination
     End Class
 
     Public Enum CopyDuplicate1Code
@@ -77,8 +76,6 @@ Namespace camt_052_001_02
 
     <XmlType([Namespace]:=NS)> Public Class GenericAccountIdentification1
         Public Id As String
-        Public SchmeNm As CodeOuProprietaire
-        Public Issr As String
     End Class
 
     ''' <summary>IBAN, ou autre identifiant (Othr) ; la lecture de Othr le crée vide quand le compte a un IBAN.</summary>
@@ -95,9 +92,6 @@ Namespace camt_052_001_02
 
     <XmlType([Namespace]:=NS)> Public Class PartyIdentification32
         Public Nm As String
-        Public Id As Party6Choice
-        Public CtryOfRes As String
-        Public CtctDtls As ContactDetails2
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class FinancialInstitutionIdentification7
@@ -111,14 +105,10 @@ Namespace camt_052_001_02
 
     <XmlType([Namespace]:=NS)> Public Class CashAccount16
         Public Id As AccountIdentification4Choice
-        Public Tp As CodeOuProprietaire
-        Public Ccy As String
-        Public Nm As String
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class CashAccount20
         Public Id As AccountIdentification4Choice
-        Public Tp As CodeOuProprietaire
         Public Ccy As String
         Public Nm As String
         Public Ownr As PartyIdentification32
@@ -158,12 +148,7 @@ Namespace camt_052_001_02
         End Property
     End Class
 
-    <XmlType([Namespace]:=NS)> Public Class NumberAndSumOfTransactions2 : Inherits NumberAndSumOfTransactions1
-        Public TtlNetNtryAmt As Decimal
-        <XmlIgnore()> Public TtlNetNtryAmtSpecified As Boolean
-        Public CdtDbtInd As CreditDebitCode
-        <XmlIgnore()> Public CdtDbtIndSpecified As Boolean
-    End Class
+    <XmlType([Namespace]:=NS)> Public Class NumberAndSumOfTransactions2 : Inherits NumberAndSumOfTransactions1 : End Class
 
     <XmlType([Namespace]:=NS)> Public Class TotalTransactions2
         Public TtlNtries As NumberAndSumOfTransactions2
@@ -176,28 +161,43 @@ Namespace camt_052_001_02
         Public SubFmlyCd As String
     End Class
 
+    ''' <summary>Domaine du code opération ; la lecture de Fmly la crée vide quand elle manque.</summary>
     <XmlType([Namespace]:=NS)> Public Class BankTransactionCodeStructure5
         Public Cd As String
-        Public Fmly As BankTransactionCodeStructure6
+        <XmlElement("Fmly")> Public Obj_Fmly As BankTransactionCodeStructure6
+        <XmlIgnore()> Public ReadOnly Property Fmly As BankTransactionCodeStructure6
+            Get
+                If Obj_Fmly Is Nothing Then Obj_Fmly = New BankTransactionCodeStructure6
+                Return Obj_Fmly
+            End Get
+        End Property
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class ProprietaryBankTransactionCodeStructure1
         Public Cd As String
-        Public Issr As String
     End Class
 
+    ''' <summary>Code opération : la lecture de Domn ou Prtry les crée vides quand le fichier n'en donne qu'un.</summary>
     <XmlType([Namespace]:=NS)> Public Class BankTransactionCodeStructure4
-        Public Domn As BankTransactionCodeStructure5
-        Public Prtry As ProprietaryBankTransactionCodeStructure1
+        <XmlElement("Domn")> Public Obj_Domn As BankTransactionCodeStructure5
+        <XmlElement("Prtry")> Public Obj_Prtry As ProprietaryBankTransactionCodeStructure1
+        <XmlIgnore()> Public ReadOnly Property Domn As BankTransactionCodeStructure5
+            Get
+                If Obj_Domn Is Nothing Then Obj_Domn = New BankTransactionCodeStructure5
+                Return Obj_Domn
+            End Get
+        End Property
+        <XmlIgnore()> Public ReadOnly Property Prtry As ProprietaryBankTransactionCodeStructure1
+            Get
+                If Obj_Prtry Is Nothing Then Obj_Prtry = New ProprietaryBankTransactionCodeStructure1
+                Return Obj_Prtry
+            End Get
+        End Property
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class ReportEntry2
-        Public NtryRef As String
         Public Amt As ActiveOrHistoricCurrencyAndAmount
         Public CdtDbtInd As CreditDebitCode
-        Public RvslInd As Boolean
-        <XmlIgnore()> Public RvslIndSpecified As Boolean
-        Public Sts As String
         Public BookgDt As DateAndDateTimeChoice
         Public ValDt As DateAndDateTimeChoice
         Public AcctSvcrRef As String
@@ -207,9 +207,7 @@ Namespace camt_052_001_02
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class BatchInformation2
-        Public MsgId As String
         Public PmtInfId As String
-        Public NbOfTxs As String
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class EntryDetails1
@@ -218,24 +216,16 @@ Namespace camt_052_001_02
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class TransactionReferences2
-        Public MsgId As String
-        Public AcctSvcrRef As String
-        Public PmtInfId As String
         Public InstrId As String
         Public EndToEndId As String
-        Public TxId As String
         Public MndtId As String
-        Public ChqNb As String
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class TransactionParty2
-        Public InitgPty As PartyIdentification32
         Public Dbtr As PartyIdentification32
         Public DbtrAcct As CashAccount16
-        Public UltmtDbtr As PartyIdentification32
         Public Cdtr As PartyIdentification32
         Public CdtrAcct As CashAccount16
-        Public UltmtCdtr As PartyIdentification32
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class RemittanceInformation5
@@ -244,7 +234,6 @@ Namespace camt_052_001_02
 
     <XmlType([Namespace]:=NS)> Public Class EntryTransaction2
         Public Refs As TransactionReferences2
-        Public BkTxCd As BankTransactionCodeStructure4
         Public RltdPties As TransactionParty2
         Public RmtInf As RemittanceInformation5
         Public AddtlTxInf As String

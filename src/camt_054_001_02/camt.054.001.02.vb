@@ -23,7 +23,6 @@ Namespace camt_054_001_02
         Public Acct As CashAccount20
         <XmlElement("TxsSummry")> Public Obj_TxsSummry As TotalTransactions2
         <XmlElement("Ntry")> Public NtryCollection As New List(Of ReportEntry2)
-        Public AddtlNtfctnInf As String
         <XmlIgnore()> Public ReadOnly Property TxsSummry As TotalTransactions2
             Get
                 If Obj_TxsSummry Is Nothing Then Obj_TxsSummry = New TotalTransactions2
@@ -96,8 +95,6 @@ Namespace camt_054_001_02
 
     <XmlType([Namespace]:=NS)> Public Class GenericAccountIdentification1
         Public Id As String
-        Public SchmeNm As CodeOuProprietaire
-        Public Issr As String
     End Class
 
     ''' <summary>IBAN, ou autre identifiant (Othr) ; la lecture de Othr le crée vide quand le compte a un IBAN.</summary>
@@ -133,15 +130,11 @@ Namespace camt_054_001_02
 
     <XmlType([Namespace]:=NS)> Public Class CashAccount16
         Public Id As AccountIdentification4Choice
-        Public Tp As CodeOuProprietaire
-        Public Ccy As String
-        Public Nm As String
     End Class
 
     ''' <summary>Compte du relevé ; la lecture de Ownr ou Svcr les crée vides quand le fichier ne les donne pas.</summary>
     <XmlType([Namespace]:=NS)> Public Class CashAccount20
         Public Id As AccountIdentification4Choice
-        Public Tp As CodeOuProprietaire
         Public Ccy As String
         Public Nm As String
         <XmlElement("Ownr")> Public Obj_Ownr As PartyIdentification32
@@ -193,12 +186,7 @@ Namespace camt_054_001_02
         End Property
     End Class
 
-    <XmlType([Namespace]:=NS)> Public Class NumberAndSumOfTransactions2 : Inherits NumberAndSumOfTransactions1
-        Public TtlNetNtryAmt As Decimal
-        <XmlIgnore()> Public TtlNetNtryAmtSpecified As Boolean
-        Public CdtDbtInd As CreditDebitCode
-        <XmlIgnore()> Public CdtDbtIndSpecified As Boolean
-    End Class
+    <XmlType([Namespace]:=NS)> Public Class NumberAndSumOfTransactions2 : Inherits NumberAndSumOfTransactions1 : End Class
 
     <XmlType([Namespace]:=NS)> Public Class BankTransactionCodeStructure6
         Public Cd As String
@@ -219,7 +207,6 @@ Namespace camt_054_001_02
 
     <XmlType([Namespace]:=NS)> Public Class ProprietaryBankTransactionCodeStructure1
         Public Cd As String
-        Public Issr As String
     End Class
 
     ''' <summary>Code opération : la lecture de Domn ou Prtry les crée vides quand le fichier n'en donne qu'un.</summary>
@@ -241,12 +228,8 @@ Namespace camt_054_001_02
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class ReportEntry2
-        Public NtryRef As String
         Public Amt As ActiveOrHistoricCurrencyAndAmount
         Public CdtDbtInd As CreditDebitCode
-        Public RvslInd As Boolean
-        <XmlIgnore()> Public RvslIndSpecified As Boolean
-        Public Sts As String
         Public BookgDt As DateAndDateTimeChoice
         Public ValDt As DateAndDateTimeChoice
         Public AcctSvcrRef As String
@@ -256,9 +239,7 @@ Namespace camt_054_001_02
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class BatchInformation2
-        Public MsgId As String
         Public PmtInfId As String
-        Public NbOfTxs As String
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class EntryDetails1
@@ -267,24 +248,16 @@ Namespace camt_054_001_02
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class TransactionReferences2
-        Public MsgId As String
-        Public AcctSvcrRef As String
-        Public PmtInfId As String
         Public InstrId As String
         Public EndToEndId As String
-        Public TxId As String
         Public MndtId As String
-        Public ChqNb As String
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class TransactionParty2
-        Public InitgPty As PartyIdentification32
         Public Dbtr As PartyIdentification32
         Public DbtrAcct As CashAccount16
-        Public UltmtDbtr As PartyIdentification32
         Public Cdtr As PartyIdentification32
         Public CdtrAcct As CashAccount16
-        Public UltmtCdtr As PartyIdentification32
     End Class
 
     <XmlType([Namespace]:=NS)> Public Class RemittanceInformation5
@@ -293,10 +266,7 @@ Namespace camt_054_001_02
 
     ''' <summary>Motif de retour ; la lecture de Rsn le crée vide quand il manque.</summary>
     <XmlType([Namespace]:=NS)> Public Class ReturnReasonInformation10
-        Public OrgnlBkTxCd As BankTransactionCodeStructure4
-        Public Orgtr As PartyIdentification32
         <XmlElement("Rsn")> Public Obj_Rsn As CodeOuProprietaire
-        <XmlElement("AddtlInf")> Public AddtlInf As String()
         <XmlIgnore()> Public ReadOnly Property Rsn As CodeOuProprietaire
             Get
                 If Obj_Rsn Is Nothing Then Obj_Rsn = New CodeOuProprietaire
@@ -308,7 +278,6 @@ Namespace camt_054_001_02
     ''' <summary>Détail d'une opération ; la lecture de RtrInf le crée vide quand l'opération n'est pas un retour.</summary>
     <XmlType([Namespace]:=NS)> Public Class EntryTransaction2
         Public Refs As TransactionReferences2
-        Public BkTxCd As BankTransactionCodeStructure4
         Public RltdPties As TransactionParty2
         Public RmtInf As RemittanceInformation5
         <XmlElement("RtrInf")> Public Obj_RtrInf As ReturnReasonInformation10

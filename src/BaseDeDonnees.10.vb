@@ -14,47 +14,47 @@ Partial Public Module BaseDeDonnees
     Public Sub ResetDateDerniereVerifConnBases(ByVal strModule As String)
 
         Select Case strModule
-            Case ModulePortefeuille.ValeurModule : dtConnPORT = Now
-            Case ModuleVirement.ValeurModule, SE_VIR_SOCIETE_BENEFICIAIRE, SE_VIR_DOMICILIATION_BENEFICIAIRE, _
-            VIR_BENEFICIAIRE, VIR_REPERE_BENEFICIAIRE : dtConnVIR = Now
-            Case ModuleVIRINT.ValeurModule, SE_VIREUR_SOCIETE_BENEFICIAIRE, SE_VIREUR_DOMICILIATION_BENEFICIAIRE : dtConnVIRINT = Now
-            Case ModulePrelevement.ValeurModule, PRE_DESTINATAIRE, PRE_DOMICILIATION_DESTINATAIRE, PRE_REPERE_DESTINATAIRE, _
-            PRE_SOCIETE_DESTINATAIRE : dtConnPREL = Now
-            Case ModuleReleve.ValeurModule, ModuleTresorerie.ValeurModule, SE_REL_RELEVE : dtConnREL = Now
-            Case ModuleTransmission.ValeurModule, ETEW_SIGN_SERVICE, ETEW_SIGN_SUPER_SIGNATAIRE, ETEW_SIGN_PROFIL, _
-            ETEW_SIGN_P2P, ETEW_SIGN_PANIER, ETEW_SIGN_COLLEGE : dtConnTRANS = Now
-            Case ModuleSociete.ValeurModule, SE_SOC, SE_SOC_DOMICILIATION, SE_SOC_NO_EMETTEUR : dtConnSOC = Now
-            Case CONNEXION : dtConnCONNEXION = Now
-            Case BPEURO : dtConnBPEURO = Now
-            Case BPBQUEAG, BANQUE_BANQUE, BANQUE_AGENCE : dtConnBPBQUEAG = Now
-            Case BPCPVille : dtConnBPCPVille = Now
-            Case PAYSDEVISE, COURS_DEVISES : dtConnPAYSDEVISE = Now
-            Case BPBQUEINT : dtConnBPBQUEINT = Now
-            Case COFACERATING : dtConnCOFACERATING = Now
-            Case RELEVELCR : dtConnRELEVELCR = Now
-            Case SEMAPHORE : dtConnSEMAPHORE = Now
-            Case ModuleSEPACreditTransfert.ValeurModule, SCT_DOMICILIATION_BENEFICIAIRE, SCT_BENEFICIAIRE, SCT_BANQUE, _
-            SCT_REPERE_BENEFICIAIRE, SCT_SOCIETE_BENEFICIAIRE : dtConnSCT = Now
-            Case ModuleSEPAmailRUBIS.ValeurModule, SMR_BANQUE, SMR_DESTINATAIRE, SMR_DOMICILIATION_DESTINATAIRE, _
-            SMR_REPERE_DESTINATAIRE, SMR_SOCIETE_DESTINATAIRE, SMR_DEMANDE_REGLEMENT, SMR_HISTO_DRE, SMR_REMISE_DRE, _
-            SMR_DEMANDE_REGLEMENT_MSGID_MSVID, SMR_PARAMS_DIVERS : dtConnSMR = Now
-            Case ModuleSEPADebitDirect.ValeurModule, SDD_DOMICILIATION_DESTINATAIRE, _
-            SDD_HISTO_MANDAT, SDD_DESTINATAIRE, SDD_BANQUE, SDD_MANDAT, SDD_SOCIETE_DESTINATAIRE : dtConnSDD = Now
-            Case ModuleSEPADebitDirectB2B.ValeurModule, SDD_B2B_DOMICILIATION_DESTINATAIRE, SDD_B2B_DESTINATAIRE, _
-            SDD_B2B_BANQUE, SDD_B2B_MANDAT, SDD_B2B_SOCIETE_DESTINATAIRE, SDD_B2B_HISTO_MANDAT : dtConnSDD_B2B = Now
+            Case ListeModule.ModulePortefeuille.ValeurModule : dtConnPORT = Now
+            Case ListeModule.ModuleVirement.ValeurModule, ListeBDDMemoire.SE_VIR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIR_DOMICILIATION_BENEFICIAIRE, _
+            ListeBDDMemoire.VIR_BENEFICIAIRE, ListeBDDMemoire.VIR_REPERE_BENEFICIAIRE : dtConnVIR = Now
+            Case ListeModule.ModuleVIRINT.ValeurModule, ListeBDDMemoire.SE_VIREUR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIREUR_DOMICILIATION_BENEFICIAIRE : dtConnVIRINT = Now
+            Case ListeModule.ModulePrelevement.ValeurModule, ListeBDDMemoire.PRE_DESTINATAIRE, ListeBDDMemoire.PRE_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.PRE_REPERE_DESTINATAIRE, _
+            ListeBDDMemoire.PRE_SOCIETE_DESTINATAIRE : dtConnPREL = Now
+            Case ListeModule.ModuleReleve.ValeurModule, ListeModule.ModuleTresorerie.ValeurModule, ListeBDDMemoire.SE_REL_RELEVE : dtConnREL = Now
+            Case ListeModule.ModuleTransmission.ValeurModule, ListeBDDMemoire.ETEW_SIGN_SERVICE, ListeBDDMemoire.ETEW_SIGN_SUPER_SIGNATAIRE, ListeBDDMemoire.ETEW_SIGN_PROFIL, _
+            ListeBDDMemoire.ETEW_SIGN_P2P, ListeBDDMemoire.ETEW_SIGN_PANIER, ListeBDDMemoire.ETEW_SIGN_COLLEGE : dtConnTRANS = Now
+            Case ListeModule.ModuleSociete.ValeurModule, ListeBDDMemoire.SE_SOC, ListeBDDMemoire.SE_SOC_DOMICILIATION, ListeBDDMemoire.SE_SOC_NO_EMETTEUR : dtConnSOC = Now
+            Case ListeBDD.CONNEXION : dtConnCONNEXION = Now
+            Case ListeBDD.BPEURO : dtConnBPEURO = Now
+            Case ListeBDD.BPBQUEAG, ListeBDDMemoire.BANQUE_BANQUE, ListeBDDMemoire.BANQUE_AGENCE : dtConnBPBQUEAG = Now
+            Case ListeBDD.BPCPVille : dtConnBPCPVille = Now
+            Case ListeBDD.PAYSDEVISE, ListeBDDMemoire.COURS_DEVISES : dtConnPAYSDEVISE = Now
+            Case ListeBDD.BPBQUEINT : dtConnBPBQUEINT = Now
+            Case ListeBDD.COFACERATING : dtConnCOFACERATING = Now
+            Case ListeBDD.RELEVELCR : dtConnRELEVELCR = Now
+            Case ListeBDD.SEMAPHORE : dtConnSEMAPHORE = Now
+            Case ListeModule.ModuleSEPACreditTransfert.ValeurModule, ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.SCT_BENEFICIAIRE, ListeBDDMemoire.SCT_BANQUE, _
+            ListeBDDMemoire.SCT_REPERE_BENEFICIAIRE, ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE : dtConnSCT = Now
+            Case ListeModule.ModuleSEPAmailRUBIS.ValeurModule, ListeBDDMemoire.SMR_BANQUE, ListeBDDMemoire.SMR_DESTINATAIRE, ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE, _
+            ListeBDDMemoire.SMR_REPERE_DESTINATAIRE, ListeBDDMemoire.SMR_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT, ListeBDDMemoire.SMR_HISTO_DRE, ListeBDDMemoire.SMR_REMISE_DRE, _
+            ListeBDDMemoire.SMR_DEMANDE_REGLEMENT_MSGID_MSVID, ListeBDDMemoire.SMR_PARAMS_DIVERS : dtConnSMR = Now
+            Case ListeModule.ModuleSEPADebitDirect.ValeurModule, ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE, _
+            ListeBDDMemoire.SDD_HISTO_MANDAT, ListeBDDMemoire.SDD_DESTINATAIRE, ListeBDDMemoire.SDD_BANQUE, ListeBDDMemoire.SDD_MANDAT, ListeBDDMemoire.SDD_SOCIETE_DESTINATAIRE : dtConnSDD = Now
+            Case ListeModule.ModuleSEPADebitDirectB2B.ValeurModule, ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_DESTINATAIRE, _
+            ListeBDDMemoire.SDD_B2B_BANQUE, ListeBDDMemoire.SDD_B2B_MANDAT, ListeBDDMemoire.SDD_B2B_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_HISTO_MANDAT : dtConnSDD_B2B = Now
             ' Select Case stops at the first matching Case, so SWIFT_BICPlusIBAN is always handled
             ' here. The later Case that also lists it only applies for the other two names.
-            Case SWIFT_BICPlusIBAN : dtConnSWIFT_BICPlusIBAN = Now
-            Case LOG, LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER : dtConnLOG = Now
-            Case SWIFT_BICPlusIBAN_Banque, SWIFT_BICPlusIBAN_TailleCodeBanque, SWIFT_BICPlusIBAN : dtConnSWIFT_BICPlusIBAN = Now
+            Case ListeBDD.SWIFT_BICPlusIBAN : dtConnSWIFT_BICPlusIBAN = Now
+            Case ListeBDD.LOG, ListeBDDMemoire.LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER : dtConnLOG = Now
+            Case ListeBDDMemoire.SWIFT_BICPlusIBAN_Banque, ListeBDDMemoire.SWIFT_BICPlusIBAN_TailleCodeBanque, ListeBDD.SWIFT_BICPlusIBAN : dtConnSWIFT_BICPlusIBAN = Now
             ' The ListeBDDMemoire and ListeBDD keys update the same timestamp, so the in-memory
             ' and on-disk forms of a table show one check date.
             Case ListeBDDMemoire.BPBICSEPA, ListeBDD.BPBICSEPA : dtConnBPBICSEPA = Now
             Case ListeBDDMemoire.REFBIP, ListeBDD.REFBIP : dtConnREFBIP = Now
-            Case ZALVINIA, ZALVINIA_SMARTPHONES, ZALVINIA_VALID_PROFIL, ZALVINIA_SYNC_FILE_ZALVINIA, ZALVINIA_LISTEUR_FILE_ZALVINIA, ZALVINIA_VALID_SERVICE, _
-            ZALVINIA_VALID_VALIDEUR, ZALVINIA_AUTH_SEV2, ZALVINIA_SYNC_REL_ZALVINIA : dtConnZALVINIA = Now
-            Case CUSTOM : dtConnCUSTOM = Now
-            Case MANDATS : dtConnMANDATS = Now
+            Case ListeBDD.ZALVINIA, ListeBDDMemoire.ZALVINIA_SMARTPHONES, ListeBDDMemoire.ZALVINIA_VALID_PROFIL, ListeBDDMemoire.ZALVINIA_SYNC_FILE_ZALVINIA, ListeBDDMemoire.ZALVINIA_LISTEUR_FILE_ZALVINIA, ListeBDDMemoire.ZALVINIA_VALID_SERVICE, _
+            ListeBDDMemoire.ZALVINIA_VALID_VALIDEUR, ListeBDDMemoire.ZALVINIA_AUTH_SEV2, ListeBDDMemoire.ZALVINIA_SYNC_REL_ZALVINIA : dtConnZALVINIA = Now
+            Case ListeBDD.CUSTOM : dtConnCUSTOM = Now
+            Case ListeBDD.MANDATS : dtConnMANDATS = Now
             Case Else
         End Select
     End Sub

@@ -11,7 +11,7 @@ Imports System.Data.SqlClient
 
 Partial Public Module BaseDeDonnees
 
-    Private RalreRexIni As GestionDesFichiersIni.GestionFichierIni
+    Private RalreRexIni As New GestionDesFichiersIni.GestionFichierIni(GestionDesFichiersIni.gstrPathRalreRexIni)
 
 #Region "Fonctions lecture base de données"
 

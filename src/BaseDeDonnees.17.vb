@@ -72,7 +72,7 @@ Partial Public Module BaseDeDonnees
             ' asked for messages.
             If strBase = ListeBDD.COFACERATING OrElse strBase = ListeBDD.BPBQUEINT OrElse strBase = ListeBDD.BPBQUEAG OrElse strBase = ListeBDD.BPCPVille OrElse strBase = ListeBDD.SWIFT_BICPlusIBAN OrElse strBase = ListeBDD.BPBICSEPA OrElse strBase = ListeBDD.LOG OrElse strBase = ListeBDD.ZALVINIA OrElse strBase = ListeBDD.CONNEXION Then
                 If blnAfficherMessage Then
-                    Alerte1.AlerteAfficherMessage(Alerte.MSG8108_IMPOSSIBLE_EXECUTER_REQUETE, General.CutString(RequeteSQL, 40) & vbNewLine & " (" & ex.Message & ")", strBase, "")
+                    Alerte1.AlerteAfficherMessage(8108, General.CutString(RequeteSQL, 40) & vbNewLine & " (" & ex.Message & ")", strBase, "")
                 End If
             End If
             If strBase = ListeBDD.CONNEXION Then

@@ -1,5 +1,3 @@
-Imports SoldeLia.AccesModules.ListeModule
-
 Partial Public Module BaseDeDonnees
 
 #Region "Gestion des transactions avec ADO"
@@ -14,7 +12,7 @@ Partial Public Module BaseDeDonnees
         ' situation nothing else happens, no transaction is opened and no error is raised.
         OuvertureBaseDeDonneeZALVINIA(strBase, ADODB.ConnectModeEnum.adModeReadWrite, False, -1)
         Select Case strBase
-            Case ModulePortefeuille.ValeurModule
+            Case ListeModule.ModulePortefeuille.ValeurModule
                 ' A transaction still held for this base is disposed without any commit here, so
                 ' work left in it is not committed by this method.
                 If Not transPORT Is Nothing Then
@@ -27,9 +25,9 @@ Partial Public Module BaseDeDonnees
                     End Try
                 End If
                 If SQLHelper.IsBaseSQL(strBase) Then
-                    transPORT = objConnPORT.BeginTransaction
-                Else
                     transPORT = objConnPORT_SQL.BeginTransaction
+                Else
+                    transPORT = objConnPORT.BeginTransaction
                 End If
                 ' The counter is reset with every new transaction, so it never carries over from
                 ' the transaction that was just discarded.
@@ -37,7 +35,7 @@ Partial Public Module BaseDeDonnees
             ' Module names and the in-memory table names in the same Case share one transaction
             ' field, so opening a transaction for any of them discards the one held for the whole
             ' group.
-            Case ModuleVirement.ValeurModule, ListeBDDMemoire.SE_VIR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIR_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.VIR_BENEFICIAIRE, ListeBDDMemoire.VIR_REPERE_BENEFICIAIRE
+            Case ListeModule.ModuleVirement.ValeurModule, ListeBDDMemoire.SE_VIR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIR_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.VIR_BENEFICIAIRE, ListeBDDMemoire.VIR_REPERE_BENEFICIAIRE
                 If Not transVIR Is Nothing Then
                     Try
                         transVIR.Dispose()
@@ -46,12 +44,12 @@ Partial Public Module BaseDeDonnees
                     End Try
                 End If
                 If SQLHelper.IsBaseSQL(strBase) Then
-                    transVIR = objConnVIR.BeginTransaction
-                Else
                     transVIR = objConnVIR_SQL.BeginTransaction
+                Else
+                    transVIR = objConnVIR.BeginTransaction
                 End If
                 intNbTransVIR = 0
-            Case ModuleVIRINT.ValeurModule, ListeBDDMemoire.SE_VIREUR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIREUR_DOMICILIATION_BENEFICIAIRE
+            Case ListeModule.ModuleVIRINT.ValeurModule, ListeBDDMemoire.SE_VIREUR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIREUR_DOMICILIATION_BENEFICIAIRE
                 If Not transVIRINT Is Nothing Then
                     Try
                         transVIRINT.Dispose()
@@ -67,7 +65,7 @@ Partial Public Module BaseDeDonnees
                     transVIRINT = objConnVIRINT.BeginTransaction
                 End If
                 intNbTransVIRINT = 0
-            Case ModulePrelevement.ValeurModule, ListeBDDMemoire.PRE_DESTINATAIRE, ListeBDDMemoire.PRE_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.PRE_REPERE_DESTINATAIRE, ListeBDDMemoire.PRE_SOCIETE_DESTINATAIRE
+            Case ListeModule.ModulePrelevement.ValeurModule, ListeBDDMemoire.PRE_DESTINATAIRE, ListeBDDMemoire.PRE_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.PRE_REPERE_DESTINATAIRE, ListeBDDMemoire.PRE_SOCIETE_DESTINATAIRE
                 If Not transPREL Is Nothing Then
                     Try
                         transPREL.Dispose()
@@ -83,7 +81,7 @@ Partial Public Module BaseDeDonnees
                 intNbTransPREL = 0
             ' Releve and Tresorerie share transREL, so opening a transaction for one discards any
             ' transaction still held for the other.
-            Case ModuleReleve.ValeurModule, ModuleTresorerie.ValeurModule, ListeBDDMemoire.SE_REL_RELEVE
+            Case ListeModule.ModuleReleve.ValeurModule, ListeModule.ModuleTresorerie.ValeurModule, ListeBDDMemoire.SE_REL_RELEVE
                 If Not transREL Is Nothing Then
                     Try
                         transREL.Dispose()
@@ -133,7 +131,7 @@ Partial Public Module BaseDeDonnees
                 intNbTransREL = 0
             ' The signature tables in this Case use transTRANS, the same transaction as the
             ' transmission module.
-            Case ModuleTransmission.ValeurModule, ListeBDDMemoire.ETEW_SIGN_SERVICE, ListeBDDMemoire.ETEW_SIGN_SUPER_SIGNATAIRE, ListeBDDMemoire.ETEW_SIGN_PROFIL, ListeBDDMemoire.ETEW_SIGN_P2P, ListeBDDMemoire.ETEW_SIGN_PANIER, ListeBDDMemoire.ETEW_SIGN_COLLEGE
+            Case ListeModule.ModuleTransmission.ValeurModule, ListeBDDMemoire.ETEW_SIGN_SERVICE, ListeBDDMemoire.ETEW_SIGN_SUPER_SIGNATAIRE, ListeBDDMemoire.ETEW_SIGN_PROFIL, ListeBDDMemoire.ETEW_SIGN_P2P, ListeBDDMemoire.ETEW_SIGN_PANIER, ListeBDDMemoire.ETEW_SIGN_COLLEGE
                 If Not transTRANS Is Nothing Then
                     Try
                         transTRANS.Dispose()
@@ -148,7 +146,7 @@ Partial Public Module BaseDeDonnees
                 End If
                 intNbTransTRANS = 0
             ' Company tables, including domiciliation and issuer number, use transSOC.
-            Case ModuleSociete.ValeurModule, ListeBDDMemoire.SE_SOC, ListeBDDMemoire.SE_SOC_DOMICILIATION, ListeBDDMemoire.SE_SOC_NO_EMETTEUR
+            Case ListeModule.ModuleSociete.ValeurModule, ListeBDDMemoire.SE_SOC, ListeBDDMemoire.SE_SOC_DOMICILIATION, ListeBDDMemoire.SE_SOC_NO_EMETTEUR
                 If Not transSOC Is Nothing Then
                     Try
                         transSOC.Dispose()
@@ -291,7 +289,7 @@ Partial Public Module BaseDeDonnees
                 End If
                 intNbTransSEMAPHORE = 0
             ' All SEPA credit transfer tables listed here use the one transSCT transaction.
-            Case ModuleSEPACreditTransfert.ValeurModule, ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.SCT_BENEFICIAIRE, ListeBDDMemoire.SCT_BANQUE, ListeBDDMemoire.SCT_REPERE_BENEFICIAIRE, ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE
+            Case ListeModule.ModuleSEPACreditTransfert.ValeurModule, ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.SCT_BENEFICIAIRE, ListeBDDMemoire.SCT_BANQUE, ListeBDDMemoire.SCT_REPERE_BENEFICIAIRE, ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE
                 If Not transSCT Is Nothing Then
                     Try
                         transSCT.Dispose()
@@ -307,7 +305,7 @@ Partial Public Module BaseDeDonnees
                 intNbTransSCT = 0
             ' The eleven SEPAmail names, among them the payment request history and remittance
             ' tables, use the one transSMR transaction.
-            Case ModuleSEPAmailRUBIS.ValeurModule, ListeBDDMemoire.SMR_BANQUE, ListeBDDMemoire.SMR_DESTINATAIRE, ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SMR_REPERE_DESTINATAIRE, ListeBDDMemoire.SMR_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT, ListeBDDMemoire.SMR_HISTO_DRE, ListeBDDMemoire.SMR_REMISE_DRE, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT_MSGID_MSVID, ListeBDDMemoire.SMR_PARAMS_DIVERS
+            Case ListeModule.ModuleSEPAmailRUBIS.ValeurModule, ListeBDDMemoire.SMR_BANQUE, ListeBDDMemoire.SMR_DESTINATAIRE, ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SMR_REPERE_DESTINATAIRE, ListeBDDMemoire.SMR_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT, ListeBDDMemoire.SMR_HISTO_DRE, ListeBDDMemoire.SMR_REMISE_DRE, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT_MSGID_MSVID, ListeBDDMemoire.SMR_PARAMS_DIVERS
                 If Not transSMR Is Nothing Then
                     Try
                         transSMR.Dispose()
@@ -323,7 +321,7 @@ Partial Public Module BaseDeDonnees
                 intNbTransSMR = 0
             ' Core direct debit tables use transSDD, while the B2B tables in the next Case use the
             ' separate transSDD_B2B, so opening one does not affect the other.
-            Case ModuleSEPADebitDirect.ValeurModule, ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_HISTO_MANDAT, ListeBDDMemoire.SDD_MANDAT, ListeBDDMemoire.SDD_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SDD_BANQUE, ListeBDDMemoire.SDD_DESTINATAIRE
+            Case ListeModule.ModuleSEPADebitDirect.ValeurModule, ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_HISTO_MANDAT, ListeBDDMemoire.SDD_MANDAT, ListeBDDMemoire.SDD_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SDD_BANQUE, ListeBDDMemoire.SDD_DESTINATAIRE
                 If Not transSDD Is Nothing Then
                     Try
                         transSDD.Dispose()
@@ -337,7 +335,7 @@ Partial Public Module BaseDeDonnees
                     transSDD = objConnSDD.BeginTransaction
                 End If
                 intNbTransSDD = 0
-            Case ModuleSEPADebitDirectB2B.ValeurModule, ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_MANDAT, ListeBDDMemoire.SDD_B2B_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_BANQUE, ListeBDDMemoire.SDD_B2B_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_HISTO_MANDAT
+            Case ListeModule.ModuleSEPADebitDirectB2B.ValeurModule, ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_MANDAT, ListeBDDMemoire.SDD_B2B_SOCIETE_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_BANQUE, ListeBDDMemoire.SDD_B2B_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_HISTO_MANDAT
                 If Not transSDD_B2B Is Nothing Then
                     Try
                         transSDD_B2B.Dispose()

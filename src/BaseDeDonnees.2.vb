@@ -214,6 +214,7 @@ Partial Public Module BaseDeDonnees
    ''' getInstance returned at that time unless they are reassigned.
    ''' </summary>
    Public ListeBDDMemoire As clsListeTypeBDDInMemory = clsListeTypeBDDInMemory.getInstance()
+   Public ListeTypeElement As clsListeTypeElement = clsListeTypeElement.getInstance()
    ''' <summary>
    ''' Unset, this is Date.MinValue, so it compares as older than any real refresh date.
    ''' </summary>

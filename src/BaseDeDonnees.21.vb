@@ -186,7 +186,7 @@ Partial Public Module BaseDeDonnees
                 Else
                     sqCmd.Transaction = RecupererTransaction(strBase)
                 End If
-                SQLServerUpdateRequete(strRequete)
+                SQLHelper.SQLServerUpdateRequete(strRequete)
 
                 sqCmd.CommandText = strRequete
                 sqCmd.ExecuteNonQuery()
@@ -213,7 +213,7 @@ Partial Public Module BaseDeDonnees
         ' The batch check runs only after a successful statement, so a failing one never triggers
         ' a commit. The test is on the store of the statements module, not on strBase, yet the
         ' commit applies to strBase.
-        If Not IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
+        If Not SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
             ' The count must exceed the limit, not reach it. With a limit of 500, the commit
             ' happens when the pending count reaches 501.
             If RecupererNbTransactionAttente(strBase) > LIMIT_NB_TRANSACTION Then

@@ -14,7 +14,7 @@ Partial Public Module BaseDeDonnees
     ''' the view was empty, or the name matched no Case. Otherwise it holds the matching rows.
     ''' Callers must test for Nothing before reading Length.
     ''' </summary>
-    Public Function RecupererDonneesBaseMemoire(ByVal conditions() As Object, ByVal linkedColumn() As String, ByVal strNomTableDataView As String, Optional ByVal blnAfficherMessage As Boolean = True, Optional ByVal strInitRequete As String = Nothing) As System.Data.DataRowView()
+    Public Function RecupererDonneesBaseMemoire(Optional ByVal conditions() As Object = Nothing, Optional ByVal linkedColumn() As String = Nothing, Optional ByVal strNomTableDataView As String = Nothing, Optional ByVal blnAfficherMessage As Boolean = True, Optional ByVal strInitRequete As String = Nothing) As System.Data.DataRowView()
         ' This starts as an empty array, not Nothing, for two reasons. The ReDim Preserve loops
         ' read DVRows.Length before the first element exists, so the array must already be there.
         ' A name that matches no Case also falls through and returns this zero-length array.

@@ -22,7 +22,7 @@ Partial Public Module BaseDeDonnees
     ''' <param name="conditions">Les conditions de récupération</param>
     ''' <param name="linkedColumn">Les champs a comparer</param>
     ''' <returns>Une valeur typee</returns>
-    Public Function RecupererDonneeChampMemoire(ByVal strBase As String, ByVal strChamp As String, ByVal conditions As Object(), ByVal linkedColumn As String()) As Object
+    Public Function RecupererDonneeChampMemoire(ByVal strBase As String, ByVal strChamp As String, Optional ByVal conditions As Object() = Nothing, Optional ByVal linkedColumn As String() = Nothing) As Object
 
         Try
             Dim dvs() As DataRowView

@@ -3,9 +3,7 @@ Option Explicit On
 Imports ADODB
 Imports System.Data.OleDb
 
-Imports SoldeLia.AccesModules.ListeModule
 Imports SoldeLia.AccesModules
-Imports SoldeLia.AccesModules.AccesModule
 Imports SoldeLia.SQLHelper
 
 Partial Public Module BaseDeDonnees
@@ -108,7 +106,7 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '/////// cofaceRating
-                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLHelper.SQLGetDbNameFromModule(ListeBDD.COFACERATING)) Then
+                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(ListeBDD.COFACERATING)) Then
 
                     OuvertureBaseDeDonneeZALVINIA_SQL(objConnCOFACERATING_SQL, ListeBDD.COFACERATING, -1)
                 Else
@@ -217,7 +215,7 @@ Partial Public Module BaseDeDonnees
 
 
                 '/////// PaysDevise
-                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLHelper.SQLGetDbNameFromModule(ListeBDD.PAYSDEVISE)) Then
+                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(ListeBDD.PAYSDEVISE)) Then
 
                     OuvertureBaseDeDonneeZALVINIA_SQL(objConnPAYSDEVISE_SQL, ListeBDD.PAYSDEVISE, -1)
                 Else
@@ -234,7 +232,7 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '/////// Société
-                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLHelper.SQLGetDbNameFromModule(ListeModule.ModuleSociete.ValeurModule)) Then
+                If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(ListeModule.ModuleSociete.ValeurModule)) Then
 
                     OuvertureBaseDeDonneeZALVINIA_SQL(objConnSOC_SQL, ListeModule.ModuleSociete.ValeurModule, -1)
                 Else
@@ -276,12 +274,12 @@ Partial Public Module BaseDeDonnees
 
                 ' The portfolio base is opened only when the serial number licenses it, whichever
                 ' storage it uses.
-                If NumeroSerie.Portefeuille Then
+                If AccesModule.NumeroSerie.Portefeuille Then
 
                     ' PORT.portef w_Portefeuille
-                    If SQLHelper.IsBaseSQL(ModulePortefeuille.BDD) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModulePortefeuille.BDD) Then
 
-                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnPORT_SQL, ModulePortefeuille.BDD, -1)
+                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnPORT_SQL, ListeModule.ModulePortefeuille.BDD, -1)
                     Else
 
                         strNomFichier = "SE_PtfW.accdb"
@@ -304,7 +302,7 @@ Partial Public Module BaseDeDonnees
 
                     ' SE_VirW.accdb is opened only with a Virement licence and has no existence
                     ' check, so when licensed a missing file aborts startup.
-                    If NumeroSerie.Virement Then
+                    If AccesModule.NumeroSerie.Virement Then
                         strNomFichier = "SE_VirW.accdb"
                         sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                           & ";Jet OLEDB:Database Password=" & getBddPass() _
@@ -317,7 +315,7 @@ Partial Public Module BaseDeDonnees
                     End If
 
                     '6. Prelevement   (c'est en mono poste donc toujours accdb)
-                    If NumeroSerie.Prelevement Then
+                    If AccesModule.NumeroSerie.Prelevement Then
                         strNomFichier = "SE_PreW.accdb"
                         sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                           & ";Jet OLEDB:Database Password=" & getBddPass() _
@@ -332,12 +330,12 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '7. Releve 
-                If NumeroSerie.Releve Then
+                If AccesModule.NumeroSerie.Releve Then
 
                     'Releve  REL.rel  w_Releve
-                    If SQLHelper.IsBaseSQL(ModuleReleve.BDD) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD) Then
 
-                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnREL_SQL, ModuleReleve.BDD, -1)
+                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnREL_SQL, ListeModule.ModuleReleve.BDD, -1)
                     Else
 
                         strNomFichier = "SE_RelW.accdb"
@@ -354,12 +352,12 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '8. Transmission
-                If NumeroSerie.Transmission Then
+                If AccesModule.NumeroSerie.Transmission Then
 
                     'ETE.ete  et   trans.tra w_Transmission
-                    If SQLHelper.IsBaseSQL(ModuleTransmission.BDD) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleTransmission.BDD) Then
 
-                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnTRANS_SQL, ModuleTransmission.BDD, -1)
+                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnTRANS_SQL, ListeModule.ModuleTransmission.BDD, -1)
                     Else
 
                         strNomFichier = "SE_etew.accdb"
@@ -378,12 +376,12 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '9. Virement International , Uniquement si option financière Euro cochée ou numéro serie Virement Swift
-                If NumeroSerie.VirementInternational OrElse NumeroSerie.VirementEuropeen OrElse NumeroSerie.OperationSwift Then
+                If AccesModule.NumeroSerie.VirementInternational OrElse AccesModule.NumeroSerie.VirementEuropeen OrElse AccesModule.NumeroSerie.OperationSwift Then
                     ' VIRINT_vir.int w_VirementInt
 
-                    If SQLHelper.IsBaseSQL(ModuleVIRINT.BDD) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleVIRINT.BDD) Then
 
-                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnVIRINT_SQL, ModuleVIRINT.BDD, -1)
+                        OuvertureBaseDeDonneeZALVINIA_SQL(objConnVIRINT_SQL, ListeModule.ModuleVIRINT.BDD, -1)
                     Else
                         strNomFichier = "SE_VirINTW.accdb"
                         sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
@@ -399,7 +397,7 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '10. RelveLCR
-                If NumeroSerie.ReleveLCR Then
+                If AccesModule.NumeroSerie.ReleveLCR Then
                     ' RELLCR.REL w_RelveLCR
                     If SQLHelper.IsBaseSQL(ListeBDD.RELEVELCR) Then
 
@@ -421,9 +419,9 @@ Partial Public Module BaseDeDonnees
 
                 '11. SEPA CT
 
-                If SQLHelper.IsBaseSQL(ModuleSEPACreditTransfert.BDD) Then
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleSEPACreditTransfert.BDD) Then
 
-                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSCT_SQL, ModuleSEPACreditTransfert.BDD, -1)
+                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSCT_SQL, ListeModule.ModuleSEPACreditTransfert.BDD, -1)
                 Else
                     strNomFichier = "SE_SEPA_CT.accdb"
                     sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
@@ -437,13 +435,13 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '12. SEPAmail RUBIS
-                If SQLHelper.IsBaseSQL(ModuleSEPAmailRUBIS.BDD) Then
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleSEPAmailRUBIS.BDD) Then
 
-                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSMR_SQL, ModuleSEPAmailRUBIS.BDD, -1)
+                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSMR_SQL, ListeModule.ModuleSEPAmailRUBIS.BDD, -1)
                 Else
                     ' The licence is checked only on the Access path. When the module is on SQL
                     ' Server, the SQL connection opens even without the SEPAmailRUBIS licence.
-                    If NumeroSerie.SEPAmailRUBIS Then
+                    If AccesModule.NumeroSerie.SEPAmailRUBIS Then
                         strNomFichier = "SE_SMR.accdb"
                         sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                   & ";Jet OLEDB:Database Password=" & getBddPass() _
@@ -457,13 +455,13 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '13. SEPA_DD
-                If SQLHelper.IsBaseSQL(ModuleSEPADebitDirect.BDD) Then
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleSEPADebitDirect.BDD) Then
 
-                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSDD_SQL, ModuleSEPADebitDirect.BDD, -1)
+                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnSDD_SQL, ListeModule.ModuleSEPADebitDirect.BDD, -1)
                 Else
                     ' As with SEPAmail RUBIS, only the Access path depends on the SEPADebitDirect
                     ' licence.
-                    If NumeroSerie.SEPADebitDirect Then
+                    If AccesModule.NumeroSerie.SEPADebitDirect Then
                         strNomFichier = "SE_SEPA_DD.accdb"
                         sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                   & ";Jet OLEDB:Database Password=" & getBddPass() _
@@ -477,14 +475,14 @@ Partial Public Module BaseDeDonnees
                 End If
 
                 '14. zalvinia_w
-                If SQLHelper.IsBaseSQL(ModuleZALVINIA.BDD) Then
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD) Then
 
-                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnZALVINIA_SQL, ModuleZALVINIA.BDD, -1)
+                    OuvertureBaseDeDonneeZALVINIA_SQL(objConnZALVINIA_SQL, ListeModule.ModuleZALVINIA.BDD, -1)
                 Else
                     strNomFichier = "SE_ZALVINIA.accdb"
                     ' The Access file is opened only when the licence is set and the file exists.
                     ' If either is missing it is skipped without error.
-                    If NumeroSerie.ZALVINIA Then
+                    If AccesModule.NumeroSerie.ZALVINIA Then
                         If System.IO.File.Exists(System.IO.Path.Combine(gstrCheminDonnees, strNomFichier)) Then
                             sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                       & ";Jet OLEDB:Database Password=" & getBddPass() _
@@ -526,7 +524,7 @@ Partial Public Module BaseDeDonnees
                     strNomFichier = "SE_PJ_SMR.accdb"
                     ' The attachments base follows the SEPAmailRUBIS licence, not a licence of its
                     ' own, and it is skipped if the file is absent.
-                    If NumeroSerie.SEPAmailRUBIS Then
+                    If AccesModule.NumeroSerie.SEPAmailRUBIS Then
                         If System.IO.File.Exists(System.IO.Path.Combine(gstrCheminDonnees, strNomFichier)) Then
                             sConnection = "Provider=Microsoft.ACE.OLEDB.12.0" _
                                       & ";Jet OLEDB:Database Password=" & getBddPass() _

@@ -1,5 +1,3 @@
-Imports SoldeLia.ListeBDDMemoire
-Imports SoldeLia.AccesModules.ListeModule
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.IO
@@ -37,7 +35,7 @@ Partial Public Module BaseDeDonnees
             ' does nothing and raises no alert.
             Select Case strModule
 
-                Case ModulePortefeuille.ValeurModule
+                Case ListeModule.ModulePortefeuille.ValeurModule
                     'Si SQL, on redirige
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
                         OuvertureBaseDeDonneeZALVINIA_SQL(objConnPORT_SQL, strModule, -1)
@@ -60,7 +58,7 @@ Partial Public Module BaseDeDonnees
                         objConnPORT.Open()
                     End If
 
-                Case ModuleVirement.ValeurModule, SE_VIR_SOCIETE_BENEFICIAIRE, SE_VIR_DOMICILIATION_BENEFICIAIRE, VIR_BENEFICIAIRE, VIR_REPERE_BENEFICIAIRE
+                Case ListeModule.ModuleVirement.ValeurModule, ListeBDDMemoire.SE_VIR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIR_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.VIR_BENEFICIAIRE, ListeBDDMemoire.VIR_REPERE_BENEFICIAIRE
 
 
                     'si SQL-Serveur
@@ -76,7 +74,7 @@ Partial Public Module BaseDeDonnees
                         objConnVIR.Open()
                     End If
 
-                Case ModuleVIRINT.ValeurModule, SE_VIREUR_SOCIETE_BENEFICIAIRE, SE_VIREUR_DOMICILIATION_BENEFICIAIRE
+                Case ListeModule.ModuleVIRINT.ValeurModule, ListeBDDMemoire.SE_VIREUR_SOCIETE_BENEFICIAIRE, ListeBDDMemoire.SE_VIREUR_DOMICILIATION_BENEFICIAIRE
 
                     'si SQL-Serveur
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
@@ -91,7 +89,7 @@ Partial Public Module BaseDeDonnees
                         objConnVIRINT.Open()
                     End If
 
-                Case ModulePrelevement.ValeurModule, PRE_DESTINATAIRE, PRE_DOMICILIATION_DESTINATAIRE, PRE_REPERE_DESTINATAIRE, PRE_SOCIETE_DESTINATAIRE
+                Case ListeModule.ModulePrelevement.ValeurModule, ListeBDDMemoire.PRE_DESTINATAIRE, ListeBDDMemoire.PRE_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.PRE_REPERE_DESTINATAIRE, ListeBDDMemoire.PRE_SOCIETE_DESTINATAIRE
 
                     'si SQL
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
@@ -108,7 +106,7 @@ Partial Public Module BaseDeDonnees
 
                 ' Statements and treasury share one database, so both share objConnREL and
                 ' objConnREL_SQL.
-                Case ModuleReleve.ValeurModule, ModuleTresorerie.ValeurModule, SE_REL_RELEVE
+                Case ListeModule.ModuleReleve.ValeurModule, ListeModule.ModuleTresorerie.ValeurModule, ListeBDDMemoire.SE_REL_RELEVE
 
                     'si avec SQL server
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
@@ -124,7 +122,7 @@ Partial Public Module BaseDeDonnees
                     End If
 
 
-                Case ModuleTransmission.ValeurModule, ETEW_SIGN_SERVICE, ETEW_SIGN_SUPER_SIGNATAIRE, ETEW_SIGN_PROFIL, ETEW_SIGN_COLLEGE, ETEW_SIGN_P2P, ETEW_SIGN_PANIER
+                Case ListeModule.ModuleTransmission.ValeurModule, ListeBDDMemoire.ETEW_SIGN_SERVICE, ListeBDDMemoire.ETEW_SIGN_SUPER_SIGNATAIRE, ListeBDDMemoire.ETEW_SIGN_PROFIL, ListeBDDMemoire.ETEW_SIGN_COLLEGE, ListeBDDMemoire.ETEW_SIGN_P2P, ListeBDDMemoire.ETEW_SIGN_PANIER
 
                     'si SQL-Serveur
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
@@ -139,7 +137,7 @@ Partial Public Module BaseDeDonnees
                         objConnTRANS.Open()
                     End If
 
-                Case ModuleSociete.ValeurModule, SE_SOC, SE_SOC_DOMICILIATION, SE_SOC_NO_EMETTEUR
+                Case ListeModule.ModuleSociete.ValeurModule, ListeBDDMemoire.SE_SOC, ListeBDDMemoire.SE_SOC_DOMICILIATION, ListeBDDMemoire.SE_SOC_NO_EMETTEUR
                     'si SQL
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
                         OuvertureBaseDeDonneeZALVINIA_SQL(objConnSOC_SQL, strModule, -1)
@@ -268,7 +266,7 @@ Partial Public Module BaseDeDonnees
                         objConnSEMAPHORE.Open()
                     End If
 
-                Case ModuleSEPACreditTransfert.ValeurModule, SCT_DOMICILIATION_BENEFICIAIRE, SCT_BENEFICIAIRE, SCT_REPERE_BENEFICIAIRE, SCT_BANQUE, ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE
+                Case ListeModule.ModuleSEPACreditTransfert.ValeurModule, ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE, ListeBDDMemoire.SCT_BENEFICIAIRE, ListeBDDMemoire.SCT_REPERE_BENEFICIAIRE, ListeBDDMemoire.SCT_BANQUE, ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE
 
                     'si avec sql-server
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
@@ -283,8 +281,8 @@ Partial Public Module BaseDeDonnees
                         objConnSCT.Open()
                     End If
 
-                Case ModuleSEPAmailRUBIS.ValeurModule, SMR_BANQUE, SMR_DESTINATAIRE, SMR_DOMICILIATION_DESTINATAIRE, SMR_REPERE_DESTINATAIRE, SMR_SOCIETE_DESTINATAIRE,
-                    SMR_DEMANDE_REGLEMENT, SMR_HISTO_DRE, SMR_REMISE_DRE, SMR_PARAMS_DIVERS, SMR_DEMANDE_REGLEMENT_MSGID_MSVID
+                Case ListeModule.ModuleSEPAmailRUBIS.ValeurModule, ListeBDDMemoire.SMR_BANQUE, ListeBDDMemoire.SMR_DESTINATAIRE, ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SMR_REPERE_DESTINATAIRE, ListeBDDMemoire.SMR_SOCIETE_DESTINATAIRE,
+                    ListeBDDMemoire.SMR_DEMANDE_REGLEMENT, ListeBDDMemoire.SMR_HISTO_DRE, ListeBDDMemoire.SMR_REMISE_DRE, ListeBDDMemoire.SMR_PARAMS_DIVERS, ListeBDDMemoire.SMR_DEMANDE_REGLEMENT_MSGID_MSVID
                     'SI SQL_SERVER
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
                         OuvertureBaseDeDonneeZALVINIA_SQL(objConnSMR_SQL, strModule, -1)
@@ -298,7 +296,7 @@ Partial Public Module BaseDeDonnees
                         objConnSMR.Open()
                     End If
 
-                Case ModuleSEPADebitDirect.ValeurModule, SDD_DOMICILIATION_DESTINATAIRE, SDD_DESTINATAIRE, SDD_BANQUE, SDD_HISTO_MANDAT, SDD_MANDAT, SDD_MANDAT_REF, SDD_SOCIETE_DESTINATAIRE
+                Case ListeModule.ModuleSEPADebitDirect.ValeurModule, ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_DESTINATAIRE, ListeBDDMemoire.SDD_BANQUE, ListeBDDMemoire.SDD_HISTO_MANDAT, ListeBDDMemoire.SDD_MANDAT, ListeBDDMemoire.SDD_MANDAT_REF, ListeBDDMemoire.SDD_SOCIETE_DESTINATAIRE
                     'si avec sql-server
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
                         OuvertureBaseDeDonneeZALVINIA_SQL(objConnSDD_SQL, strModule, -1)
@@ -312,8 +310,8 @@ Partial Public Module BaseDeDonnees
                         objConnSDD.Open()
                     End If
 
-                Case ModuleSEPADebitDirectB2B.ValeurModule, SDD_B2B_DOMICILIATION_DESTINATAIRE, SDD_B2B_DESTINATAIRE, SDD_B2B_BANQUE, SDD_B2B_MANDAT, SDD_B2B_SOCIETE_DESTINATAIRE,
-                    SDD_B2B_HISTO_MANDAT
+                Case ListeModule.ModuleSEPADebitDirectB2B.ValeurModule, ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_DESTINATAIRE, ListeBDDMemoire.SDD_B2B_BANQUE, ListeBDDMemoire.SDD_B2B_MANDAT, ListeBDDMemoire.SDD_B2B_SOCIETE_DESTINATAIRE,
+                    ListeBDDMemoire.SDD_B2B_HISTO_MANDAT
                     'si avec sql-server
                     If glstBddSql IsNot Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(strModule)) Then
                         OuvertureBaseDeDonneeZALVINIA_SQL(objConnSDD_B2B_SQL, strModule, -1)

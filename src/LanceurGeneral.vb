@@ -71,18 +71,6 @@ Module LanceurGeneral
 
         End If
 
-        tempsdebut = Now
-        Dim blnGenererHashingSiInexistant As Boolean = False
-        ' Only "oui" lets the hash be generated when none exists; any other value passes False.
-        If General.DeCrypter(ConfigXMLSe.SECURISER_CONFIG) = "oui" Then
-            blnGenererHashingSiInexistant = True
-        End If
-
-        'Gestion de la présence du fichier XML et de sa clé 
-        If Not ComparerHashingConfigXMLSe(blnGenererHashingSiInexistant) Then
-            Return False
-        End If
-
         ' An empty or missing name reads the default connection settings. A name that matches no
         ' profile reads none, and True is still returned.
         If String.IsNullOrEmpty(strNomProfil) Then
@@ -99,6 +87,18 @@ Module LanceurGeneral
                     Exit For
                 End If
             Next
+        End If
+
+        tempsdebut = Now
+        Dim blnGenererHashingSiInexistant As Boolean = False
+        ' Only "oui" lets the hash be generated when none exists; any other value passes False.
+        If General.DeCrypter(ConfigXMLSe.SECURISER_CONFIG) = "oui" Then
+            blnGenererHashingSiInexistant = True
+        End If
+
+        'Gestion de la présence du fichier XML et de sa clé (le hash de la table SECURITE suit la liste SQL lue ci-dessus)
+        If Not ComparerHashingConfigXMLSe(blnGenererHashingSiInexistant) Then
+            Return False
         End If
 
         Return True
@@ -143,6 +143,46 @@ Module LanceurGeneral
         Return True
 
     End Function
+
+    ''' <summary>
+    ''' Droits des modules du poste : chaque drapeau de AccesModule.NumeroSerie est lu dans le numéro de série de
+    ''' Config.XML par Controle_Habilitation. Un numéro absent ou illisible n'ouvre aucun module.
+    ''' </summary>
+    Public Sub LanceurGeneralMAJPosteAccesModule()
+        With AccesModule.NumeroSerie
+            .InitialiserAccesModule()
+            .Numero = If(ConfigXMLSe.NUM_SERIE, "")
+            .Virement = Controle_Habilitation(.Numero, Index_Virement)
+            .VirementEuropeen = Controle_Habilitation(.Numero, Index_Virement_Europeen)
+            .Portefeuille = Controle_Habilitation(.Numero, Index_Effet)
+            .Prelevement = Controle_Habilitation(.Numero, Index_Prelevement)
+            .Releve = Controle_Habilitation(.Numero, Index_releve)
+            .Transmission = Controle_Habilitation(.Numero, Index_teletransmission)
+            .VirementInternational = Controle_Habilitation(.Numero, Index_Virement_International)
+            .ReleveLCR = Controle_Habilitation(.Numero, Index_RLC)
+            .Actiflow = Controle_Habilitation(.Numero, Index_ACTIFLOW)
+            .OperationSwift = Controle_Habilitation(.Numero, Index_SWIFT)
+            .SEPACreditTransfert = Controle_Habilitation(.Numero, Index_SCT)
+            .SEPADebitDirect = Controle_Habilitation(.Numero, Index_SDD)
+            .EBICS = Controle_Habilitation(.Numero, Index_EBICS)
+            .Parapheur = Controle_Habilitation(.Numero, Index_Parapheur)
+            .SEPADebitDirectB2b = Controle_Habilitation(.Numero, Index_SDD_B2B)
+            .Rapprochement = Controle_Habilitation(.Numero, index_Rapprochement)
+            .SWIFTNet = Controle_Habilitation(.Numero, index_SWIFTNet)
+            .ConvertisseurSCT = Controle_Habilitation(.Numero, index_Convertisseur_SCT)
+            ' SMARTPHONE (ZALVINIA) : la suite de validation par smartphone suit le même rang
+            .Smartphone = Controle_Habilitation(.Numero, index_Smartphone)
+            .ZALVINIA = .Smartphone
+            .Virements_Equilibrage = Controle_Habilitation(.Numero, index_Virements_Equilibrage)
+            .Placement_OPCVM = Controle_Habilitation(.Numero, index_Placement_OPCVM)
+            .Pivot_BP = Controle_Habilitation(.Numero, index_Pivot_BP)
+            .Restitution_SEPA = Controle_Habilitation(.Numero, index_Restitution_SEPA)
+            .ConvertisseurSDD = Controle_Habilitation(.Numero, index_Convertisseur_SDD)
+            .ArchivageMandatsDemat = Controle_Habilitation(.Numero, index_Archivage_Mandats_Demat)
+            .SEPAmailRUBIS = Controle_Habilitation(.Numero, Index_SMR)
+            .VirementInstantane = Controle_Habilitation(.Numero, index_VirementInstantane)
+        End With
+    End Sub
 
     ''' <summary>
     ''' Godet afin de vérifier la validité du paramétrage de ton XML commun et du fichier ini 
@@ -319,8 +359,8 @@ Module LanceurGeneral
 
         Try
             If Not IsNothing(BaseDeDonnees.glstBddSql) AndAlso _
-               BaseDeDonnees.glstBddSql.Contains("SE_SOC") Then
-                ' SQL Server is used when SE_SOC is listed in glstBddSql. Otherwise the Access
+               BaseDeDonnees.glstBddSql.Contains("SE_SOCW") Then
+                ' SQL Server is used when SE_SOCW is listed in glstBddSql. Otherwise the Access
                 ' file SE_SOCW.accdb in gstrCheminDonnees is opened.
                 dbConnSQL = BaseDeDonnees.RecupererObjConnBases(AccesModules.ListeModule.ModuleSociete.BDD(), True, -1)
             Else
@@ -339,7 +379,7 @@ Module LanceurGeneral
                     If Not IsNothing(dbConnOLE) Then
                         dtRet = BaseDeDonnees.RecupererDonneesBase(strRequeteSQL, Nothing, True, dbConnOLE, -1, Nothing, Nothing)
                     ElseIf Not IsNothing(dbConnSQL) Then
-                        dtRet = BaseDeDonnees.RecupererDonneesBase(strRequeteSQL, Nothing, True, dbConnSQL, -1, Nothing, Nothing)
+                        dtRet = BaseDeDonnees.RecupererDonneesBase(strRequeteSQL, Nothing, True, Nothing, -1, dbConnSQL, Nothing)
                     End If
 
                     ' A missing or empty table makes the row be written with strNouveauHash, and

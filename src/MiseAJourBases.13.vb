@@ -63,7 +63,7 @@ Partial Public Module MiseAJourBases
                         ' The date literal comes from SQLFormaterDate or from FormaterDate(...,
                         ' True) depending on IsBaseSQL, because the two engines expect dates
                         ' written differently.
-                        If IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
                             ' Rows are matched by HASH_B64. Every row sharing a hash receives the
                             ' values of the last row read with that hash.
                             lstInsert.Add("UPDATE SYNC_FILE_ZALVINIA SET ETAT = 'ACCEPTED', DATE_ACTION = " & SQLFormaterDate(dr("DATE_VALIDATION")) &
@@ -91,7 +91,7 @@ Partial Public Module MiseAJourBases
 
                     Dim dr As DataRow
                     For Each dr In tableRef.Rows
-                        If IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
                             lstInsert.Add("UPDATE SYNC_FILE_ZALVINIA SET ETAT = 'REFUSED', DATE_ACTION = " & SQLFormaterDate(dr("DATE_REFUS")) &
                                           ", ACTEUR = '" & TransformeCStr(dr("REFUSEUR"), False, True) & "' WHERE HASH_B64 = '" & TransformeCStr(dr("HASH_B64"), False, True) & "'")
                         Else
@@ -183,7 +183,7 @@ Partial Public Module MiseAJourBases
 
                     Dim dr As DataRow
                     For Each dr In tableVal.Rows
-                        If IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
                             lstInsert.Add("UPDATE SYNC_FILE_ZALVINIA SET ETAT = 'ACCEPTED', DATE_ACTION = " & SQLFormaterDate(dr("DATE_VALIDATION")) &
                                           ", ACTEUR = '" & TransformeCStr(dr("VALIDEUR"), False, True) & "' WHERE HASH_B64 = '" & TransformeCStr(dr("HASH_B64"), False, True) & "'")
                         Else
@@ -204,7 +204,7 @@ Partial Public Module MiseAJourBases
 
                     Dim dr As DataRow
                     For Each dr In tableRef.Rows
-                        If IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD()) Then
                             lstInsert.Add("UPDATE SYNC_FILE_ZALVINIA SET ETAT = 'REFUSED', DATE_ACTION = " & SQLFormaterDate(dr("DATE_REFUS")) &
                                           ", ACTEUR = '" & TransformeCStr(dr("REFUSEUR"), False, True) & "' WHERE HASH_B64 = '" & TransformeCStr(dr("HASH_B64"), False, True) & "'")
                         Else

@@ -82,7 +82,7 @@ Partial Public Module MiseAJourBases
 
                 ' Without SEPAmailRUBIS, SMR is set to its target 3 without reading any base. It
                 ' then neither forces an upgrade nor flags an update.
-                intNumVersionSMR = If(NumeroSerie.SEPAmailRUBIS, RecupererNumVersion(ListeModule.ModuleSEPAmailRUBIS.ValeurModule, Nothing, Nothing), 3)
+                intNumVersionSMR = If(AccesModule.NumeroSerie.SEPAmailRUBIS, RecupererNumVersion(ListeModule.ModuleSEPAmailRUBIS.ValeurModule, Nothing, Nothing), 3)
 
                 ' detection si blnMaJForcee
                 If intNumVersionCOFACERATING < 1 Then blnMaJForcee = True
@@ -898,7 +898,7 @@ Partial Public Module MiseAJourBases
                 ' Mise à jour des bases propres à SmartRouting
                 ' ---------------------------------------------------------------------
 
-                If NumeroSerie.SEPAmailRUBIS Then
+                If AccesModule.NumeroSerie.SEPAmailRUBIS Then
 
                     ' Both ACCDB files must exist in gstrCheminDonnees. If either is missing, the
                     ' SMR steps are skipped with no error, even when SMR alone forced the upgrade.

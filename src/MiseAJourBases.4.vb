@@ -223,8 +223,8 @@ Partial Public Module MiseAJourBases
     ''' </summary>
     Public Function RechercherTable(ByVal strTable As String, ByVal strModule As String, Optional ByVal objConnexion As Object = Nothing) As Boolean
 
-        Dim objConnexionMDB As New OleDbConnection
-        Dim objConnexionSql As New SqlConnection
+        Dim objConnexionMDB As OleDbConnection
+        Dim objConnexionSql As SqlConnection
         Dim objConnexionActived As Object
 
         If IsNothing(objConnexion) Then
@@ -504,11 +504,16 @@ Partial Public Module MiseAJourBases
 
     ''' <summary>Procedure qui teste si la base comporte des données</summary>
     Private Function VerifierPresenceDonnees(ByVal strModule As String) As Boolean
-        Dim objConnexion As New OleDbConnection
+        Dim objConnexion As Object
         Dim strRequete As String
         Dim dttTables As DataTable
         objConnexion = RecupererObjConnBases(strModule, True, -1)
-        dttTables = objConnexion.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+        If TypeOf objConnexion Is SqlConnection Then
+            ' Column 2 of the SqlClient tables schema is TABLE_NAME too; "BASE TABLE" leaves out views.
+            dttTables = objConnexion.GetSchema("Tables", New String() {Nothing, Nothing, Nothing, "BASE TABLE"})
+        Else
+            dttTables = objConnexion.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+        End If
 
         If dttTables Is Nothing OrElse dttTables.Rows.Count = 0 Then
             Throw New Exception("Erreur lors la récupération des schémas des tables.")

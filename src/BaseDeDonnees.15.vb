@@ -474,7 +474,7 @@ Partial Public Module BaseDeDonnees
                     Next
                 End If
                 cmdSql.CommandTimeout = 120
-                intRetour = cmdSql.ExecuteNonQuery()
+                intRetour = Math.Max(cmdSql.ExecuteNonQuery(), 0) ' SqlClient rend -1 pour une instruction sans lignes (CREATE, ALTER) : ce n'est pas l'erreur -1
                 cmdSql.Parameters.Clear()
             End If
 

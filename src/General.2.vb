@@ -756,6 +756,7 @@ Partial Public Module General
 		' settings below are always loaded.
 		If Not gblnGestionDesProfilsActivee Then
 			gstrCheminRemises = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINREMISES
+			gstrCheminAFB = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINAFB
 			gstrCheminDonnees = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINDONNEES
 		End If
 		SQLHelper.GetParametresSQLServer(GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)))

@@ -418,6 +418,8 @@ Module LanceurGeneral
         MiseAJourBases.MiseAJourBasesDeDonnees(False)
 
         Select Case strModuleALancer
+            Case "RELEVES" : RelevesGestionFichiersExtraits(False) : RelevesIntegrationImpayes(False) : GenerationDesSoldes()
+            Case "SEPAMAIL" : RelevesGestionFichiersSEPAmail(False)
         End Select
     End Sub
 

@@ -565,7 +565,7 @@ Partial Public Module Releve
                 For Each ligneCodeBarresValeur As KeyValuePair(Of String, String) In collCodeBarreValeur
                     ' ECR_05 marks a comment entry as true in the database's own form: 1 when
                     ' IsBaseSQL is true, -1 otherwise.
-                    Dim strEcritureCommentaire As String = If(IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()), "1", "-1")
+                    Dim strEcritureCommentaire As String = If(SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()), "1", "-1")
 
                     insb1Releve = New CLSRequeteInsert("ECRITURE")
                     With insb1Releve

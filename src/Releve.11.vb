@@ -366,17 +366,10 @@ Partial Public Module Releve
                     Dim Domn As String = operation.BkTxCd.Domn.Cd
                     Dim Fmly As String = operation.BkTxCd.Domn.Fmly.Cd
                     SsFamille = operation.BkTxCd.Domn.Fmly.SubFmlyCd
-                    Dim InitChequeNonLibelle As Boolean = False
-                    Dim InitCarteNonLibelle As Boolean = False
-                    Dim InitCarteSsfamille As Boolean = True
-                    Dim TraiteeCheque As Boolean = False
                     ' Maps the ISO 20022 bank transaction code to the CFONB operation code used by
-                    ' the import table.
+                    ' the import table; a SEPA direct debit carries its mandate reference.
                     Dim NumeroCodeOperation As String = BankTransactionCodeToCodeCfonb(Prtry, Domn, Fmly, SsFamille,
-                          InitChequeNonLibelle,
-                          InitCarteNonLibelle,
-                          InitCarteSsfamille,
-                          TraiteeCheque)
+                          blnSepa:=Not IsEmpty(Mandat, True), blnCredit:=EstCredit)
 
                     ' Debit entries are stored as negative amounts, matching the sign used for the
                     ' balances.

@@ -28,7 +28,7 @@ Partial Public Module Releve
         Dim cnect As SqlClient.SqlConnection = Nothing
         ' The connection and transaction exist only for a SQL Server base. Otherwise cnect and tr
         ' stay Nothing and are passed as Nothing to the per-account import.
-        If IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD) Then
+        If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD) Then
             cnect = New SqlClient.SqlConnection(gstrConnectionString)
             cnect.Open()
             cnect.ChangeDatabase("SE_RELW")

@@ -184,7 +184,7 @@ Partial Public Module Releve
         Dim strModeCalcul As String
 
         If dvListeDecalage Is Nothing Then
-            Dim dt As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT * FROM DECALAGE_INTEGRATION_PREV", ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
+            Dim dt As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT * FROM DECALAGE_INTEGRATION_PREV", ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
             ' The view is loaded once and shared with ReleveDecalageDate. Rule changes in
             ' DECALAGE_INTEGRATION_PREV are not seen until dvListeDecalage is reset to Nothing.
             dvListeDecalage = New DataView(dt, "", "DOS_BANQUE ASC, ECR_CODEOPE", DataViewRowState.CurrentRows)
@@ -197,7 +197,7 @@ Partial Public Module Releve
 
         ' Last Dossier
         If strLastDosCode <> strDosCode Then
-            strLastDosBanque = General.TransformeCStr(BaseDeDonnees.RecupererDonneeChamp(ModuleSociete.BDD, "DOMICILIATION_SOCIETE", "DOS_BANQUE", "DOS_CODE = " & strDosCode, "", Nothing, Nothing), False, True)
+            strLastDosBanque = General.TransformeCStr(BaseDeDonnees.RecupererDonneeChamp(ListeModule.ModuleSociete.BDD, "DOMICILIATION_SOCIETE", "DOS_BANQUE", "DOS_CODE = " & strDosCode, "", Nothing, Nothing), False, True)
             strLastDosCode = strDosCode
         End If
 
@@ -302,7 +302,7 @@ Partial Public Module Releve
         'si on a supprimé et re-créé un compte
         strReq = strReq & " ORDER BY DOS_DATE_DERN_RLV DESC;"
 
-        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
 
         If rs Is Nothing Then
             Return 2
@@ -351,7 +351,7 @@ Partial Public Module Releve
                      "(Domiciliation_Societe.DOS_DEVISE IS NULL or " & _
                      "Domiciliation_Societe.DOS_DEVISE='') AND " & _
                      "domiciliation_societe.SOC_CODE=societe.SOC_CODE"
-                Dim dtCompte As DataTable = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+                Dim dtCompte As DataTable = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
 
                 If dtCompte Is Nothing Then
                     Return 2
@@ -398,7 +398,7 @@ Partial Public Module Releve
 
         ' The return value reflects only this UPDATE. The result of the application registration
         ' below is ignored.
-        If BaseDeDonnees.ExecuterRequete(strReq, ModuleSociete.BDD, True, Nothing, True, -1, Nothing) = -1 Then
+        If BaseDeDonnees.ExecuterRequete(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, True, -1, Nothing) = -1 Then
             Return False
         End If
 
@@ -415,13 +415,13 @@ Partial Public Module Releve
         Dim dt As DataTable = New DataTable()
 
         strReq = "SELECT * FROM NO_EMETTEUR WHERE DOS_CODE=" & CStr(intIDCompte) & " AND APPL_CODE='TRVW';"
-        dt = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+        dt = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
 
         ' An application is inserted only when missing, so repeated calls add no duplicates.
         If dt.Rows.Count = 0 Then
 
             strReq = "INSERT INTO NO_EMETTEUR ( DOS_CODE, APPL_CODE, DOS_EMETTEUR ) VALUES ( '" & CStr(intIDCompte) & "', " & "'TRVW', '' );"
-            If (BaseDeDonnees.ExecuterRequete(strReq, ModuleSociete.BDD, True, Nothing, True, -1, Nothing)) = -1 Then
+            If (BaseDeDonnees.ExecuterRequete(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, True, -1, Nothing)) = -1 Then
                 Return False
             End If
             Return True
@@ -453,13 +453,13 @@ Partial Public Module Releve
         For i As Integer = 0 To ListeProgramme.Length - 1
             strReq = "SELECT * FROM NO_EMETTEUR WHERE DOS_CODE=" & CStr(intIDCompte) & " AND APPL_CODE='" & ListeProgramme(i) & "';"
             dt = Nothing
-            dt = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+            dt = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
 
             If dt.Rows.Count = 0 Then
                 strReq = "INSERT INTO NO_EMETTEUR ( DOS_CODE, APPL_CODE, DOS_EMETTEUR ) VALUES ( '" & CStr(intIDCompte) & "', " & "'" & ListeProgramme(i) & "', '' );"
                 ' This stops at the first failed insert. Applications already inserted in earlier
                 ' passes stay.
-                If (BaseDeDonnees.ExecuterRequete(strReq, ModuleSociete.BDD, True, Nothing, True, -1, Nothing)) = -1 Then
+                If (BaseDeDonnees.ExecuterRequete(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, True, -1, Nothing)) = -1 Then
                     Return False
                 End If
             End If
@@ -473,13 +473,13 @@ Partial Public Module Releve
         Dim strReq As String
         Dim rs As DataTable
 
-        If SQLHelper.IsBaseSQL(ModuleReleve.BDD) Then
+        If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD) Then
             strReq = "SELECT MAX(ECRITURE.ECR_NUM) AS DernierIDEcriture FROM SE_RELW.dbo.ECRITURE"
         Else
             strReq = "SELECT MAX(ECRITURE.ECR_NUM) AS DernierIDEcriture FROM ECRITURE;"
         End If
 
-        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
+        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
 
         If rs Is Nothing Then
             Return 0
@@ -502,7 +502,7 @@ Partial Public Module Releve
         Dim intRelNum As Integer
         Dim strReq As String
 
-        If SQLHelper.IsBaseSQL(ModuleReleve.BDD) Then
+        If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD) Then
             ' strMontantAncienSolde is spliced unquoted, so it must already be a SQL numeric
             ' literal. When several statements match, the newest REL_NUM is returned.
             strReq = "SELECT REL_NUM FROM RELEVE WHERE DOS_CODE = " & intIDCompte _
@@ -516,7 +516,7 @@ Partial Public Module Releve
                    & " AND REL_DEVISE = '" & Replace(strDeviseReleve, "'", "''") & "' ORDER BY REL_NUM DESC;"
         End If
         rs = Nothing
-        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
+        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
 
         If rs Is Nothing Then
             Return 0
@@ -560,7 +560,7 @@ Partial Public Module Releve
         strReq = "SELECT * FROM Domiciliation_Societe " & _
                  "WHERE Domiciliation_Societe.DOS_CODE=" & intIDCompte & ";"
 
-        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+        rs = BaseDeDonnees.RecupererDonneesBase(strReq, ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
 
         If rs Is Nothing Then
             Return 0
@@ -615,13 +615,13 @@ Partial Public Module Releve
         Dim intDecalage As Integer
 
         If dvListeDecalage Is Nothing Then
-            Dim dt As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT * FROM DECALAGE_INTEGRATION_PREV", ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
+            Dim dt As DataTable = BaseDeDonnees.RecupererDonneesBase("SELECT * FROM DECALAGE_INTEGRATION_PREV", ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
             dvListeDecalage = New DataView(dt, "", "DOS_BANQUE ASC, ECR_CODEOPE", DataViewRowState.CurrentRows)
         End If
 
         ' Last Dossier
         If strLastDosCode <> strDosCode Then
-            strLastDosBanque = General.TransformeCStr(BaseDeDonnees.RecupererDonneeChamp(ModuleSociete.BDD, "DOMICILIATION_SOCIETE", "DOS_BANQUE", "DOS_CODE = " & strDosCode, "", Nothing, Nothing), False, True)
+            strLastDosBanque = General.TransformeCStr(BaseDeDonnees.RecupererDonneeChamp(ListeModule.ModuleSociete.BDD, "DOMICILIATION_SOCIETE", "DOS_BANQUE", "DOS_CODE = " & strDosCode, "", Nothing, Nothing), False, True)
             strLastDosCode = strDosCode
         End If
 

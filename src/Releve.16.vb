@@ -85,12 +85,14 @@ Partial Public Module Releve
         Dim lst_requete As New List(Of String)
         rsTmp = BaseDeDonnees.RecupererDonneesBase("SELECT * FROM DOMICILIATION_SOCIETE, NO_EMETTEUR WHERE DOMICILIATION_SOCIETE.DOS_CODE = NO_EMETTEUR.DOS_CODE AND NO_EMETTEUR.APPL_CODE = 'TRVW'", _
                                                    AccesModules.ListeModule.ModuleSociete.BDD, True, Nothing, -1, Nothing, Nothing)
+        ' Access nomme les colonnes homonymes de la jointure par leur table, SQL Server laisse DOS_CODE à la première
+        Dim strColonneDosCode As String = If(SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleSociete.BDD), "DOS_CODE", "DOMICILIATION_SOCIETE.DOS_CODE")
         For Each rst In rsTmp.Rows
             ' Only statements with REL_TYPE_RELEVE up to 3 count. This query sorts by start date
             ' ascending and the next one descending, giving the first and the last statement.
-            RelDebut = BaseDeDonnees.RecupererDonneesDataRow("SELECT * FROM RELEVE WHERE DOS_CODE = " & TransformeCStr(rst("DOMICILIATION_SOCIETE.DOS_CODE"), False, True) & " AND REL_TYPE_RELEVE<=3 ORDER BY REL_DATE_DEBUT ASC", _
+            RelDebut = BaseDeDonnees.RecupererDonneesDataRow("SELECT * FROM RELEVE WHERE DOS_CODE = " & TransformeCStr(rst(strColonneDosCode), False, True) & " AND REL_TYPE_RELEVE<=3 ORDER BY REL_DATE_DEBUT ASC", _
                                           AccesModules.ListeModule.ModuleReleve.BDD, Nothing, True, -1, Nothing, Nothing)
-            RelFin = BaseDeDonnees.RecupererDonneesDataRow("SELECT * FROM RELEVE WHERE DOS_CODE = " & TransformeCStr(rst("DOMICILIATION_SOCIETE.DOS_CODE"), False, True) & " AND REL_TYPE_RELEVE<=3  ORDER BY REL_DATE_DEBUT DESC", _
+            RelFin = BaseDeDonnees.RecupererDonneesDataRow("SELECT * FROM RELEVE WHERE DOS_CODE = " & TransformeCStr(rst(strColonneDosCode), False, True) & " AND REL_TYPE_RELEVE<=3  ORDER BY REL_DATE_DEBUT DESC", _
                                          AccesModules.ListeModule.ModuleReleve.BDD, Nothing, True, -1, Nothing, Nothing)
 
             If RelFin IsNot Nothing AndAlso RelDebut IsNot Nothing Then
@@ -108,24 +110,24 @@ Partial Public Module Releve
                 ' from the first statement's opening balance.
                 If Not (TransformeCInt(rst("DOS_NUM_PREM_RLV"), 0D) = TransformeCInt(RelDebut("REL_NUM"), 0D) AndAlso TransformeCInt(rst("DOS_NUM_DERN_RLV"), 0D) = TransformeCInt(RelFin("REL_NUM"), 0D) AndAlso TransformeCDateTime(rst("DOS_DATE_DERN_RLV")) = TransformeCDateTime(RelFin("REL_DATE_FIN")) AndAlso TransformeCDec(rst("DOS_SOLDE_DERN_RLV"), 0D) = TransformeCDec(RelFin("REL_SOLDE_FIN"), 0D)) _
                 OrElse TransformeCDec(rst("DOS_SOLDE_INI"), 0D) <> TransformeCDec(RelDebut("REL_SOLDE_DEBUT"), 0D) Then
-                    lst_requete.Add("UPDATE DOMICILIATION_SOCIETE SET DOS_GEN_SOLDE=-1, " &
+                    lst_requete.Add("UPDATE DOMICILIATION_SOCIETE SET DOS_GEN_SOLDE=" & If(SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleSociete.BDD), "1", "-1") & ", " &
                                        "DOS_NUM_PREM_RLV=" & TransformeCInt(RelDebut("REL_NUM"), 0D) & _
                                         ", DOS_NUM_DERN_RLV=" & TransformeCInt(RelFin("REL_NUM"), 0D) & _
                                         ", DOS_DATE_DERN_RLV=" & dateRetour & _
                                         ", DOS_SOLDE_DERN_RLV=" & TransformerMontant(TransformeCDec(RelFin("REL_SOLDE_FIN"), 0D), False, 2) & _
                                         ", DOS_SOLDE_INI=" & TransformerMontant(TransformeCDec(RelDebut("REL_SOLDE_DEBUT"), 0D), False, 2) & _
-                                        " WHERE DOS_CODE=" & TransformeCStr(rst("DOMICILIATION_SOCIETE.DOS_CODE"), False, True) & ";")
+                                        " WHERE DOS_CODE=" & TransformeCStr(rst(strColonneDosCode), False, True) & ";")
                 End If
             ElseIf Not (rst("DOS_NUM_PREM_RLV") Is DBNull.Value AndAlso rst("DOS_NUM_DERN_RLV") Is DBNull.Value AndAlso rst("DOS_DATE_DERN_RLV") Is DBNull.Value) OrElse rst("DOS_SOLDE_DERN_RLV") IsNot DBNull.Value Then
                 ' Runs when no statement exists but the account still holds a statement number,
                 ' date or last balance. The initial balance is reset to 0, not NULL.
-                lst_requete.Add("UPDATE DOMICILIATION_SOCIETE SET DOS_GEN_SOLDE=-1, " &
+                lst_requete.Add("UPDATE DOMICILIATION_SOCIETE SET DOS_GEN_SOLDE=" & If(SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleSociete.BDD), "1", "-1") & ", " &
                                    "DOS_NUM_PREM_RLV=NULL" & _
                                    ", DOS_NUM_DERN_RLV=NULL" & _
                                    ", DOS_DATE_DERN_RLV=NULL" & _
                                    ", DOS_SOLDE_DERN_RLV=NULL" & _
                                    ", DOS_SOLDE_INI=0" & _
-                                   " WHERE DOS_CODE=" & TransformeCStr(rst("DOMICILIATION_SOCIETE.DOS_CODE"), False, True) & ";")
+                                   " WHERE DOS_CODE=" & TransformeCStr(rst(strColonneDosCode), False, True) & ";")
             End If
         Next
 

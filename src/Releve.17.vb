@@ -35,12 +35,12 @@ Partial Public Module Releve
         'Charge le solde des comptes general en cours
         SynchronisationComptes()
 
-        ' Only accounts with DOS_GEN_SOLDE = -1 and an emitter row with APPL_CODE 'TRVW' are
-        ' regenerated.
+        ' Only accounts flagged DOS_GEN_SOLDE (1 on SQL Server, -1 otherwise) and with an emitter
+        ' row with APPL_CODE 'TRVW' are regenerated.
         sSQL = "SELECT DOMICILIATION_SOCIETE.DOS_CODE, DOMICILIATION_SOCIETE.DOS_INTITULE, DOS_CB, DOS_CG, " & _
                 "DOS_COMPTE, DOS_CLERIB, DOS_DEVISE, DOS_SOLDE_INI, DOS_SOLDE_DEVISE_INI, DOS_NBDECIMALE, DOS_NUM_PREM_RLV" & _
                 " FROM DOMICILIATION_SOCIETE INNER JOIN NO_EMETTEUR ON DOMICILIATION_SOCIETE.DOS_CODE = NO_EMETTEUR.DOS_CODE" & _
-                " WHERE NO_EMETTEUR.APPL_CODE = 'TRVW' AND DOS_GEN_SOLDE=-1"
+                " WHERE NO_EMETTEUR.APPL_CODE = 'TRVW' AND DOS_GEN_SOLDE=" & If(SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleSociete.BDD()), "1", "-1")
 
         T_Solde = BaseDeDonnees.RecupererDonneesBase(sSQL, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
 
@@ -529,7 +529,7 @@ Partial Public Module Releve
 
             Dim retour As Integer = 0
             ' A failed transaction leaves through Continue For and skips ProchainCompte, so
-            ' DOS_GEN_SOLDE stays -1 and the account is taken again on the next run. Every GoTo
+            ' DOS_GEN_SOLDE stays set and the account is taken again on the next run. Every GoTo
             ' exit clears the flag instead.
             retour = BaseDeDonnees.ExecuterTransaction(sListeRequete, AccesModules.ListeModule.ModuleReleve.BDD(), Nothing)
 

@@ -219,7 +219,7 @@ Partial Public Module Releve
                UCase(NomFichier.Extension) = ".942" Then
 
                 'verification si fichier déja integré
-                Dim rtblnfoResultat As DataTable = IsFichierDejaIntegre(NomFichier.FullName)
+                Dim rtblnfoResultat As DataRow = IsFichierDejaIntegre(NomFichier.FullName)
                 If rtblnfoResultat Is Nothing Then
 
                     blnAuMoinsUneIntegration = True
@@ -264,6 +264,8 @@ Partial Public Module Releve
                             blnChargementOK = False
                         End If
 
+                    Else
+                        AddEntreeErreurIntegration(strValidite)
                     End If
                 End If
             End If
@@ -332,6 +334,8 @@ Partial Public Module Releve
                         General.AddErreurSev2ToLog(_MsgRetour)
                         blnChargementOK = False
                     End If
+                Else
+                    AddEntreeErreurIntegration(strValidite)
                 End If
 
                 'Bug 4505

@@ -27,7 +27,7 @@ Partial Public Module Releve
                 ' Reset for each PSR file.
                 intNbEcrituresFaites = 0 'Init nb ecritures;
 
-                Dim strSMR_FilePath As String = strFilePath
+                Dim strSMR_FilePath As String = strCheminFichier
                 Dim strPAIN_Journal_Code As String = "--"
                 Dim strPAIN_Journal_Name As String = "--"
                 Dim intNumEcriture As Integer = 0

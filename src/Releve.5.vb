@@ -119,12 +119,11 @@ Partial Public Module Releve
                             End If
 
                         ' Acknowledgements are always processed; blnIntegrerSmr_ACK only
-                        ' controls the summary lines. The module field strFilePath is passed
-                        ' here, not strFichier.
+                        ' controls the summary lines.
                         Case "Acknowledgement"
                             'Rapprochement systématique
                             Dim strMessageErreurSMR_ACk As String = String.Empty
-                            If Not RelevesIntegrationSMR_ACK(docSMR, msv, intNbSMR_ACK_Rapproches, strMessageErreurSMR_ACk, strFilePath) Then
+                            If Not RelevesIntegrationSMR_ACK(docSMR, msv, intNbSMR_ACK_Rapproches, strMessageErreurSMR_ACk, strFichier) Then
                                 lstMessagesCourant.Add("Erreur lors de l'intégration de missive SEPAmail Acknowledgement : " & strMessageErreurSMR_ACk)
                             End If
 

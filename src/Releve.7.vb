@@ -27,7 +27,7 @@ Partial Public Module Releve
 
                         'On integre le solde de debut
                         'Modification pour Oracle 
-                        If IsBaseSQL(ModuleReleve.BDD()) Then
+                        If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
                             ' REL_DATE_FIN starts equal to the start date and REL_SOLDE_FIN starts
                             ' at 0 until a 07 line updates them; for types 2 and 3 no 07 line ever
                             ' does. In every case here, the SQL-base branch and the other branch
@@ -53,7 +53,7 @@ Partial Public Module Releve
                         End If
                         ' Both 0 and -1 from ExecuterRequete are treated as failure, here and for
                         ' the other statements.
-                        intRes = ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
+                        intRes = ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
                         If intRes = 0 Or intRes = -1 Then
                             RelevesIntegrationDesSoldesEtMouvements = False
                             Exit Function
@@ -110,7 +110,7 @@ Partial Public Module Releve
                             If intTypeReleve <> 2 And intTypeReleve <> 3 Then
 
                                 'On integre l 04
-                                If IsBaseSQL(ModuleReleve.BDD()) Then
+                                If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
 
                                     strSql = "INSERT INTO ECRITURE (DOS_CODE, REL_NUM, ECR_05, ECR_NUM_04, ECR_COMPL, ECR_MOTIF_REJET, ECR_CODEOPE, ECR_PREV, ECR_OPE_INTERNE, " &
                                                "ECR_DATEOPE, ECR_DATEVAL, ECR_LIBELLE, ECR_NUMPIECE, ECR_EXO, ECR_REF, ECR_MONTANT_TRANSMIS, ECR_DEVISE_TRANSMISE, ECR_DMO, ECR_MONTANT_ORIGINE) " &
@@ -149,7 +149,7 @@ Partial Public Module Releve
                             Else
 
                                 'On integre l 04
-                                If IsBaseSQL(ModuleReleve.BDD()) Then
+                                If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
 
                                     strSql = "INSERT INTO ECRITURE (DOS_CODE, REL_NUM, ECR_05, ECR_NUM_04, ECR_COMPL, ECR_MOTIF_REJET, ECR_CODEOPE, ECR_PREV, ECR_OPE_INTERNE, " &
                                                "ECR_DATEOPE, ECR_DATEVAL, ECR_LIBELLE, ECR_NUMPIECE, ECR_EXO, ECR_REF, ECR_MONTANT_TRANSMIS, ECR_DEVISE_TRANSMISE, ECR_DMO, ECR_MONTANT_ORIGINE) " &
@@ -188,7 +188,7 @@ Partial Public Module Releve
                                 End If
                             End If
 
-                            intRes = ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
+                            intRes = ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
                             If intRes = 0 Or intRes = -1 Then
                                 RelevesIntegrationDesSoldesEtMouvements = False
                                 Exit Function
@@ -200,7 +200,7 @@ Partial Public Module Releve
                             strSql = "SELECT ECRITURE.ECR_NUM, ECRITURE.ECR_NUM_04 FROM ECRITURE WHERE ECRITURE.ECR_NUM_04=" & intIDEcriture04 & ";"
                             ' The row is read back by the predicted id, and a Nothing result from
                             ' RecupererDonneesBase counts as failure.
-                            adotblTemp = RecupererDonneesBase(strSql, ModuleReleve.BDD(), True, Nothing, -1, Nothing, Nothing)
+                            adotblTemp = RecupererDonneesBase(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, -1, Nothing, Nothing)
                             If adotblTemp Is Nothing Then
                                 RelevesIntegrationDesSoldesEtMouvements = False
                                 Exit Function
@@ -219,7 +219,7 @@ Partial Public Module Releve
                                         ' intIDEcriture04 57, intIDEcritureCourante 57, and a next
                                         ' prediction of 58.
                                         strSql = "UPDATE ECRITURE SET ECR_NUM_04='" & adotblTemp.Rows(0).Item("ECR_NUM").ToString & "' WHERE ECRITURE.ECR_NUM=" & adotblTemp.Rows(0).Item("ECR_NUM").ToString & ";"
-                                        If ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing) = 0 Then
+                                        If ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing) = 0 Then
                                             RelevesIntegrationDesSoldesEtMouvements = False
                                             Exit Function
                                         End If
@@ -254,7 +254,7 @@ Partial Public Module Releve
                 Dim strECR_PREV As String
                 'Modification Oracle avec le changement des numero d'ecriture. 
                 'les informations des 04 sont contenues dans les 05
-                If IsBaseSQL(ModuleReleve.BDD()) Then
+                If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
                     strECR_PREV = "1"
                 Else
                     strECR_PREV = "-1"
@@ -265,7 +265,7 @@ Partial Public Module Releve
                 If intTypeReleve <> 2 And intTypeReleve <> 3 Then
 
                     'On integre le 05
-                    If IsBaseSQL(ModuleReleve.BDD()) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
                         strSql = "INSERT INTO ECRITURE (DOS_CODE, REL_NUM, ECR_05, ECR_NUM_04, ECR_COMPL, ECR_MOTIF_REJET, ECR_CODEOPE, ECR_OPE_INTERNE, " &
                                    "ECR_DATEOPE, ECR_DATEVAL, ECR_LIBELLE, ECR_NUMPIECE, ECR_EXO, ECR_REF, ECR_MONTANT_TRANSMIS, ECR_DEVISE_TRANSMISE, ECR_DMO, ECR_MONTANT_ORIGINE, ECR_05_CODE) " &
                                     "VALUES ( '" & intIDCompte & "', '" &
@@ -307,7 +307,7 @@ Partial Public Module Releve
                 Else
 
                     'On integre le 05
-                    If IsBaseSQL(ModuleReleve.BDD()) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
                         strSql = "INSERT INTO ECRITURE (DOS_CODE, REL_NUM, ECR_05, ECR_PREV, ECR_NUM_04, ECR_COMPL, ECR_MOTIF_REJET, ECR_CODEOPE, ECR_OPE_INTERNE, " &
                                    "ECR_DATEOPE, ECR_DATEVAL, ECR_LIBELLE, ECR_NUMPIECE, ECR_EXO, ECR_REF, ECR_MONTANT_TRANSMIS, ECR_DEVISE_TRANSMISE, ECR_DMO, ECR_MONTANT_ORIGINE, ECR_05_CODE) " &
                                     "VALUES ( '" & intIDCompte & "', '" &
@@ -347,7 +347,7 @@ Partial Public Module Releve
 
                 End If
 
-                intRes = ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
+                intRes = ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
                 If intRes = 0 Or intRes = -1 Then
                     RelevesIntegrationDesSoldesEtMouvements = False
                     Exit Function
@@ -364,11 +364,11 @@ Partial Public Module Releve
                 ' ReleveActiverCalculSoldes recalculate the balances instead.
                 If intTypeReleve <> 2 And intTypeReleve <> 3 Then
 
-                    If IsBaseSQL(ModuleReleve.BDD()) Then
+                    If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD()) Then
                         strSql = "UPDATE RELEVE SET REL_DATE_FIN=" & SQLFormaterDate(RelevesFormaterDates(Trim$(Mid$(strLigneExtrait, 35, 6)))) &
                                 ", REL_SOLDE_FIN=" & TransformerMontant(RelevesControlerMontant(Trim$(Mid$(strLigneExtrait, 91, 14)), intNBDeDecimal), False, 2) &
                                 " WHERE REL_NUM=" & intIDReleve & ";"
-                        intRes = ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
+                        intRes = ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
                         If intRes = 0 Or intRes = -1 Then
                             RelevesIntegrationDesSoldesEtMouvements = False
                             Exit Function
@@ -394,7 +394,7 @@ Partial Public Module Releve
                         strSql = "UPDATE RELEVE SET REL_DATE_FIN=" & FormaterDate(RelevesFormaterDates(Trim$(Mid$(strLigneExtrait, 35, 6))), False) &
                                                   ", REL_SOLDE_FIN=" & TransformerMontant(RelevesControlerMontant(Trim$(Mid$(strLigneExtrait, 91, 14)), intNBDeDecimal), False, 2) &
                                                   " WHERE REL_NUM=" & intIDReleve & ";"
-                        intRes = ExecuterRequete(strSql, ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
+                        intRes = ExecuterRequete(strSql, ListeModule.ModuleReleve.BDD(), True, Nothing, True, -1, Nothing)
                         If intRes = 0 Or intRes = -1 Then
                             RelevesIntegrationDesSoldesEtMouvements = False
                             Exit Function
@@ -415,7 +415,7 @@ Partial Public Module Releve
                     End If
                     ' This update goes through ModuleSociete.BDD(), not the ModuleReleve.BDD()
                     ' used for the RELEVE update above.
-                    intRes = ExecuterRequete(strSql, ModuleSociete.BDD(), True, Nothing, True, -1, Nothing)
+                    intRes = ExecuterRequete(strSql, ListeModule.ModuleSociete.BDD(), True, Nothing, True, -1, Nothing)
                     If intRes = 0 Or intRes = -1 Then
                         RelevesIntegrationDesSoldesEtMouvements = False
                         Exit Function

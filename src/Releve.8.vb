@@ -239,13 +239,9 @@ Partial Public Module Releve
             Dim Domn_Cd As String = rpt.BkTxCd.Domn.Cd
             Dim Domn_Fmly_Cd As String = rpt.BkTxCd.Domn.Fmly.Cd
             Dim Domn_Fmly_SubFmlyCd As String = rpt.BkTxCd.Domn.Fmly.SubFmlyCd
-            Dim OrOr As Boolean = False
-            Dim isofound As Boolean = False
-            Dim creationCodeOperation As Boolean = True
-            Dim messageCreationCodeOperation As Boolean = False
+            ' Un prélèvement SEPA porte la référence de son mandat
             Dim strCodeCfonb As String = BankTransactionCodeToCodeCfonb(Prtry_Cd, Domn_Cd, Domn_Fmly_Cd, Domn_Fmly_SubFmlyCd, _
-                                                                        OrOr, isofound, creationCodeOperation, _
-                                                                            messageCreationCodeOperation)
+                                                                        blnSepa:=Not General.IsEmpty(MndtId, True), blnCredit:=rpt.CdtDbtInd.ToString() = "CRDT")
 
             ' Indicateur d'exonération
             Dim intIndicateurExo As Integer = AdditionalEntryInformationToIndicateurExoneration(rpt.AddtlNtryInf)
@@ -591,9 +587,11 @@ Partial Public Module Releve
                     gstrNomFichierEnCoursIntegration = FiInfo.FullName
                     AddEntreeRapport("Intégration du fichier " & gstrNomFichierEnCoursIntegration, False)
 
-                    'Vérifier que c'est du XML CAMT054 pour intégrer des impayés
-                    If Not General.IsCamt054(gstrNomFichierEnCoursIntegration) Then
-                        AddEntreeRapport("Le fichier n'est pas de type XML CAMT054, l'intégration n'aura pas lieu pour ce fichier en mode batch", False)
+                    'Vérifier que c'est du XML CAMT054 pour intégrer des impayés, ou un avis de changement de domiciliation ACMT
+                    docAcmt022 = ReleveLireXML(Of acmt_022_001_02.Document)(gstrNomFichierEnCoursIntegration)
+                    docAcmt02z = ReleveLireXML(Of acmt_02z_001_01.Document)(gstrNomFichierEnCoursIntegration)
+                    If Not General.IsCamt054(gstrNomFichierEnCoursIntegration) AndAlso docAcmt022 Is Nothing AndAlso docAcmt02z Is Nothing Then
+                        AddEntreeRapport("Le fichier n'est pas de type XML CAMT054 ni ACMT, l'intégration n'aura pas lieu pour ce fichier en mode batch", False)
                         Continue For
                     End If
 

@@ -228,7 +228,8 @@ Partial Public Module Releve
                 ' With no resolver, the reader does not fetch external DTDs or entities named
                 ' in the file.
                 txt.XmlResolver = Nothing
-                objR = DirectCast(e.Deserialize(txt), SoldeLia.camt_054_001_02.Document)
+                ' Un avis ACMT n'a pas de CAMT054 à désérialiser
+                If e.CanDeserialize(txt) Then objR = DirectCast(e.Deserialize(txt), SoldeLia.camt_054_001_02.Document)
 
             Catch ex As System.Exception
                 strMessageErreur = "Erreur lors de la désérialisation du CAMT054 : " & ex.Message & ex.StackTrace
@@ -308,8 +309,139 @@ Partial Public Module Releve
             strMessageErreur = "Erreur bloquante lors de l'intégration du CAMT054 " & gstrNomFichierEnCoursIntegration & " : " & ex.Message & ex.StackTrace
             Return False
         End Try
-
+        Return True
     End Function
+
+#Region "Ecritures du CAMT054 : rejets, virements reçus, corrections de domiciliation"
+
+    ''' <summary>
+    ''' Prélèvement SEPA rejeté (impayé) : régénéré en attente sur la domiciliation du débiteur. Un débiteur inconnu
+    ''' est créé, sauf si l'ajout est refusé (jamais ajouter sans toujours ajouter).
+    ''' </summary>
+    Private Sub IntegrationSDDRejete(ByVal notif As camt_054_001_02.AccountNotification2, ByVal entry As camt_054_001_02.ReportEntry2, ByVal txDtls As camt_054_001_02.EntryTransaction2, ByVal blnB2B As Boolean, ByRef blnErreur As Boolean, ByRef intNbCreationDest As Integer, ByRef intNbFait As Integer, ByVal blnToujoursAjouter As Boolean, ByVal blnJamaisAjouter As Boolean)
+        blnErreur = Not IntegrationOperationRejetee(entry, txDtls, True, If(blnB2B, AccesModules.ListeModule.ModuleSEPADebitDirectB2B.BDD(), AccesModules.ListeModule.ModuleSEPADebitDirect.BDD()),
+                                                    If(blnB2B, BaseDeDonnees.ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE, BaseDeDonnees.ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE),
+                                                    notif.Acct.Id.IBAN, blnToujoursAjouter OrElse Not blnJamaisAjouter, intNbCreationDest, intNbFait)
+    End Sub
+
+    ''' <summary>
+    ''' Virement SEPA rejeté : régénéré en attente sur la domiciliation du bénéficiaire, créé s'il est inconnu sauf si
+    ''' l'ajout est refusé.
+    ''' </summary>
+    Private Sub IntegrationSCTRejete(ByVal notif As camt_054_001_02.AccountNotification2, ByVal entry As camt_054_001_02.ReportEntry2, ByVal txDtls As camt_054_001_02.EntryTransaction2)
+        blnErreurSCT = Not IntegrationOperationRejetee(entry, txDtls, False, AccesModules.ListeModule.ModuleSEPACreditTransfert.BDD(), BaseDeDonnees.ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE,
+                                                       notif.Acct.Id.IBAN, blnToujoursAjouterSCT OrElse Not blnJamaisAjouterSCT, intNbCreationBenefSCT, intNbSCTFait)
+    End Sub
+
+    ''' <summary>
+    ''' Opération rejetée : prélèvement (blnSDD, tiers débiteur, DEBIT_DIRECT) ou virement (tiers créancier,
+    ''' CREDIT_TRANSFERT). Commence la ligne du rapport, retrouve la domiciliation du tiers par son IBAN (sinon crée le
+    ''' tiers rattaché à la société du compte si blnCreerTiers) et ajoute l'opération en attente, c'est-à-dire sans
+    ''' remise. False en cas d'erreur, le message étant dans lstMessagesCourant.
+    ''' </summary>
+    Private Function IntegrationOperationRejetee(ByVal entry As camt_054_001_02.ReportEntry2, ByVal txDtls As camt_054_001_02.EntryTransaction2, ByVal blnSDD As Boolean, ByVal strBase As String, ByVal strMemoireDom As String,
+                                                 ByVal strIbanCompte As String, ByVal blnCreerTiers As Boolean, ByRef intNbCreation As Integer, ByRef intNbFait As Integer) As Boolean
+        ' Tiers, table des tiers, préfixe de sa domiciliation, table et préfixe de l'opération
+        Dim n() As String = If(blnSDD, New String() {"DEST", "DESTINATAIRE", "DOD", "DEBIT_DIRECT", "DD"}, New String() {"BENEF", "BENEFICIAIRE", "DOB", "CREDIT_TRANSFERT", "CT"})
+        Try
+            Dim strNom As String = If(blnSDD, txDtls.RltdPties.Dbtr.Nm, txDtls.RltdPties.Cdtr.Nm)
+            Dim strIban As String = If(blnSDD, txDtls.RltdPties.DbtrAcct.Id.IBAN, txDtls.RltdPties.CdtrAcct.Id.IBAN)
+            strLigneCouranteRapport = strFilePath & ";" & intIndiceNotif & ";" & intIndiceEntry & ";" & intIndiceTransaction & ";" & strNom & ";" & strIban & ";" & entry.Amt.Value & ";"
+            Dim drvDom As DataRowView = BaseDeDonnees.RecupererDonneesDataRowMemoire(New Object() {strIban}, New String() {n(2) & "_IBAN"}, strMemoireDom)
+            If drvDom Is Nothing Then
+                If Not blnCreerTiers Then
+                    lstMessagesCourant.Add(If(blnSDD, "Destinataire", "Bénéficiaire") & " inconnu, opération non générée")
+                    Return True
+                End If
+                If BaseDeDonnees.ExecuterRequete("INSERT INTO " & n(1) & " (" & n(0) & "_CODE) VALUES (@P0)", strBase, True, Nothing, True, -1, ParametresSQL(General.CutString(strNom, 35))) <= 0 Then Throw New Exception("Création du tiers impossible")
+                Dim intIdTiers As Integer = BaseDeDonnees.RecupererDonneeIdDernierChampInserer(strBase)
+                BaseDeDonnees.ExecuterRequete("INSERT INTO DOMICILIATION_" & n(1) & " (ID_" & n(0) & ", " & n(2) & "_IBAN) VALUES (@P0, @P1)", strBase, True, Nothing, True, -1, ParametresSQL(intIdTiers, strIban))
+                Dim objSocCode As Object = BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.SE_SOC_DOMICILIATION, "SOC_CODE", New Object() {strIbanCompte}, New String() {"DOS_IBAN"})
+                If Not General.IsEmpty(objSocCode, True) Then BaseDeDonnees.ExecuterRequete("INSERT INTO SOCIETE_" & n(1) & " (SOC_CODE, ID_" & n(0) & ") VALUES (@P0, @P1)", strBase, True, Nothing, True, -1, ParametresSQL(objSocCode, intIdTiers))
+                intNbCreation += 1
+                drvDom = BaseDeDonnees.RecupererDonneesDataRowMemoire(New Object() {strIban}, New String() {n(2) & "_IBAN"}, strMemoireDom)
+                If drvDom Is Nothing Then Throw New Exception("Domiciliation " & strIban & " introuvable après sa création")
+            End If
+            Dim strMotif As String = If(txDtls.RtrInf Is Nothing, Nothing, txDtls.RtrInf.Rsn.Cd)
+            Dim strLibelle As String = If(txDtls.RmtInf IsNot Nothing AndAlso txDtls.RmtInf.UstrdCollection.Count > 0, txDtls.RmtInf.UstrdCollection(0), Nothing)
+            If BaseDeDonnees.ExecuterRequete("INSERT INTO " & n(3) & " (" & n(2) & "_CODE, " & n(4) & "_MONTANT, " & n(4) & "_REF_ID, " & n(4) & "_LIBELLE, " & n(4) & "_MOTIF_REJET, " & If(blnSDD, "DD_MANDAT", "CODE_OPE") & ") VALUES (@P0, @P1, @P2, @P3, @P4, @P5)",
+                                             strBase, True, Nothing, True, -1, ParametresSQL(drvDom(n(2) & "_CODE"), entry.Amt.Value, txDtls.Refs.EndToEndId, strLibelle, strMotif, If(blnSDD, txDtls.Refs.MndtId, "SCT"))) <= 0 Then Throw New Exception("Insertion en attente impossible")
+            intNbFait += 1
+            lstMessagesCourant.Add(If(blnSDD, "Prélèvement", "Virement") & " rejeté" & If(General.IsEmpty(strMotif, True), "", " (" & strMotif & ")") & " généré en attente")
+            Return True
+        Catch ex As Exception
+            lstMessagesCourant.Add("Erreur lors de la génération en attente : " & ex.Message)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Virement reçu : rapproché de la demande de règlement SEPAmail dont la référence DRE_REF_ID est sa référence de bout
+    ''' en bout ou une ligne de son libellé. La demande passe à l'état PAYE avec la date et le montant reçus, avec une
+    ''' ligne d'historique. Chaque virement reçu donne une ligne du rapport SMR.
+    ''' </summary>
+    Private Sub IntegrationVirementRecu(ByVal notif As camt_054_001_02.AccountNotification2, ByVal entry As camt_054_001_02.ReportEntry2, ByVal txDtls As camt_054_001_02.EntryTransaction2, ByRef dvDemandes As DataView, ByVal strFichier As String, ByRef lstRapportFormate As List(Of String), ByRef blnContainsSMRData As Boolean)
+        intNbVirementRecuFait += 1
+        Dim ligne As New EntreeRapportSMR With {.NomFichier = strFichier, .TypeDonnee = "Virement reçu", .Destinataire = txDtls.RltdPties.Dbtr.Nm, .QXBAN_Destinataire = txDtls.RltdPties.DbtrAcct.Id.IBAN,
+                                                .Emetteur = notif.Acct.Nm, .QXBAN_Emetteur = notif.Acct.Id.IBAN, .Resultat = "0", .Commentaire = "Aucune demande de règlement rapprochée"}
+        Dim lstReferences As New List(Of String) From {txDtls.Refs.EndToEndId}
+        If txDtls.RmtInf IsNot Nothing Then lstReferences.AddRange(txDtls.RmtInf.UstrdCollection.Cast(Of String))
+        For Each strReference As String In lstReferences
+            Dim drvDemandes() As DataRowView = dvDemandes.FindRows(Trim(strReference))
+            If drvDemandes.Length = 0 Then Continue For
+            Dim objDreNum As Object = drvDemandes(0)("DRE_NUM")
+            Dim strBase As String = AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD()
+            If BaseDeDonnees.ExecuterRequete("UPDATE DEMANDE_REGLEMENT SET ETAT_DRE = 'PAYE', DATE_LAST_ETAT = @P0, DATE_ACCEPTE = @P0, MONTANT_ACCEPTE = @P1 WHERE DRE_NUM = @P2", strBase, True, Nothing, True, -1, ParametresSQL(entry.BookgDt.Dt, entry.Amt.Value, objDreNum)) <= 0 OrElse
+               BaseDeDonnees.ExecuterRequete("INSERT INTO HISTO_DRE (DRE_NUM, PROFIL_SE, LIBELLE_INFO, TYPE_INFO, TYPE_ACTION, LIBELLE_ACTION) VALUES (@P0, @P1, @P2, @P3, @P4, @P5)", strBase, True, Nothing, True, -1,
+                                             ParametresSQL(objDreNum, gstrNomUtilisateurProfilEnCours, "Virement reçu le " & entry.BookgDt.Dt.ToShortDateString & " : " & entry.Amt.Value, "Payé", "Intégration virement reçu", "Fichier d'origine : '" & strFichier & "'")) <= 0 Then
+                ligne.Commentaire = "Erreur lors de la mise à jour de la demande de règlement " & strReference
+            Else
+                intNbVirementRecuRapproche += 1
+                ligne.Resultat = "1"
+                ligne.Commentaire = "Demande de règlement " & strReference & " payée"
+            End If
+            blnContainsSMRData = True
+            Exit For
+        Next
+        lstRapportFormate.Add(ligne.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Correction de domiciliation d'un avis acmt.022 : ses BIC et IBAN d'origine et corrigés, repris dans la forme de
+    ''' l'acmt.02z, passent par la même correction que le flux 5.
+    ''' </summary>
+    Public Function IntegrationCorrectionDomiciliation(ByVal modif As acmt_022_001_02.IdentificationModification2) As Boolean
+        Dim correction As New acmt_02z_001_01.IdentificationModification2
+        correction.OrgnlPtyAndAcctId.Agt.FinInstnId.BICFI = modif.OrgnlPtyAndAcctId.Agt.FinInstnId.BICFI
+        correction.OrgnlPtyAndAcctId.Acct.IBAN = modif.OrgnlPtyAndAcctId.Acct.IBAN
+        correction.UpdtdPtyAndAcctId.Agt.FinInstnId.BICFI = modif.UpdtdPtyAndAcctId.Agt.FinInstnId.BICFI
+        correction.UpdtdPtyAndAcctId.Acct.IBAN = modif.UpdtdPtyAndAcctId.Acct.IBAN
+        Return IntegrationCorrectionDomiciliationFlux5(correction)
+    End Function
+
+    ''' <summary>
+    ''' Paramètres @P0, @P1... d'une requête SQL dans l'ordre des valeurs ; Nothing devient NULL.
+    ''' </summary>
+    Private Function ParametresSQL(ByVal ParamArray valeurs() As Object) As List(Of SqlClient.SqlParameter)
+        Return valeurs.Select(Function(v, i) New SqlClient.SqlParameter("@P" & i, If(v, DBNull.Value))).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Désérialise le fichier en T, ou Nothing s'il n'est pas de ce type ou ne peut être lu.
+    ''' </summary>
+    Private Function ReleveLireXML(Of T As Class)(ByVal strFichier As String) As T
+        Try
+            Using f As New FileStream(strFichier, FileMode.Open, FileAccess.Read), txt As New XmlTextReader(f)
+                txt.XmlResolver = Nothing
+                Dim xs As New XmlSerializer(GetType(T))
+                If xs.CanDeserialize(txt) Then Return DirectCast(xs.Deserialize(txt), T)
+            End Using
+        Catch ex As Exception
+        End Try
+        Return Nothing
+    End Function
+
+#End Region
 
     ''' <summary>
     ''' True when the debtor IBAN is present and starts with a letter, as an IBAN country code

@@ -175,7 +175,21 @@ Partial Public Module Releve
     Public blnIntegrerSct As Boolean = True
     Public blnIntegrerVirement As Boolean = True
     Public blnIntegrerVirementRecu As Boolean = True
-    Public TableDetailFichierAIntegrer As DataTable = New DataTable()
+    Public TableDetailFichierAIntegrer As DataTable = NouvelleTableDetailFichierAIntegrer()
+
+    ''' <summary>
+    ''' Détail des relevés analysés (enregistrements 01, 04 et 05) ; Code_Integration passe à True pour ceux intégrés
+    ''' </summary>
+    Private Function NouvelleTableDetailFichierAIntegrer() As DataTable
+        Dim dt As New DataTable()
+        For Each strColonne As String In ("Code_Enregistrement Nom_Fichier RAPPORT_CONFORMITE_EXTRAIT REL_NUM DOS_CB DOS_CG DOS_COMPTE DOS_CLERIB DOS_IBAN DOS_INTITULE DOS_AGENCE DOS_BANQUE SOC_NOM " &
+                                          "Date_Creation_Fichier REL_DEVISE DOS_NBDECIMALE REL_DATE_DEBUT REL_SOLDE_DEBUT REL_DATE_FIN REL_SOLDE_FIN Nb_Ecritures_Extrait " &
+                                          "ECR_NUM ECR_DATEOPE ECR_DATEVAL ECR_LIBELLE ECR_REF ECR_NUMPIECE ECR_MONTANT ECR_CODEOPE").Split(" "c)
+            dt.Columns.Add(strColonne)
+        Next
+        dt.Columns.Add("Code_Integration", GetType(Boolean)).DefaultValue = False
+        Return dt
+    End Function
 
     Private Function ProtegerSql(ByVal valeur As String) As String
         ' Doubles each single quote so a value like O'Brien becomes O''Brien inside a quoted SQL

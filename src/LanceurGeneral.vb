@@ -415,9 +415,12 @@ Module LanceurGeneral
             Environment.ExitCode = 1
             Exit Sub
         End If
+        gblnEnvoiStats = (strModuleALancer = "STATISTIQUES")
         MiseAJourBases.MiseAJourBasesDeDonnees(False)
 
         Select Case strModuleALancer
+            Case "STATISTIQUES" : gCurrentStatistic = New StatisticClient : gCurrentStatistic.Load() : UploadStatistic()
+            Case "ZALVINIA" : gstrId = RecupererID() : Environment.ExitCode = If(SynchronisationSEM(), 0, 1)
             Case "RELEVES" : RelevesGestionFichiersExtraits(False) : RelevesIntegrationImpayes(False) : GenerationDesSoldes()
             Case "SEPAMAIL" : RelevesGestionFichiersSEPAmail(False)
         End Select

@@ -367,6 +367,12 @@ Partial Public Module Releve
                 ' i is the zero-based missive index shown in the error messages.
                 i = i + 1
 
+                ' Un acquittement n'a pas de message à contrôler : il est rapproché à l'intégration
+                If msv.sepamail_missive_001.MsvTyp = smr.MissiveType.Acknowledgement OrElse msv.sepamail_missive_001.MsvTyp = smr.MissiveType.Acquittement Then
+                    etat = True
+                    Continue For
+                End If
+
                 Dim nbrReport As Integer = 0
                 Dim nbrRequest As Integer = 0
                 ' The type of the first missive sets the type and label for the whole file, and

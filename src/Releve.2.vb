@@ -349,9 +349,10 @@ Partial Public Module Releve
                 '20/01/2020 EVO GESTION NoRelevés "SI SMR EST BON ALORS ON EXPORTE CONCERNANT LE PSR"
                 Dim aux_NomFichier As String = NomFichier.FullName
                 ' Reached by every file not taken above, including files of other extensions and
-                ' SEPAmail files already loaded. Each one is tested as a payment status report.
+                ' SEPAmail files already loaded. Each one not yet integrated is tested as a payment
+                ' status report.
                 Dim AuxTableauDesChampsEnErreur As DataTable = Nothing
-                Dim smrOK As Boolean = General.IsPSRProtocolaireSEPAmail(aux_NomFichier, auxExtDat, AuxTableauDesChampsEnErreur)
+                Dim smrOK As Boolean = IsFichierDejaIntegre(aux_NomFichier) Is Nothing AndAlso General.IsPSRProtocolaireSEPAmail(aux_NomFichier, auxExtDat, AuxTableauDesChampsEnErreur)
 
                 If smrOK Then
                     RelevesIntegrationSMR_PSR(NomFichier.FullName, auxExtDat, lstRapportFormate)
@@ -365,6 +366,7 @@ Partial Public Module Releve
                                 sw.WriteLine(RapportSMR)
                             Next
                         End Using
+                        lstRapportFormate.Clear()
                     End If
                 End If
                 '20/01/2020 EVO GESTION NoRelevés 

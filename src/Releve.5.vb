@@ -157,13 +157,15 @@ Partial Public Module Releve
             End If
 
             ' The formatted report is appended to log\RapportFormate.txt under the application
-            ' folder. This also runs when docSMR is Nothing.
+            ' folder, then emptied so the next file does not write it again. This also runs when
+            ' docSMR is Nothing.
             If lstRapportFormate.Count > 0 Then
                 Using swFichier As New IO.StreamWriter(My.Application.Info.DirectoryPath & "\log\RapportFormate.txt", True)
                     For Each strLigne As String In lstRapportFormate
                         swFichier.WriteLine(strLigne)
                     Next
                 End Using
+                lstRapportFormate.Clear()
             End If
         Catch ex As Exception
             ' Any exception fails the whole file. The message includes the stack trace, and

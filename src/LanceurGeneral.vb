@@ -461,6 +461,8 @@ Module LanceurGeneral
         Select Case strModuleALancer
             Case "STATISTIQUES" : gCurrentStatistic = New StatisticClient : gCurrentStatistic.Load() : UploadStatistic()
             Case "ZALVINIA" : gstrId = RecupererID() : Environment.ExitCode = If(SynchronisationSEM(), 0, 1)
+            Case "RELEVES" : RelevesGestionFichiersExtraits(False) : RelevesIntegrationImpayes(False) : GenerationDesSoldes()
+            Case "SEPAMAIL" : RelevesGestionFichiersSEPAmail(False)
         End Select
     End Sub
 

@@ -28,7 +28,7 @@ Partial Public Module Releve
         Dim cnect As SqlClient.SqlConnection = Nothing
         ' The connection and transaction exist only for a SQL Server base. Otherwise cnect and tr
         ' stay Nothing and are passed as Nothing to the per-account import.
-        If IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD) Then
+        If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD) Then
             cnect = New SqlClient.SqlConnection(gstrConnectionString)
             cnect.Open()
             cnect.ChangeDatabase("SE_RELW")
@@ -366,6 +366,12 @@ Partial Public Module Releve
 
                 ' i is the zero-based missive index shown in the error messages.
                 i = i + 1
+
+                ' Un acquittement n'a pas de message à contrôler : il est rapproché à l'intégration
+                If msv.sepamail_missive_001.MsvTyp = smr.MissiveType.Acknowledgement OrElse msv.sepamail_missive_001.MsvTyp = smr.MissiveType.Acquittement Then
+                    etat = True
+                    Continue For
+                End If
 
                 Dim nbrReport As Integer = 0
                 Dim nbrRequest As Integer = 0

@@ -219,7 +219,7 @@ Partial Public Module Releve
                UCase(NomFichier.Extension) = ".942" Then
 
                 'verification si fichier déja integré
-                Dim rtblnfoResultat As DataTable = IsFichierDejaIntegre(NomFichier.FullName)
+                Dim rtblnfoResultat As DataRow = IsFichierDejaIntegre(NomFichier.FullName)
                 If rtblnfoResultat Is Nothing Then
 
                     blnAuMoinsUneIntegration = True
@@ -264,6 +264,8 @@ Partial Public Module Releve
                             blnChargementOK = False
                         End If
 
+                    Else
+                        AddEntreeErreurIntegration(strValidite)
                     End If
                 End If
             End If
@@ -332,6 +334,8 @@ Partial Public Module Releve
                         General.AddErreurSev2ToLog(_MsgRetour)
                         blnChargementOK = False
                     End If
+                Else
+                    AddEntreeErreurIntegration(strValidite)
                 End If
 
                 'Bug 4505
@@ -345,9 +349,10 @@ Partial Public Module Releve
                 '20/01/2020 EVO GESTION NoRelevés "SI SMR EST BON ALORS ON EXPORTE CONCERNANT LE PSR"
                 Dim aux_NomFichier As String = NomFichier.FullName
                 ' Reached by every file not taken above, including files of other extensions and
-                ' SEPAmail files already loaded. Each one is tested as a payment status report.
+                ' SEPAmail files already loaded. Each one not yet integrated is tested as a payment
+                ' status report.
                 Dim AuxTableauDesChampsEnErreur As DataTable = Nothing
-                Dim smrOK As Boolean = General.IsPSRProtocolaireSEPAmail(aux_NomFichier, auxExtDat, AuxTableauDesChampsEnErreur)
+                Dim smrOK As Boolean = IsFichierDejaIntegre(aux_NomFichier) Is Nothing AndAlso General.IsPSRProtocolaireSEPAmail(aux_NomFichier, auxExtDat, AuxTableauDesChampsEnErreur)
 
                 If smrOK Then
                     RelevesIntegrationSMR_PSR(NomFichier.FullName, auxExtDat, lstRapportFormate)
@@ -361,6 +366,7 @@ Partial Public Module Releve
                                 sw.WriteLine(RapportSMR)
                             Next
                         End Using
+                        lstRapportFormate.Clear()
                     End If
                 End If
                 '20/01/2020 EVO GESTION NoRelevés 

@@ -119,12 +119,11 @@ Partial Public Module Releve
                             End If
 
                         ' Acknowledgements are always processed; blnIntegrerSmr_ACK only
-                        ' controls the summary lines. The module field strFilePath is passed
-                        ' here, not strFichier.
+                        ' controls the summary lines.
                         Case "Acknowledgement"
                             'Rapprochement systématique
                             Dim strMessageErreurSMR_ACk As String = String.Empty
-                            If Not RelevesIntegrationSMR_ACK(docSMR, msv, intNbSMR_ACK_Rapproches, strMessageErreurSMR_ACk, strFilePath) Then
+                            If Not RelevesIntegrationSMR_ACK(docSMR, msv, intNbSMR_ACK_Rapproches, strMessageErreurSMR_ACk, strFichier) Then
                                 lstMessagesCourant.Add("Erreur lors de l'intégration de missive SEPAmail Acknowledgement : " & strMessageErreurSMR_ACk)
                             End If
 
@@ -158,13 +157,15 @@ Partial Public Module Releve
             End If
 
             ' The formatted report is appended to log\RapportFormate.txt under the application
-            ' folder. This also runs when docSMR is Nothing.
+            ' folder, then emptied so the next file does not write it again. This also runs when
+            ' docSMR is Nothing.
             If lstRapportFormate.Count > 0 Then
                 Using swFichier As New IO.StreamWriter(My.Application.Info.DirectoryPath & "\log\RapportFormate.txt", True)
                     For Each strLigne As String In lstRapportFormate
                         swFichier.WriteLine(strLigne)
                     Next
                 End Using
+                lstRapportFormate.Clear()
             End If
         Catch ex As Exception
             ' Any exception fails the whole file. The message includes the stack trace, and

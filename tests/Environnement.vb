@@ -50,7 +50,7 @@ Public Module Environnement
         Alerte1.gblnNoErrorOrWarningMessageBox = True
         Alerte1.gblnWriteMessageErrorOrWarningInLogZalvinia = True
         EcrireConfiguration()
-        LanceurGeneral.gstrNomUtilisateurProfilEnCours = "_DEFAULT_"
+        General.gstrNomUtilisateurProfilEnCours = "_DEFAULT_"
         SQLHelper.GetParametresSQLServer(Nothing)
         Assert.True(GestionFichierXML.ComparerHashingConfigXMLSe(False))
         Assert.True(LanceurGeneral.LanceurGeneralMainZALVINIA(Nothing))

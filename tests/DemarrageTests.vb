@@ -11,4 +11,12 @@ Public Class DemarrageTests
         Assert.Contains("Le numéro de série est erroné", strRapport)
     End Sub
 
+    <Fact>
+    Public Sub DerriereLeNumeroDeSerieLeDemarrageAmeneLesBasesASaVersion()
+        Demarrer()
+        Assert.True(BaseDeDonnees.IsFullSQL())
+        Assert.Equal(6, MiseAJourBases.RecupererNumVersion(AccesModules.ListeModule.ModuleSociete.BDD(), Nothing, Nothing))
+        Assert.Equal(10, MiseAJourBases.RecupererNumVersion(AccesModules.ListeModule.ModuleSEPADebitDirect.BDD(), Nothing, Nothing))
+    End Sub
+
 End Class

@@ -10,11 +10,13 @@ Imports System.Windows.Forms
 Public Module Environnement
 
     Public ReadOnly Dossier As String = Path.GetDirectoryName(GetType(General).Assembly.Location)
-    Public ReadOnly DossierDonnees As String = Path.Combine(Dossier, "donnees")
-    Public ReadOnly DossierRemises As String = Path.Combine(Dossier, "remises")
-    Public ReadOnly DossierAfb As String = Path.Combine(Dossier, "afb")
     Public ReadOnly PortSql As String = If(Environment.GetEnvironmentVariable("SOLDELIA_SQL_PORT"), "14330")
     Public ReadOnly PortWeb As String = If(Environment.GetEnvironmentVariable("SOLDELIA_WEB_PORT"), "18080")
+    ''' <summary>Le code compare et ouvre les dossiers du profil en majuscules, et Mono ne replie pas la casse.</summary>
+    Public ReadOnly Racine As String = "/SOLDELIA_" & PortSql
+    Public ReadOnly DossierDonnees As String = Path.Combine(Racine, "DONNEES")
+    Public ReadOnly DossierRemises As String = Path.Combine(Racine, "REMISES")
+    Public ReadOnly DossierAfb As String = Path.Combine(Racine, "AFB")
     Public Const NUM_SERIE_FAUX As String = "SE-TEST-XX"
     Private blnDemarre As Boolean
 
@@ -64,7 +66,8 @@ Public Module Environnement
         Dim lngAvant = If(File.Exists(strRapport), New FileInfo(strRapport).Length, 0)
         action()
         If Not File.Exists(strRapport) Then Return ""
-        Return File.ReadAllText(strRapport).Substring(CInt(lngAvant))
+        Dim bt = File.ReadAllBytes(strRapport)
+        Return Text.Encoding.UTF8.GetString(bt, CInt(lngAvant), bt.Length - CInt(lngAvant))
     End Function
 
 End Module

@@ -172,8 +172,6 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDD.BPEURO
                     If Not NeedToBeOpen(objConnBPEURO, strModule) Then Exit Sub
                     strNomFichier = "SE_Bpeuro.accdb"
-                    ' Sans le fichier, l'ouverture échoue avant toute connexion OleDb (sous Mono, un objet OleDb arrête le programme)
-                    If Not File.Exists(Path.Combine(My.Application.Info.DirectoryPath, strNomFichier)) Then Throw New FileNotFoundException(strNomFichier)
                     strConnexion = "Provider=Microsoft.ACE.OLEDB.12.0;user id=admin;Data Source=" _
                                     & Path.Combine(My.Application.Info.DirectoryPath, strNomFichier) & ";Mode=" & ADODB.ConnectModeEnum.adModeRead & ";Persist Security Info=False"
                     objConnBPEURO = New OleDbConnection(strConnexion)

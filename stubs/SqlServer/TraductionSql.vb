@@ -58,7 +58,7 @@ Public Module TraductionSql
                                                                  litteraux.Add("'" & NormaliserDate(l.Substring(1, l.Length - 2)) & "'")
                                                                  Return ChrW(1) & (litteraux.Count - 1) & ChrW(2)
                                                              End Function)
-        s = Regex.Replace(s, "\[?\bdbo\]?\.", "", Opt)
+        s = Regex.Replace(s, "(?:\[?\b\w+\]?\.)?\[?\bdbo\]?\.", "", Opt) ' base.dbo.table : la base de la connexion
         s = Regex.Replace(s, "\bSCOPE_IDENTITY\s*\(\s*\)|@@IDENTITY\b", "NULLIF(last_insert_rowid(), 0)", Opt)
         s = Regex.Replace(s, "\bDATEDIFF\s*\(\s*(\w+)\s*,", "DATEDIFF('$1',", Opt)
         s = Regex.Replace(s, "\bLEFT\s*\(", "TSQL_LEFT(", Opt)
@@ -166,8 +166,11 @@ Public Module TraductionSql
         Return d.ToString("yyyy-MM-dd HH:mm:ss.fff", Inv).TrimEnd("0"c).TrimEnd("."c)
     End Function
 
-    ''' <summary>Une date ISO écrite avec T ('2019-06-01T00:00:00') prend la forme gardée ; toute autre chaîne reste telle quelle.</summary>
+    ''' <summary>Une date ISO écrite avec T ('2019-06-01T00:00:00'), ou jour/mois/année avec l'heure ('01/06/2019 00:00:00', DATEFORMAT dmy
+    ''' d'une connexion en français), prend la forme gardée ; toute autre chaîne reste telle quelle.</summary>
     Public Function NormaliserDate(ByVal s As String) As String
+        Dim j = Regex.Match(s, "^(\d\d)/(\d\d)/(\d{4}) (\d\d:\d\d:\d\d)$")
+        If j.Success Then Return j.Groups(3).Value & "-" & j.Groups(2).Value & "-" & j.Groups(1).Value & " " & j.Groups(4).Value
         Dim m = Regex.Match(s, "^(\d{4}-\d\d-\d\d)T(\d\d:\d\d(?::\d\d)?)(\.\d+)?$")
         If Not m.Success Then Return s
         Return m.Groups(1).Value & " " & m.Groups(2).Value & (m.Groups(3).Value & "0").TrimEnd("0"c).TrimEnd("."c)

@@ -122,6 +122,7 @@ Partial Public Module Releve
                         ' controls the summary lines.
                         Case "Acknowledgement"
                             'Rapprochement systématique
+                            intNbSMR_ACKTotal += 1
                             Dim strMessageErreurSMR_ACk As String = String.Empty
                             If Not RelevesIntegrationSMR_ACK(docSMR, msv, intNbSMR_ACK_Rapproches, strMessageErreurSMR_ACk, strFichier) Then
                                 lstMessagesCourant.Add("Erreur lors de l'intégration de missive SEPAmail Acknowledgement : " & strMessageErreurSMR_ACk)

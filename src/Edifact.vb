@@ -131,10 +131,10 @@ Public Module Edifact
 
                         Case "NAD"
                             Select Case strLigneOp(1)
-                                Case "BE"
+                                Case "OY"
                                     ' The name is taken from the fifth element, index 4.
                                     drow("RAISON_SOCIALE") = strLigneOp(4)
-                                Case "OY"
+                                Case "BE"
                                     drow("NOM_OPERANT") = strLigneOp(4)
                             End Select
                     End Select

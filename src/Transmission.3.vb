@@ -393,6 +393,8 @@ Partial Public Module Transmission
 
         ' This is the same pass for pain.001.001.03 credit transfers. Here the identifiers sit in
         ' the first Othr entry, and each party is filtered only when its Specified flag is set.
+        ' A party's PrvtId is tested on its field: reading OrgId or PrvtId creates that element and
+        ' would write both choices of the party back.
         If General.isValidFichierXML(fichSource, "pain.001.001.03.xsd") Then
             Dim LEnregistrement As CLSContenuFichier = New CLSContenuFichier
             Dim StrCodeEnregistrement As String = ""
@@ -419,7 +421,7 @@ Partial Public Module Transmission
                     If Not PaymentInstructionInformation.UltmtDbtr Is Nothing Then
                         If PaymentInstructionInformation.UltmtDbtr.objIdpecified Then
                             If Not PaymentInstructionInformation.UltmtDbtr.Id Is Nothing Then
-                                If Not PaymentInstructionInformation.UltmtDbtr.Id.OrgId Is Nothing Then
+                                If Not PaymentInstructionInformation.UltmtDbtr.Id.Obj_PrvtId Is Nothing Then
                                     If Not PaymentInstructionInformation.UltmtDbtr.Id.PrvtId.OthrCollection Is Nothing Then
                                         If PaymentInstructionInformation.UltmtDbtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                             ' Only the first Othr entry is filtered. A missing or
@@ -441,7 +443,7 @@ Partial Public Module Transmission
                 If Not PaymentInstructionInformation.Dbtr Is Nothing Then
                     If PaymentInstructionInformation.Dbtr.objIdpecified Then
                         If Not PaymentInstructionInformation.Dbtr.Id Is Nothing Then
-                            If Not PaymentInstructionInformation.Dbtr.Id.OrgId Is Nothing Then
+                            If Not PaymentInstructionInformation.Dbtr.Id.Obj_PrvtId Is Nothing Then
                                 If Not PaymentInstructionInformation.Dbtr.Id.PrvtId.OthrCollection Is Nothing Then
                                     If PaymentInstructionInformation.Dbtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                         If Not String.IsNullOrEmpty(PaymentInstructionInformation.Dbtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -468,7 +470,7 @@ Partial Public Module Transmission
                         If Not CreditTransferTransactionInformation10.UltmtDbtr Is Nothing Then
                             If CreditTransferTransactionInformation10.UltmtDbtr.objIdpecified Then
                                 If Not CreditTransferTransactionInformation10.UltmtDbtr.Id Is Nothing Then
-                                    If Not CreditTransferTransactionInformation10.UltmtDbtr.Id.OrgId Is Nothing Then
+                                    If Not CreditTransferTransactionInformation10.UltmtDbtr.Id.Obj_PrvtId Is Nothing Then
                                         If Not CreditTransferTransactionInformation10.UltmtDbtr.Id.PrvtId.OthrCollection Is Nothing Then
                                             If CreditTransferTransactionInformation10.UltmtDbtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                                 If Not String.IsNullOrEmpty(CreditTransferTransactionInformation10.UltmtDbtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -487,7 +489,7 @@ Partial Public Module Transmission
                         If Not CreditTransferTransactionInformation10.UltmtCdtr Is Nothing Then
                             If CreditTransferTransactionInformation10.UltmtCdtr.objIdpecified Then
                                 If Not CreditTransferTransactionInformation10.UltmtCdtr.Id Is Nothing Then
-                                    If Not CreditTransferTransactionInformation10.UltmtCdtr.Id.OrgId Is Nothing Then
+                                    If Not CreditTransferTransactionInformation10.UltmtCdtr.Id.Obj_PrvtId Is Nothing Then
                                         If Not CreditTransferTransactionInformation10.UltmtCdtr.Id.PrvtId.OthrCollection Is Nothing Then
                                             If CreditTransferTransactionInformation10.UltmtCdtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                                 If Not String.IsNullOrEmpty(CreditTransferTransactionInformation10.UltmtCdtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -504,7 +506,7 @@ Partial Public Module Transmission
                     If Not CreditTransferTransactionInformation10.Cdtr Is Nothing Then
                         If CreditTransferTransactionInformation10.Cdtr.objIdpecified Then
                             If Not CreditTransferTransactionInformation10.Cdtr.Id Is Nothing Then
-                                If Not CreditTransferTransactionInformation10.Cdtr.Id.OrgId Is Nothing Then
+                                If Not CreditTransferTransactionInformation10.Cdtr.Id.Obj_PrvtId Is Nothing Then
                                     If Not CreditTransferTransactionInformation10.Cdtr.Id.PrvtId.OthrCollection Is Nothing Then
                                         If CreditTransferTransactionInformation10.Cdtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                             If Not String.IsNullOrEmpty(CreditTransferTransactionInformation10.Cdtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -559,7 +561,7 @@ Partial Public Module Transmission
                     If Not PaymentInstructionInformation4.UltmtCdtr Is Nothing Then
                         If PaymentInstructionInformation4.UltmtCdtr.blnp6cIdSpecified Then
                             If Not PaymentInstructionInformation4.UltmtCdtr.Id Is Nothing Then
-                                If Not PaymentInstructionInformation4.UltmtCdtr.Id.OrgId Is Nothing Then
+                                If Not PaymentInstructionInformation4.UltmtCdtr.Id.Obj_PrvtId Is Nothing Then
                                     If Not PaymentInstructionInformation4.UltmtCdtr.Id.PrvtId.OthrCollection Is Nothing Then
                                         If PaymentInstructionInformation4.UltmtCdtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                             If Not String.IsNullOrEmpty(PaymentInstructionInformation4.UltmtCdtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -576,7 +578,7 @@ Partial Public Module Transmission
 
                 If Not PaymentInstructionInformation4.Cdtr Is Nothing Then
                     If PaymentInstructionInformation4.Cdtr.blnp6cIdSpecified Then
-                        If Not PaymentInstructionInformation4.Cdtr.Id.OrgId Is Nothing Then
+                        If Not PaymentInstructionInformation4.Cdtr.Id.Obj_PrvtId Is Nothing Then
 
                             If Not PaymentInstructionInformation4.Cdtr.Id.PrvtId.OthrCollection Is Nothing Then
                                 If PaymentInstructionInformation4.Cdtr.Id.PrvtId.OthrCollection.Count > 0 Then
@@ -601,7 +603,7 @@ Partial Public Module Transmission
                         If Not DirectDebitTransactionInformation9.UltmtDbtr Is Nothing Then
                             If DirectDebitTransactionInformation9.UltmtDbtr.blnp6cIdSpecified Then
                                 If Not DirectDebitTransactionInformation9.UltmtDbtr.Id Is Nothing Then
-                                    If Not DirectDebitTransactionInformation9.UltmtDbtr.Id.OrgId Is Nothing Then
+                                    If Not DirectDebitTransactionInformation9.UltmtDbtr.Id.Obj_PrvtId Is Nothing Then
                                         If Not DirectDebitTransactionInformation9.UltmtDbtr.Id.PrvtId.OthrCollection Is Nothing Then
                                             If DirectDebitTransactionInformation9.UltmtDbtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                                 If Not String.IsNullOrEmpty(DirectDebitTransactionInformation9.UltmtDbtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -620,7 +622,7 @@ Partial Public Module Transmission
                         If Not DirectDebitTransactionInformation9.UltmtCdtr Is Nothing Then
                             If DirectDebitTransactionInformation9.UltmtCdtr.blnp6cIdSpecified Then
                                 If Not DirectDebitTransactionInformation9.UltmtCdtr.Id Is Nothing Then
-                                    If Not DirectDebitTransactionInformation9.UltmtCdtr.Id.OrgId Is Nothing Then
+                                    If Not DirectDebitTransactionInformation9.UltmtCdtr.Id.Obj_PrvtId Is Nothing Then
                                         If Not DirectDebitTransactionInformation9.UltmtCdtr.Id.PrvtId.OthrCollection Is Nothing Then
                                             If DirectDebitTransactionInformation9.UltmtCdtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                                 If Not String.IsNullOrEmpty(DirectDebitTransactionInformation9.UltmtCdtr.Id.PrvtId.OthrCollection(0).Id) Then
@@ -638,7 +640,7 @@ Partial Public Module Transmission
                     If Not DirectDebitTransactionInformation9.Dbtr Is Nothing Then
                         If DirectDebitTransactionInformation9.Dbtr.blnp6cIdSpecified Then
                             If Not DirectDebitTransactionInformation9.Dbtr.Id Is Nothing Then
-                                If Not DirectDebitTransactionInformation9.Dbtr.Id.OrgId Is Nothing Then
+                                If Not DirectDebitTransactionInformation9.Dbtr.Id.Obj_PrvtId Is Nothing Then
                                     If Not DirectDebitTransactionInformation9.Dbtr.Id.PrvtId.OthrCollection Is Nothing Then
                                         If DirectDebitTransactionInformation9.Dbtr.Id.PrvtId.OthrCollection.Count > 0 Then
                                             If Not String.IsNullOrEmpty(DirectDebitTransactionInformation9.Dbtr.Id.PrvtId.OthrCollection(0).Id) Then

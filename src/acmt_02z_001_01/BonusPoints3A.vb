@@ -363,13 +363,13 @@ Namespace acmt_02z_001_01
 	''' Specified the date when parties of the instruction have signed with the creditor bank.
 	'''</summary>
 		
-		<System.Xml.Serialization.XmlElement(Type:=GetType(Date), ElementName:="DtOfSgntr", IsNullable:=False, Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="urn:iso:std:iso:20022:tech:xsd:acmt.02z.001.01:Report"), System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
+		<System.Xml.Serialization.XmlElement(Type:=GetType(Date), ElementName:="DtOfSgntr", IsNullable:=False, DataType:="date", Form:=System.Xml.Schema.XmlSchemaForm.Qualified, [Namespace]:="urn:iso:std:iso:20022:tech:xsd:acmt.02z.001.01:Report"), System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
 		Public __DtOfSgntr As Date
 		
 		''' <summary>
 		''' The serialized field is a Date with no Specified flag, so it is always written. Left
-		''' unset, it goes out as Date.MinValue. No DataType is given, so it is written in dateTime
-		''' form with the time included.
+		''' unset, it goes out as Date.MinValue. DataType "date" writes it as an ISO date, without
+		''' the time of day.
 		''' </summary>
 		<System.Xml.Serialization.XmlIgnore()>  _
 		Public Property DtOfSgntr() As Date

@@ -388,9 +388,9 @@ Module LanceurGeneral
                         'Gestion d'erreur de la présence de la table SECURITE
                         GestionSecuriteConfigXML(GestionSecuriteConfigXMLAction.SupprimerLeHashEtRemplacer, strNouveauHash)
                     ElseIf dtRet.Rows.Count = 1 Then
-                        ' A mismatch between ConfigXMLSe.CLE and the stored SECU_HASH returns
-                        ' False.
-                        If Not ConfigXMLSe.CLE = CStr(dtRet.Rows(0).Item("SECU_HASH")) Then
+                        ' A mismatch between the hash of the file and the stored SECU_HASH
+                        ' returns False.
+                        If Not strNouveauHash = CStr(dtRet.Rows(0).Item("SECU_HASH")) Then
                             Return False
                         End If
                     End If

@@ -1130,7 +1130,7 @@ Public Class SQLHelper
                         If Not String.IsNullOrEmpty(General.DeCrypter(GestionFichierXML.ConfigXMLSe.PROFILSCollection(GestionFichierXML.ConfigXMLSe.RecupIndexProfils("_DEFAULT_")).SQL_SERVER_CONNECTION_STRING)) Then
                             ConnectionString = General.DeCrypter(GestionFichierXML.ConfigXMLSe.PROFILSCollection(GestionFichierXML.ConfigXMLSe.RecupIndexProfils("_DEFAULT_")).SQL_SERVER_CONNECTION_STRING)
                             If Not String.IsNullOrEmpty(GestionFichierXML.ConfigXMLSe.PROFILSCollection(GestionFichierXML.ConfigXMLSe.RecupIndexProfils("_DEFAULT_")).SQL_SERVER_LISTE_BDD) Then
-                                ListeBdd = General.DeCrypter(GestionFichierXML.ConfigXMLSe.PROFILSCollection(GestionFichierXML.ConfigXMLSe.RecupIndexProfils("_DEFAULT_")).SQL_SERVER_LISTE_BDD)
+                                ListeBdd = General.DeCrypter(GestionFichierXML.ConfigXMLSe.PROFILSCollection(GestionFichierXML.ConfigXMLSe.RecupIndexProfils("_DEFAULT_")).SQL_SERVER_LISTE_BDD).ToUpper
                             End If
                         End If
                     End If
@@ -1139,8 +1139,7 @@ Public Class SQLHelper
                         ConnectionString = General.DeCrypter(profil.SQL_SERVER_CONNECTION_STRING)
                     End If
                     If Not String.IsNullOrEmpty(profil.SQL_SERVER_LISTE_BDD) Then
-                        ' Lists from a profile or the ini are uppercased, while the _DEFAULT_ list
-                        ' is kept as decrypted.
+                        ' Lists from a profile, the _DEFAULT_ profile or the ini are uppercased.
                         ListeBdd = General.DeCrypter(profil.SQL_SERVER_LISTE_BDD).ToUpper
                     End If
                 End If

@@ -489,9 +489,9 @@ Public Module GestionDesFichiersIni
 
     Public Function GestionFichiersIniCreerFichierINIBPeuro() As Boolean
 
-        ' Writes into BPEuro.ini beside the executable. Listed keys are overwritten and other
+        ' Writes into RalreRex.ini beside the executable. Listed keys are overwritten and other
         ' keys are kept.
-        Dim StrCheminFichierINI As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "BPEuro.ini")
+        Dim StrCheminFichierINI As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "RalreRex.ini")
         Dim objFichierIni As New GestionDesFichiersIni.GestionFichierIni(StrCheminFichierINI)
         Dim Numero As Integer = 0
 

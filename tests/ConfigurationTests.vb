@@ -105,6 +105,8 @@ Public Class ConfigurationTests
         ' BPEuro.ini du poste : les clés manquantes, vides ou périmées prennent leur valeur par défaut, les autres restent
         Dim strBPEuro = Path.Combine(Dossier, "BPEuro.ini")
         Dim strAvant = File.ReadAllText(strBPEuro)
+        Dim strRalreRex = Path.Combine(Dossier, "RalreRex.ini")
+        Dim strRalreRexAvant = File.ReadAllText(strRalreRex)
         Try
             File.WriteAllText(strBPEuro, "[GENERAL]" & vbCrLf & "Historique=" & vbCrLf & "Tooltip=False" & vbCrLf & "ActiverRFT=1" & vbCrLf &
                               "[Virements Internationaux]" & vbCrLf & "CodeEco=090" & vbCrLf)
@@ -117,15 +119,17 @@ Public Class ConfigurationTests
             Assert.Equal(CStr(General.VERSION_MAJ), bpeuro.LireINI("GENERAL", "NumVersion"))
             Assert.Equal("06/01/2009", bpeuro.LireINI("SCT", "DateActivationUltimate"))
 
-            ' création des valeurs de BPEuro.ini : les clés de la liste sont écrites, les autres restent
-            File.WriteAllText(strBPEuro, "[SQL]" & vbCrLf & "Login=soldelia" & vbCrLf & "[GENERAL]" & vbCrLf & "Historique=120" & vbCrLf)
+            ' création des valeurs par défaut (écrites dans RalreRex.ini) : les clés de la liste sont écrites, les autres restent
+            File.WriteAllText(strRalreRex, "[Internet]" & vbCrLf & "ServeurWeb=http://127.0.0.1" & vbCrLf & "[GENERAL]" & vbCrLf & "Historique=120" & vbCrLf)
             Assert.True(GestionDesFichiersIni.GestionFichiersIniCreerFichierINIBPeuro())
-            Assert.Equal("soldelia", bpeuro.LireINI("SQL", "Login"))
-            Assert.Equal("999", bpeuro.LireINI("GENERAL", "Historique"))
-            Assert.Equal(Path.Combine(Dossier, "Turbo_Teletransmission.exe"), bpeuro.LireINI("GENERAL", "ETEBAC"))
-            Assert.Equal("0,240", bpeuro.LireINI("Releves", "TypeFichierAutres"))
+            Dim ralrerex As New GestionDesFichiersIni.GestionFichierIni(strRalreRex)
+            Assert.Equal("http://127.0.0.1", ralrerex.LireINI("Internet", "ServeurWeb"))
+            Assert.Equal("999", ralrerex.LireINI("GENERAL", "Historique"))
+            Assert.Equal(Path.Combine(Dossier, "Turbo_Teletransmission.exe"), ralrerex.LireINI("GENERAL", "ETEBAC"))
+            Assert.Equal("0,240", ralrerex.LireINI("Releves", "TypeFichierAutres"))
         Finally
             File.WriteAllText(strBPEuro, strAvant)
+            File.WriteAllText(strRalreRex, strRalreRexAvant)
         End Try
     End Sub
 

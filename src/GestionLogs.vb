@@ -314,8 +314,9 @@ Public Module GestionLogs
                     lstParams.Add(New SqlClient.SqlParameter("@PROFIL", strNomEnregistrement))
                     lstParams.Add(New SqlClient.SqlParameter("@MODULE_ACTION", strModule))
                     lstParams.Add(New SqlClient.SqlParameter("@CODE_ACTION", CInt(cdAction)) With {.DbType = DbType.Int32})
-                    lstParams.Add(New SqlClient.SqlParameter("@LIBELLE_ACTION", strLibelleAction))
-                    lstParams.Add(New SqlClient.SqlParameter("@FICHIER_ACTION", strFichierAction))
+                    ' A parameter takes the text as it is: the quotes doubled above are for the Access literal.
+                    lstParams.Add(New SqlClient.SqlParameter("@LIBELLE_ACTION", strLibelleAction.Replace("''", "'")))
+                    lstParams.Add(New SqlClient.SqlParameter("@FICHIER_ACTION", strFichierAction.Replace("''", "'")))
                     lstParams.Add(New SqlClient.SqlParameter("@TYPE_ELEMENT", CInt(tpElement)) With {.DbType = DbType.Int32})
                     lstParams.Add(New SqlClient.SqlParameter("@NOM_MACHINE", SystemInformation.ComputerName))
                     Dim strHashFichierIn = ""

@@ -289,6 +289,8 @@ Partial Public Module ZALVINIA
                             _strDateChampsSolde = "ECR_DATEOPE"
                     End Select
                     Dim DateDernierMouvementImporte As DateTime = DateTime.MinValue
+                    ' Littéral de date de la base des relevés : SQL Server ou Access
+                    Dim FormaterDateReleve = Function(dt As Date) If(SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD), General.SQLFormaterDate(dt), General.FormaterDate(dt, False))
                     If _blnRelevePlus1Jour Then
 
                         Dim dtrMax As DataRow = BaseDeDonnees.RecupererDonneesDataRow("SELECT MAX(" & _strDateChampsSolde & ") FROM ECRITURE WHERE DOS_CODE = " & Dos_Code, ListeModule.ModuleReleve.BDD, Nothing, True, -1, Nothing, Nothing)
@@ -301,7 +303,7 @@ Partial Public Module ZALVINIA
                             DateDernierMouvementImporte = Now.Date
                         End If
 
-                        Dim drSolde As DataRow = BaseDeDonnees.RecupererDonneesDataRow("SELECT " & _strTableSolde & " FROM TRESO_GENERALE WHERE DOS_CODE = " & Dos_Code & " AND DATE_COMPTABLE = " & General.FormaterDate(DateDernierMouvementImporte.AddDays(1), False), ListeModule.ModuleReleve.BDD, Nothing, True, -1, Nothing, Nothing)
+                        Dim drSolde As DataRow = BaseDeDonnees.RecupererDonneesDataRow("SELECT " & _strTableSolde & " FROM TRESO_GENERALE WHERE DOS_CODE = " & Dos_Code & " AND DATE_COMPTABLE = " & FormaterDateReleve(DateDernierMouvementImporte.AddDays(1)), ListeModule.ModuleReleve.BDD, Nothing, True, -1, Nothing, Nothing)
                         If drSolde IsNot Nothing Then
 
                             Solde = General.TransformeCDec(drSolde.Item(_strTableSolde), 0D)
@@ -326,7 +328,7 @@ Partial Public Module ZALVINIA
                     If gblnEcritureDernierReleveUniquement Then
                         dtsEcrituresQuery = BaseDeDonnees.RecupererDonneesBase("SELECT TOP " & CStr(gintNbEcrituresReleveMax * 10) & " * FROM ECRITURE WHERE REL_NUM = " & dtrRelevesQuery.Item("REL_NUM").ToString & " AND (ECR_PREV = 0 OR ECR_PREV IS NULL) ORDER BY ECR_NUM DESC", ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
                     Else
-                        dtsEcrituresQuery = BaseDeDonnees.RecupererDonneesBase("SELECT TOP " & CStr(gintNbEcrituresReleveMax * 10) & " * FROM ECRITURE WHERE DOS_CODE = " & Dos_Code & " AND (ECR_PREV = 0 OR ECR_PREV IS NULL) " & If(_blnRelevePlus1Jour, " AND " & _strDateChampsSolde & " <= " & General.FormaterDate(DateDernierMouvementImporte, False), " AND ECR_DATEOPE <= " & General.FormaterDate(CDate(dtrRelevesQuery.Item("REL_DATE_FIN")), False)) & " ORDER BY ECR_NUM DESC", ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
+                        dtsEcrituresQuery = BaseDeDonnees.RecupererDonneesBase("SELECT TOP " & CStr(gintNbEcrituresReleveMax * 10) & " * FROM ECRITURE WHERE DOS_CODE = " & Dos_Code & " AND (ECR_PREV = 0 OR ECR_PREV IS NULL) " & If(_blnRelevePlus1Jour, " AND " & _strDateChampsSolde & " <= " & FormaterDateReleve(DateDernierMouvementImporte), " AND ECR_DATEOPE <= " & FormaterDateReleve(CDate(dtrRelevesQuery.Item("REL_DATE_FIN")))) & " ORDER BY ECR_NUM DESC", ListeModule.ModuleReleve.BDD, True, Nothing, -1, Nothing, Nothing)
                     End If
 
                     If dtsEcrituresQuery IsNot Nothing Then

@@ -359,6 +359,13 @@ Partial Public Module ZALVINIA
             Return False
         End If
 
+        Return TraiterReponseSynchronisationSEM(strZalviniaXml, strNewDateDeRef)
+    End Function
+
+    ''' <summary>
+    ''' Suite de SynchronisationSEM derrière la vérification d'authenticité de la réponse : état des smartphones et de la suite
+    ''' </summary>
+    Public Function TraiterReponseSynchronisationSEM(ByVal strZalviniaXml As Zalvinia_Xml, ByVal strNewDateDeRef As String) As Boolean
         Dim zalviniaResponse As ZalviniaResponse = strZalviniaXml.Messages(0).GetZalviniaResponse
         If zalviniaResponse Is Nothing Then
             Return (False)

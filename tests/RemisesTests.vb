@@ -19,16 +19,12 @@ Public Class RemisesTests
 
     ''' <summary>Copie un fichier d'essai dans le dossier de remises, sous un autre nom et modifié (paires avant, après).</summary>
     Private Shared Function Copier(ByVal nom As String, ByVal nomCible As String, ParamArray remplacements() As String) As String
-        Dim bt = File.ReadAllBytes(Path.Combine(Donnees, nom))
+        Dim strTexte = File.ReadAllText(Path.Combine(Donnees, nom))
+        For i = 0 To remplacements.Length - 1 Step 2
+            strTexte = strTexte.Replace(remplacements(i), remplacements(i + 1))
+        Next
         Dim strCible = Path.Combine(DossierRemises, nomCible)
-        If remplacements.Length > 0 Then
-            Dim strTexte = Text.Encoding.UTF8.GetString(bt)
-            For i = 0 To remplacements.Length - 1 Step 2
-                strTexte = strTexte.Replace(remplacements(i), remplacements(i + 1))
-            Next
-            bt = Text.Encoding.UTF8.GetBytes(strTexte)
-        End If
-        File.WriteAllBytes(strCible, bt)
+        File.WriteAllText(strCible, strTexte)
         Return strCible
     End Function
 
@@ -110,14 +106,14 @@ Public Class RemisesTests
             File.Delete(strIni)
         End Try
         ' SEPA : accents ôtés, barre oblique en fin d'identifiant corrigée, et la partie garde un seul de ses choix OrgId / PrvtId
-        Dim strSct = Copier("SCT_V3.XML", "FILTRE.XML", "<Dbtr><Nm>SOCIETE TEST</Nm>", "<Dbtr><Nm>SOCIÉTÉ TEST</Nm><Id><OrgId><Othr><Id>ORG1</Id></Othr></OrgId></Id>", "SCTV3-OP-1<", "SCTV3-OP-1/<")
-        Assert.True(Transmission.Filtrage_Fichier_SEPA(strSct))
-        Dim ns As XNamespace = "urn:iso:std:iso:20022:tech:xsd:pain.001.001.03"
-        Dim doc = XDocument.Load(strSct)
-        Assert.Equal("SOCIETE TEST", doc.Descendants(ns + "Dbtr").First.Element(ns + "Nm").Value)
-        Assert.Equal("SCTV3-OP-1.", doc.Descendants(ns + "EndToEndId").First.Value)
-        Assert.Equal({"OrgId"}, doc.Descendants(ns + "Dbtr").First.Element(ns + "Id").Elements.Select(Function(e) e.Name.LocalName))
-        Assert.StartsWith("SCT | 2x1250", Contenu(New CLSContenuFichier(strSct, True)))
+        For Each t In {"SCT_V3.XML;Dbtr;pain.001.001.03;SCTV3-OP-1;SCT | 2x1250", "SDD_V2.XML;Cdtr;pain.008.001.02;SDDV2-OP-1;SDD | 2x80"}.Select(Function(x) x.Split(";"c))
+            Dim strXml = Copier(t(0), "FILTRE_" & t(0), "<" & t(1) & "><Nm>SOCIETE TEST</Nm>", "<" & t(1) & "><Nm>SOCIÉTÉ TEST</Nm><Id><OrgId><Othr><Id>ORG1</Id></Othr></OrgId></Id>", t(3) & "<", t(3) & "/<")
+            Assert.True(Transmission.Filtrage_Fichier_SEPA(strXml))
+            Dim ns As XNamespace = "urn:iso:std:iso:20022:tech:xsd:" & t(2)
+            Dim xPartie = XDocument.Load(strXml).Descendants(ns + t(1)).First
+            Assert.Equal("SOCIETE TEST " & t(3) & ". OrgId", xPartie.Element(ns + "Nm").Value & " " & xPartie.Document.Descendants(ns + "EndToEndId").First.Value & " " & String.Join(" ", xPartie.Element(ns + "Id").Elements.Select(Function(e) e.Name.LocalName)))
+            Assert.StartsWith(t(4), Contenu(New CLSContenuFichier(strXml, True)))
+        Next
         ' Un CFONB coupé en lignes de 80 ou écrit d'un seul tenant est remis en enregistrements de sa longueur
         For Each n In {"VIR02.VIR", "VMO240.VMO"}
             Dim lignes = File.ReadAllLines(Path.Combine(Donnees, n))
@@ -205,7 +201,7 @@ Public Class RemisesTests
 
     <Fact>
     Public Sub LEnvoiPasseLesFichiersEnAttenteALaTeletransmission()
-        Dim f = Preparer("VIR02.VIR", "SCT_V3.XML")
+        Preparer("VIR02.VIR", "SCT_V3.XML")
         ' Le programme de télétransmission (stand-in construit à côté de SoldeLia.exe) est celui de BPEuro.ini [GENERAL] ETEBAC
         Call New GestionDesFichiersIni.GestionFichierIni(Path.Combine(Dossier, "BPEuro.ini")).EcrireINI("GENERAL", "ETEBAC", Path.Combine(Dossier, "Turbo_Teletransmission.exe"))
         ZALVINIA.LoadFilesWithoutSmartphones() ' les fichiers du dossier de remises listés pour le serveur de validation
@@ -291,9 +287,9 @@ Public Class RemisesTests
                      "Somme de contrôle incohérente. Montant indiqué : 1300,00     Montant calculé : 1250,00" & vbLf &
                      "Somme de contrôle incohérente. Montant indiqué : 90,00     Montant calculé : 80,00", String.Join(vbLf,
                      Commentaire("SCT_V2.XML", "<CtrlSum>350.75</CtrlSum>", "<CtrlSum>400.00</CtrlSum>"),
-                      Commentaire("SCT_V2.XML", "<NbOfTxs>2</NbOfTxs><CtrlSum>350.75", "<NbOfTxs>3</NbOfTxs><CtrlSum>350.75"),
-                      Commentaire("SCT_V3.XML", "<CtrlSum>1250.00</CtrlSum><InitgPty>", "<CtrlSum>1300.00</CtrlSum><InitgPty>"),
-                      Commentaire("SDD_V2.XML", "<CtrlSum>80.00</CtrlSum><InitgPty>", "<CtrlSum>90.00</CtrlSum><InitgPty>")))
+                     Commentaire("SCT_V2.XML", "<NbOfTxs>2</NbOfTxs><CtrlSum>350.75", "<NbOfTxs>3</NbOfTxs><CtrlSum>350.75"),
+                     Commentaire("SCT_V3.XML", "<CtrlSum>1250.00</CtrlSum><InitgPty>", "<CtrlSum>1300.00</CtrlSum><InitgPty>"),
+                     Commentaire("SDD_V2.XML", "<CtrlSum>80.00</CtrlSum><InitgPty>", "<CtrlSum>90.00</CtrlSum><InitgPty>")))
     End Sub
 
 End Class

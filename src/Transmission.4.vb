@@ -150,12 +150,12 @@ Partial Public Module Transmission
     Public Function TransmissionConversionFichier(ByVal Fic_source As String, ByVal Longueur As Integer) As Boolean
         Dim bln_Conforme As Boolean = True
         Dim objFicSource As StreamReader = Nothing
-        ' The destination lives in the log folder as the source file name plus ".tmp". Two sources
+        ' The destination lives in the Log folder as the source file name plus ".tmp". Two sources
         ' with the same name in different folders share this path.
-        Dim strFicDestination As String = Path.Combine(My.Application.Info.DirectoryPath, "log\") & Path.GetFileName(Fic_source) & ".tmp"
+        Dim strFicDestination As String = Path.Combine(My.Application.Info.DirectoryPath, "Log\") & Path.GetFileName(Fic_source) & ".tmp"
 
         ''on teste le répertoire de log, s'il n'existe pas on le créé
-        If Not Directory.Exists(Path.Combine(My.Application.Info.DirectoryPath, "log")) Then System.IO.Directory.CreateDirectory(Path.Combine(My.Application.Info.DirectoryPath, "log"))
+        If Not Directory.Exists(Path.Combine(My.Application.Info.DirectoryPath, "Log")) Then System.IO.Directory.CreateDirectory(Path.Combine(My.Application.Info.DirectoryPath, "Log"))
 
         'Lecture du fichier pour tester la longueur des lignes.
         Try
@@ -321,7 +321,7 @@ Partial Public Module Transmission
                 ' blocks instead of being read line by line.
                 If intCrLf = 0 OrElse intCrLf > Longueur + 1 Then
                     'Routine de conversion en accès direct d'un fichier CFONB mono-ligne ou ne terminant pas tous par le terminateur CRLF
-                    Dim strFichierTampon As String = Path.Combine(My.Application.Info.DirectoryPath, "log\") & Path.GetFileName(Fic_source) & "_ACCESDIRECT.tmp"
+                    Dim strFichierTampon As String = Path.Combine(My.Application.Info.DirectoryPath, "Log\") & Path.GetFileName(Fic_source) & "_ACCESDIRECT.tmp"
                     Dim srcFile As StreamReader = Nothing
                     Dim dstFile As StreamWriter = Nothing
 

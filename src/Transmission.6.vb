@@ -342,12 +342,12 @@ Partial Public Module Transmission
     Public Function Filtrage_Fichier(ByVal Fic_source As String) As Boolean
         Dim FileIn As System.IO.FileStream = Nothing
         Dim FileOut As System.IO.FileStream = Nothing
-        Dim fic_tmp As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
+        Dim fic_tmp As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
 
         Try
 
-            If Not System.IO.Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log")) Then
-                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log"))
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log")) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log"))
             End If
 
             ' The default is empty, so filtering is off unless the key is exactly "1".
@@ -442,12 +442,12 @@ Partial Public Module Transmission
     Public Function Filtrage_Fichier_SEPA(ByVal Fic_source As String) As Boolean
         Dim FileIn As System.IO.FileStream = Nothing
         Dim FileOut As System.IO.FileStream = Nothing
-        Dim fic_tmp As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
+        Dim fic_tmp As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
 
         Try
 
-            If Not System.IO.Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log")) Then
-                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log"))
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log")) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log"))
             End If
 
             ' The default is "1", so SEPA filtering is on unless the key says otherwise.

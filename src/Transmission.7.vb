@@ -27,10 +27,10 @@ Partial Public Module Transmission
             Dim bWriteFile As FileStream = Nothing
             Dim FicDest As String
 
-            FicDest = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
+            FicDest = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log\") & System.IO.Path.GetFileName(Fic_source) & ".tmp"
             Try
-                If Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log")) = False Then
-                    Call Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "log"))
+                If Directory.Exists(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log")) = False Then
+                    Call Directory.CreateDirectory(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Log"))
                 End If
 
                 ' A missing setting defaults to "1", so filtering is on unless the INI turns it
@@ -76,7 +76,7 @@ Partial Public Module Transmission
                 Call Ecrit_Log_Exception("Filtrage du fichier" & ex.Message)
                 If IsNothing(bReadFile) = False Then bReadFile.Close()
                 If IsNothing(bWriteFile) = False Then bWriteFile.Close()
-                ' Removes the partial copy so no stale .tmp is left behind in log.
+                ' Removes the partial copy so no stale .tmp is left behind in Log.
                 If File.Exists(FicDest) Then File.Delete(FicDest)
                 Return False
             End Try

@@ -59,6 +59,7 @@ Public Module TraductionSql
                                                                  Return ChrW(1) & (litteraux.Count - 1) & ChrW(2)
                                                              End Function)
         s = Regex.Replace(s, "(?:\[?\b\w+\]?\.)?\[?\bdbo\]?\.", "", Opt) ' base.dbo.table : la base de la connexion
+        s = Regex.Replace(s, "^\s*UPDATE\s+\[?(\w+)\]?\s+SET\b.*", Function(m) Regex.Replace(m.Value, "\[?\b" & m.Groups(1).Value & "\]?\.", "", Opt), Opt) ' SET TABLE.COLONNE =
         s = Regex.Replace(s, "\bSCOPE_IDENTITY\s*\(\s*\)|@@IDENTITY\b", "NULLIF(last_insert_rowid(), 0)", Opt)
         s = Regex.Replace(s, "\bDATEDIFF\s*\(\s*(\w+)\s*,", "DATEDIFF('$1',", Opt)
         s = Regex.Replace(s, "\bLEFT\s*\(", "TSQL_LEFT(", Opt)

@@ -59,12 +59,14 @@ Public Class RelevesTests
     <Fact>
     Public Sub LesAvisAcmtCorrigentLesDomiciliationsDesTiers()
         Deposer("acmt022.xml", "acmt02z.xml")
+        Dim d = Compte("FR7630003003000000000000105") ' compte émetteur de la société, comme le bénéficiaire du flux 5
         Dim dd = AccesModules.ListeModule.ModuleSEPADebitDirect.BDD(), ct = AccesModules.ListeModule.ModuleSEPACreditTransfert.BDD()
         BaseDeDonnees.ExecuterRequete("INSERT INTO DOMICILIATION_DESTINATAIRE (DOD_IBAN) VALUES ('FR7610207000014444444444491')", dd)
         BaseDeDonnees.ExecuterRequete("INSERT INTO DOMICILIATION_BENEFICIAIRE (DOB_IBAN) VALUES ('FR7630003003000000000000105')", ct)
         Assert.True(Releve.RelevesIntegrationImpayes(False))
         Assert.Equal({"FR7630002005500000157841052"}, Lignes(dd, "SELECT DOD_IBAN FROM DOMICILIATION_DESTINATAIRE WHERE DOD_IBAN IN ('FR7610207000014444444444491', 'FR7630002005500000157841052')"))
         Assert.Equal({"FR7630006000019876543210173"}, Lignes(ct, "SELECT DOB_IBAN FROM DOMICILIATION_BENEFICIAIRE WHERE DOB_IBAN IN ('FR7630003003000000000000105', 'FR7630006000019876543210173')"))
+        Assert.Equal({"30006 00001 98765432101 73 FR7630006000019876543210173 AGRIFRPPXXX"}, Lignes(Soc, "SELECT DOS_CB, DOS_CG, DOS_COMPTE, DOS_CLERIB, DOS_IBAN, DOS_BIC FROM DOMICILIATION_SOCIETE WHERE DOS_CODE = " & d))
         Assert.Equal(2, Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG").Count(Function(l) l.Contains("Correction de la domiciliation  : de FR76") AndAlso (l.EndsWith("1052 effectuée") OrElse l.EndsWith("0173 effectuée"))))
     End Sub
 

@@ -320,7 +320,7 @@ Partial Public Module Releve
                         ' EBICS statement is reported and refused.
                         Case 2, 3
                             ' Relevé EBICS 
-                            AddEntreeErreurIntegration(Alerte1.GetMessageErreur(1126, strCodeBanque & " " & strCodeGuichet & " " & strCompte & " (" & strDeviseExtrait & ")", ""))
+                            AddEntreeErreurIntegration(Alerte1.GetMessageInformation(1126, strCodeBanque & " " & strCodeGuichet & " " & strCompte & " (" & strDeviseExtrait & ")", ""))
                             Return 2
                         Case Else
                             blnPremierReleveAIntegerPourLeCompte = True
@@ -340,7 +340,7 @@ Partial Public Module Releve
 
                 If intTypeReleve = 2 Or intTypeReleve = 3 Then
                     ' Relevé EBICS 
-                    AddEntreeErreurIntegration(Alerte1.GetMessageErreur(1126, strCodeBanque & " " & strCodeGuichet & " " & strCompte & " (" & strDeviseExtrait & ")", ""))
+                    AddEntreeErreurIntegration(Alerte1.GetMessageInformation(1126, strCodeBanque & " " & strCodeGuichet & " " & strCompte & " (" & strDeviseExtrait & ")", ""))
                     Return 2
                 End If
                 strReq = "SELECT * FROM Domiciliation_Societe, Societe " & _

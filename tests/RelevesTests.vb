@@ -97,7 +97,11 @@ Public Class RelevesTests
 
     <Fact>
     Public Sub LaContinuiteDesSoldesEtLeDecalageDesDatesDeValeur()
-        Dim d = Compte("FR7630004000010006666666673", "BANQUE DECALEE")
+        Dim d = Compte("FR7630004000010006666666673", "BANQUE DECALEE"), strExj = File.ReadAllText(Donnee("releves/cfonb.EXT")).Replace("00012345678", "00066666666")
+        Deposer() ' un relevé intrajournalier est refusé tant qu'aucun relevé classique n'est intégré
+        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_e.EXJ"), strExj.Replace("REF0001", "REF0000"))
+        Assert.False(Releve.RelevesGestionFichiersExtraits(False))
+        Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("cfonb_e.EXJ") AndAlso l.Contains("00066666666 (EUR) n") AndAlso l.Contains("extrait jour (intraday)"))
         Assert.Equal(1, Releve.RelevesControleContinuite(d, #3/1/2024#, 10, "x.EXT")) ' premier relevé du compte
         BaseDeDonnees.ExecuterRequete("UPDATE DOMICILIATION_SOCIETE SET DOS_DATE_DERN_RLV = '2024-03-31', DOS_SOLDE_DERN_RLV = 869.5 WHERE DOS_CODE = " & d, Soc)
         Assert.Equal({1, 0, 0, 1}, {Releve.RelevesControleContinuite(d, #3/31/2024#, 869.5, "x.EXT"), Releve.RelevesControleContinuite(d, #3/31/2024#, 869, "x.EXT"),
@@ -106,7 +110,7 @@ Public Class RelevesTests
         ' Relevé intrajournalier CFONB du compte : les dates de valeur des opérations 05 de sa banque sont décalées de 3 jours
         BaseDeDonnees.ExecuterRequete("INSERT INTO DECALAGE_INTEGRATION_PREV (DOS_BANQUE, ECR_CODEOPE, NB_J_DECALAGE, MODE_CALCUL) VALUES ('BANQUE DECALEE', '5', 3, 'Calendaire')", Rel)
         Deposer()
-        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_e.EXJ"), File.ReadAllText(Donnee("releves/cfonb.EXT")).Replace("00012345678", "00066666666"))
+        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_e.EXJ"), strExj)
         Releve.RelevesGestionFichiersExtraits(False)
         Assert.Equal({"06 04/03/2024 -1", "05 08/03/2024 -1"}, Lignes(Rel, "SELECT ECR_CODEOPE, ECR_DATEVAL, ECR_PREV FROM ECRITURE WHERE ECR_05 = 0 AND DOS_CODE = " & d & " ORDER BY ECR_NUM"))
     End Sub

@@ -463,10 +463,27 @@ Module LanceurGeneral
             Case "ZALVINIA" : gstrId = RecupererID() : Environment.ExitCode = If(SynchronisationSEM(), 0, 1)
             Case "RELEVES" : RelevesGestionFichiersExtraits(False) : RelevesIntegrationImpayes(False) : GenerationDesSoldes()
             Case "SEPAMAIL" : RelevesGestionFichiersSEPAmail(False)
-            Case "REMISES" : Dim dtRemises As DataTable = Transmission.TransmissionVerifierLesFichiersDeRemise() ' conformité puis contenu des fichiers de remise du profil
-                For Each strFichier As String In IO.Directory.GetFiles(gstrCheminRemises) : Dim objContenu As New CLSContenuFichier(strFichier), strLimites As String = Nothing : Console.WriteLine(String.Join(" | ", IO.Path.GetFileName(strFichier), objContenu.Type_Fichier, objContenu.RemiseCollection.Count & " remise(s) de " & String.Join("/", objContenu.RemiseCollection.Select(Function(r) r.Nombre_Operations & " opération(s) " & r.Montant_Remise.Value & " " & r.Montant_Remise.Currency)), "total " & objContenu.Montant_Global.Value & " " & objContenu.Montant_Global.Currency, "compte " & objContenu.Compte_Emetteur.Numero_Compte & " " & objContenu.Compte_Emetteur.Libelle_Compte, objContenu.Commentaire, "limites " & Acceuil.isFichierAutorise(objContenu, strLimites) & " " & strLimites, "conformité " & String.Join(" ", dtRemises.Rows.Cast(Of DataRow).Where(Function(r) r("CHEMIN_COMPLET_FICHIER") = strFichier).Select(Function(r) r("CODE_ENREGISTREMENT") & If(r("RAPPORT_CONFORMITE_REMISE") = "", "", ":" & r("RAPPORT_CONFORMITE_REMISE")))))) : Next
+            Case "REMISES" : LanceurGeneralAfficherRemises(Transmission.TransmissionVerifierLesFichiersDeRemise())
             Case "ENVOI" : Transmission.EnvoyerToutFichiers(strNomProfil)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Pour chaque fichier du dossier de remises du profil : ce que l'analyse de son contenu a trouvé, les limites de
+    ''' l'abonnement et les enregistrements que le contrôle de conformité a écrits dans la table des remises.
+    ''' </summary>
+    Private Sub LanceurGeneralAfficherRemises(ByVal dtRemises As DataTable)
+        For Each strFichier As String In IO.Directory.GetFiles(gstrCheminRemises)
+            Dim objContenu As New CLSContenuFichier(strFichier)
+            Dim strLimites As String = Nothing
+            Dim blnAutorise As Boolean = Acceuil.isFichierAutorise(objContenu, strLimites)
+            Dim strRemises As String = String.Join("/", objContenu.RemiseCollection.Select(Function(r) r.Nombre_Operations & " opération(s) " & r.Montant_Remise.Value & " " & r.Montant_Remise.Currency))
+            Dim strConformite As String = String.Join(" ", dtRemises.Rows.Cast(Of DataRow).Where(Function(r) r("CHEMIN_COMPLET_FICHIER") = strFichier).Select(Function(r) r("CODE_ENREGISTREMENT") & If(r("RAPPORT_CONFORMITE_REMISE") = "", "", ":" & r("RAPPORT_CONFORMITE_REMISE"))))
+            Console.WriteLine(String.Join(" | ", IO.Path.GetFileName(strFichier), objContenu.Type_Fichier, objContenu.RemiseCollection.Count & " remise(s) de " & strRemises,
+                                          "total " & objContenu.Montant_Global.Value & " " & objContenu.Montant_Global.Currency,
+                                          "compte " & objContenu.Compte_Emetteur.Numero_Compte & " " & objContenu.Compte_Emetteur.Libelle_Compte,
+                                          objContenu.Commentaire, "limites " & blnAutorise & " " & strLimites, "conformité " & strConformite))
+        Next
     End Sub
 
     ''' <summary>

@@ -3,6 +3,7 @@
 ''' passent par ce qu'appelle le Case "RELEVES" de Sub Main ; chaque test a ses comptes, sur le chemin SQL.
 ''' </summary>
 Public Class RelevesTests
+    Inherits TestsIntegration
 
     <Fact>
     Public Sub LeReleveCfonb120EstIntegreUneSeuleFoisEtLeReleveFauxRefuse()
@@ -99,9 +100,9 @@ Public Class RelevesTests
     Public Sub LaContinuiteDesSoldesEtLeDecalageDesDatesDeValeur()
         Dim d = Compte("FR7630004000010006666666673", "BANQUE DECALEE"), strExj = File.ReadAllText(Donnee("releves/cfonb.EXT")).Replace("00012345678", "00066666666")
         Deposer() ' un relevé intrajournalier est refusé tant qu'aucun relevé classique n'est intégré
-        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_e.EXJ"), strExj.Replace("REF0001", "REF0000"))
+        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_e0.EXJ"), strExj)
         Assert.False(Releve.RelevesGestionFichiersExtraits(False))
-        Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("cfonb_e.EXJ") AndAlso l.Contains("00066666666 (EUR) n") AndAlso l.Contains("extrait jour (intraday)"))
+        Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("cfonb_e0.EXJ") AndAlso l.Contains("00066666666 (EUR) n") AndAlso l.Contains("extrait jour (intraday)"))
         Assert.Equal(1, Releve.RelevesControleContinuite(d, #3/1/2024#, 10, "x.EXT")) ' premier relevé du compte
         BaseDeDonnees.ExecuterRequete("UPDATE DOMICILIATION_SOCIETE SET DOS_DATE_DERN_RLV = '2024-03-31', DOS_SOLDE_DERN_RLV = 869.5 WHERE DOS_CODE = " & d, Soc)
         Assert.Equal({1, 0, 0, 1}, {Releve.RelevesControleContinuite(d, #3/31/2024#, 869.5, "x.EXT"), Releve.RelevesControleContinuite(d, #3/31/2024#, 869, "x.EXT"),
@@ -130,6 +131,14 @@ Public Class RelevesTests
         Assert.Equal({"150 MD07 RUM-B2B-7"}, Lignes(AccesModules.ListeModule.ModuleSEPADebitDirectB2B.BDD(), "SELECT DD_MONTANT, DD_MOTIF_REJET, DD_MANDAT FROM DEBIT_DIRECT WHERE DD_REF_ID = 'E2E-B2B-3'"))
     End Sub
 
+End Class
+
+''' <summary>Les intégrations renomment le profil en cours (« Intégration Automatique ») ; il est rendu aux tests suivants.</summary>
+Public MustInherit Class TestsIntegration
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        General.gstrNomUtilisateurProfilEnCours = "_DEFAULT_"
+    End Sub
 End Class
 
 ''' <summary>Données et lectures des tests des relevés et du SEPAmail, par les fonctions SQL du programme.</summary>

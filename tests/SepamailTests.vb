@@ -3,6 +3,7 @@
 ''' (tests/donnees/sepamail) déposées dans le dossier des relevés du profil, comme le Case "SEPAMAIL" de Sub Main.
 ''' </summary>
 Public Class SepamailTests
+    Inherits TestsIntegration
 
     <Fact>
     Public Sub UnFichierP13EcritSeRelitAlIdentique()

@@ -443,10 +443,13 @@ Partial Public Module Releve
                     etat = True
 
                 ElseIf libelletype = "SEPAmail - Request" Then
+                    cpte = ContenuFichier.Recuperation_Info_Compte(msv.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationRequest.sepamail_message_payment_activation_request_001.ReqCompl.Request.PmtInfCollection(0).CdtTrfTxCollection(0).CdtrAcct.Id.IBAN, "EUR", "")
                     If cpte.Dos_Code = -1 Then
                         lstMssgErr.Add("Missive " & CStr(i) & " : " & "Compte émetteur inconnu")
                         GoTo continueforeach
                     End If
+                    nbrRequest = nbrRequest + 1
+                    etat = True
 
                 ElseIf libelletype = "SEPAmail - Enroll" Then
                     nbrReport = nbrReport + 1

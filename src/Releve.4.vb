@@ -482,13 +482,74 @@ Partial Public Module Releve
     ''' <remarks></remarks>
     Public Function RelevesIntegrationSMR_P13(ByVal missive_P13 As smr.Missive, ByRef intNbCreationDestSMR_P13 As Integer, ByRef intNbSMR_P13Fait As Integer, ByRef strMessageErreur As String) As Boolean
 
+        Dim rapportEntry As New EntreeRapport
+        rapportEntry.addEnTetes(New String() {"Nom du fichier", "Type", "Destinataire", "QXBAN Destinataire", "Emetteur", "QXBAN Emetteur"})
         Try
+            Dim strBase As String = AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD()
+            Dim strMsvId As String = missive_P13.sepamail_missive_001.MsvId
+            Dim enteteMessage As smr.MsgHdr = missive_P13.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgHdr
+            Dim P13 As pain013.CreditorPaymentActivationRequestV01 = missive_P13.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationRequest.sepamail_message_payment_activation_request_001.ReqCompl.Request
+            ' Comme à l'analyse du fichier, seule la première transaction de la première instruction est lue. Le
+            ' destinataire de la missive est le débiteur : son QXBAN.
+            Dim pmtInf As pain013.PaymentInstruction5 = P13.PmtInfCollection(0)
+            Dim tx As pain013.CreditTransferTransactionInformation14 = pmtInf.CdtTrfTxCollection(0)
+            Dim strQXBAN As String = missive_P13.sepamail_missive_001.MsvHdr.Rcv.IBAN
+            rapportEntry.setInfos(New List(Of String) From {gstrNomFichierEnCoursIntegration, "Request", pmtInf.Dbtr.Nm, If(IsEmpty(strQXBAN, True), pmtInf.DbtrAcct.Id.IBAN, strQXBAN), tx.Cdtr.Nm, tx.CdtrAcct.Id.IBAN})
 
+            ' Une missive déjà rapprochée d'une remise ou d'une demande de règlement n'est pas intégrée deux fois
+            Dim enumTypeDRE As SEPAmailRUBIS.enumTypeSMRACK = SEPAmailRUBIS.enumTypeSMRACK.None
+            If SEPAmailRUBIS.SMRGetDemandeReglementFromMissiveId(strMsvId, enumTypeDRE) IsNot Nothing Then
+                rapportEntry.ajouterCommentaire("Demande de règlement déjà intégrée")
+            Else
+                Dim drvDom As DataRowView = SMRDomiciliationDestinataire(pmtInf.Dbtr.Nm, pmtInf.DbtrAcct.Id.IBAN, strQXBAN, blnToujoursAjouterSMR_P13 OrElse Not blnJamaisAjouterSMR_P13, intNbCreationDestSMR_P13)
+                If drvDom Is Nothing Then
+                    rapportEntry.ajouterCommentaire("Destinataire inconnu, demande de règlement non intégrée")
+                Else
+                    ' Une remise par missive, sur le compte créancier de la société, puis la demande et son historique
+                    Dim objDosCode As Object = BaseDeDonnees.RecupererDonneeChampMemoire(BaseDeDonnees.ListeBDDMemoire.SE_SOC_DOMICILIATION, "DOS_CODE", New Object() {tx.CdtrAcct.Id.IBAN}, New String() {"DOS_IBAN"})
+                    If BaseDeDonnees.ExecuterRequete("INSERT INTO REMISE_DRE (DOS_CODE, REDRE_CREATION, REDRE_MISSIVE_ID) VALUES (@P0, @P1, @P2)", strBase, True, Nothing, True, -1, ParametresSQL(objDosCode, P13.GrpHdr.CreDtTm, strMsvId)) <= 0 Then Throw New Exception("Création de la remise impossible")
+                    If BaseDeDonnees.ExecuterRequete("INSERT INTO DEMANDE_REGLEMENT (REDRE_NUM, DOD_CODE, DEST_CODE, DRE_IBAN, DRE_QXBAN, DRE_MONTANT, DRE_EXECUTION, DRE_EXPIRATION, DRE_REF_ID, MSGID, MSVID) VALUES (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8, @P9, @P10)", strBase, True, Nothing, True, -1,
+                                                     ParametresSQL(BaseDeDonnees.RecupererDonneeIdDernierChampInserer(strBase), drvDom("DOD_CODE"), pmtInf.Dbtr.Nm, pmtInf.DbtrAcct.Id.IBAN, strQXBAN, tx.Amt.InstdAmt.Value, pmtInf.ReqdExctnDt, TransformeCDateTime(enteteMessage.MsgExpiry), tx.PmtId.EndToEndId, enteteMessage.MsgId, strMsvId)) <= 0 OrElse
+                       BaseDeDonnees.ExecuterRequete("INSERT INTO HISTO_DRE (DRE_NUM, PROFIL_SE, LIBELLE_INFO, TYPE_INFO, TYPE_ACTION, LIBELLE_ACTION) VALUES (@P0, @P1, @P2, @P3, @P4, @P5)", strBase, True, Nothing, True, -1,
+                                                     ParametresSQL(BaseDeDonnees.RecupererDonneeIdDernierChampInserer(strBase), gstrNomUtilisateurProfilEnCours, "Demande de règlement reçue", "Request", "Intégration ActivationRequest", "Fichier d'origine : '" & gstrNomFichierEnCoursIntegration & "'")) <= 0 Then Throw New Exception("Insertion de la demande de règlement impossible")
+                    intNbSMR_P13Fait += 1
+                    rapportEntry.isCorrect = True
+                    rapportEntry.ajouterCommentaire("Demande de règlement intégrée")
+                End If
+            End If
+            rapportEntry.write()
         Catch ex As Exception
+            rapportEntry.isCorrect = False
+            rapportEntry.ajouterCommentaire("Erreur bloquante lors de l'intégration : " & ex.Message)
+            rapportEntry.write()
             strMessageErreur = ex.Message & ex.StackTrace
             Return False
         End Try
+        Return True
 
+    End Function
+
+    ''' <summary>
+    ''' Domiciliation du débiteur SEPAmail retrouvée par son IBAN, sinon par son QXBAN. Un débiteur inconnu est créé avec
+    ''' sa domiciliation si blnCreer (et compté dans intNbCreation), sinon Nothing est rendu.
+    ''' </summary>
+    Private Function SMRDomiciliationDestinataire(ByVal strNom As String, ByVal strIban As String, ByVal strQXBAN As String, ByVal blnCreer As Boolean, ByRef intNbCreation As Integer) As DataRowView
+        Dim strBase As String = AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD()
+        Dim chercher = Function() As DataRowView
+                           For Each cle As String() In {New String() {strIban, "DOD_IBAN"}, New String() {strQXBAN, "DOD_QXBAN"}}
+                               Dim drv As DataRowView = If(IsEmpty(cle(0), True), Nothing, BaseDeDonnees.RecupererDonneesDataRowMemoire(New Object() {cle(0)}, New String() {cle(1)}, BaseDeDonnees.ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE))
+                               If drv IsNot Nothing Then Return drv
+                           Next
+                           Return Nothing
+                       End Function
+        Dim drvDom As DataRowView = chercher()
+        If drvDom IsNot Nothing OrElse Not blnCreer Then Return drvDom
+        If BaseDeDonnees.ExecuterRequete("INSERT INTO DESTINATAIRE (DEST_CODE) VALUES (@P0)", strBase, True, Nothing, True, -1, ParametresSQL(CutString(strNom, 35))) <= 0 OrElse
+           BaseDeDonnees.ExecuterRequete("INSERT INTO DOMICILIATION_DESTINATAIRE (ID_DEST, DOD_IBAN, DOD_QXBAN) VALUES (@P0, @P1, @P2)", strBase, True, Nothing, True, -1, ParametresSQL(BaseDeDonnees.RecupererDonneeIdDernierChampInserer(strBase), strIban, strQXBAN)) <= 0 Then Throw New Exception("Création du destinataire impossible")
+        intNbCreation += 1
+        drvDom = chercher()
+        If drvDom Is Nothing Then Throw New Exception("Domiciliation du destinataire " & strNom & " introuvable après sa création")
+        Return drvDom
     End Function
 
 
@@ -503,6 +564,8 @@ Partial Public Module Releve
     ''' <remarks></remarks>
     Public Function RelevesIntegrationSMR_Enroll(ByVal missive_Enroll As smr.Missive, ByRef intNbCreationDestSMR_Enroll As Integer, ByRef intNbSMR_EnrollFait As Integer, ByRef strMessageErreur As String) As Boolean
 
+        Dim rapportEntry As New EntreeRapport
+        rapportEntry.addEnTetes(New String() {"Nom du fichier", "Type", "Destinataire", "QXBAN Destinataire", "Emetteur", "QXBAN Emetteur"})
         Try
 
             'On récupère l'Enrollment
@@ -522,13 +585,34 @@ Partial Public Module Releve
             ' On récupère les informations du compte débiteur
             Dim strDbtrAcctName As String = Enroll.DbtrAcct.Nm
             Dim strDbtrAcctIBAN As String = Enroll.DbtrAcct.Id.IBAN
-            Dim strDbtrAcctOther As String = ""
+            Dim strDbtrAcctOther As String = TransformeCStr(Enroll.DbtrAcct.Id.Othr.Id)
             Dim strDbtrAcctOtherSchmNm As String = ""
 
+            ' Le débiteur s'enrôle (ou se désenrôle) pour recevoir les demandes de règlement à son QXBAN : celui qui
+            ' identifie son compte quand il est donné ainsi, sinon celui de l'émetteur de la missive
+            Dim strQXBAN As String = If(IsEmpty(strDbtrAcctOther, True), missive_Enroll.sepamail_missive_001.MsvHdr.Snd.IBAN, strDbtrAcctOther)
+            rapportEntry.setInfos(New List(Of String) From {gstrNomFichierEnCoursIntegration, "Enroll", strDbtrAcctName, strQXBAN, strCdtrICQX, missive_Enroll.sepamail_missive_001.MsvHdr.Rcv.IBAN})
+            Dim drvDom As DataRowView = SMRDomiciliationDestinataire(strDbtrAcctName, strDbtrAcctIBAN, strQXBAN, bolEnrolled AndAlso (blnToujoursAjouterSMR_Enroll OrElse Not blnJamaisAjouterSMR_Enroll), intNbCreationDestSMR_Enroll)
+            If drvDom Is Nothing Then
+                rapportEntry.ajouterCommentaire("Débiteur inconnu, enrôlement non intégré")
+            Else
+                ' Un désenrôlement retire le QXBAN de la domiciliation
+                If BaseDeDonnees.ExecuterRequete("UPDATE DOMICILIATION_DESTINATAIRE SET DOD_QXBAN = @P0 WHERE DOD_CODE = @P1", AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD(), True, Nothing, True, -1, ParametresSQL(If(bolEnrolled, strQXBAN, Nothing), drvDom("DOD_CODE"))) <= 0 Then Throw New Exception("Mise à jour de la domiciliation impossible")
+                intNbSMR_EnrollFait += 1
+                rapportEntry.isCorrect = True
+                rapportEntry.ajouterCommentaire(If(bolEnrolled, "Débiteur enrôlé", "Débiteur désenrôlé"))
+                If bolSendFullInvoice Then rapportEntry.ajouterCommentaire("Envoi de la facture complète demandé")
+                If listeCustRef.Count > 0 Then rapportEntry.ajouterCommentaire("Références client : " & String.Join(", ", listeCustRef))
+            End If
+            rapportEntry.write()
         Catch ex As Exception
+            rapportEntry.isCorrect = False
+            rapportEntry.ajouterCommentaire("Erreur bloquante lors de l'intégration : " & ex.Message)
+            rapportEntry.write()
             strMessageErreur = ex.Message & ex.StackTrace
             Return False
         End Try
+        Return True
 
     End Function
 

@@ -44,6 +44,31 @@ Public Class SepamailTests
         Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("inconnu.P14") AndAlso l.Contains("retrouvée en base"))
     End Sub
 
+    ''' <summary>Le Case "SEPAMAIL" sur une demande de règlement reçue (P13, déposée sous deux noms) et l'enrôlement (ENR) de son
+    ''' débiteur : un seul débiteur créé, retrouvé par son QXBAN, une remise et sa demande ; la copie de la missive et le second
+    ''' passage n'ajoutent rien.</summary>
+    <Fact>
+    Public Sub LaDemandeRecueEtLEnrolementCreentLeDebiteurEtSaDemande()
+        Dim d = Compte("FR7630004000010009999999990"), smr = AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD(), q = "QX61CEPAFRPP313CLIENT6SIX0000000"
+        BaseDeDonnees.ExecuterRequete("UPDATE DOMICILIATION_SOCIETE SET DOS_AGENCE = 'AGENCE DEMO' WHERE DOS_CODE = " & d, Soc) ' lue par le contrôle du compte créancier
+        Deposer()
+        For Each f In {"demande.P13", "enrolement.ENR"} : File.Copy(Donnee("sepamail/" & f), Path.Combine(DossierAfb, f)) : Next
+        File.Copy(Donnee("sepamail/demande.P13"), Path.Combine(DossierAfb, "copie.P13"))
+        Dim compteurs = Function() {Releve.intNbSMR_P13Fait, Releve.intNbSMR_P13Total, Releve.intNbSMR_EnrollFait, Releve.intNbSMR_EnrollTotal, Releve.intNbCreationDestSMR_P13 + Releve.intNbCreationDestSMR_Enroll}
+        Dim avant = compteurs()
+        For i = 1 To 2
+            Assert.True(Releve.RelevesGestionFichiersSEPAmail(False))
+            Assert.Equal({1, 2, 1, 1, 1}, compteurs().Select(Function(n, j) n - avant(j)))
+            Assert.Equal({"CLIENT SIX " & q}, Lignes(smr, "SELECT DEST_CODE, DOD_QXBAN FROM DESTINATAIRE JOIN DOMICILIATION_DESTINATAIRE ON DESTINATAIRE.ID_DEST = DOMICILIATION_DESTINATAIRE.ID_DEST"))
+            Assert.Equal({d & " CLIENT SIX FR7630006000011234567890189 " & q & " 45 30/04/2024 15/05/2024 DRE-P13-1 MSG-P13-1 Intégration ActivationRequest"},
+                         Lignes(smr, "SELECT DOS_CODE, DEST_CODE, DRE_IBAN, DOD_QXBAN, DRE_MONTANT, DRE_EXECUTION, DRE_EXPIRATION, DRE_REF_ID, MSGID, TYPE_ACTION FROM DEMANDE_REGLEMENT JOIN REMISE_DRE ON DEMANDE_REGLEMENT.REDRE_NUM = REMISE_DRE.REDRE_NUM " &
+                                     "JOIN DOMICILIATION_DESTINATAIRE ON DEMANDE_REGLEMENT.DOD_CODE = DOMICILIATION_DESTINATAIRE.DOD_CODE JOIN HISTO_DRE ON HISTO_DRE.DRE_NUM = DEMANDE_REGLEMENT.DRE_NUM WHERE MSVID = 'MSV-P13-1' AND REDRE_MISSIVE_ID = 'MSV-P13-1'"))
+            Dim strRapport = File.ReadAllText(General.EntreeRapport.CheminRapport)
+            Assert.Equal({1, 1, 1}, {";Request;CLIENT SIX;" & q & ";SOCIETE DEMO;FR7630004000010009999999990;1;Demande de règlement intégrée|", ";Request;CLIENT SIX;" & q & ";SOCIETE DEMO;FR7630004000010009999999990;0;Demande de règlement déjà intégrée|",
+                                     "enrolement.ENR;Enroll;CLIENT SIX;" & q & ";QX72FRZ0000003;QX44NATXFRPPXXX2718VK4T12F5OPK3ZCI;1;Débiteur enrôlé|Envoi de la facture complète demandé|Références client : CLI-6, CONTRAT-6|"}.Select(Function(l) Split(strRapport, l).Length - 1))
+        Next
+    End Sub
+
     <Fact>
     Public Sub LesDemandesSontRetrouveesParMissiveOrdreEbicsOuMessageP14()
         Dim d = Compte("FR7630004000010009999999990"), t As SEPAmailRUBIS.enumTypeSMRACK

@@ -753,13 +753,11 @@ Partial Public Module General
 		If gstrNomUtilisateurProfilEnCours <> "" AndAlso gstrNomUtilisateurProfilEnCours IsNot Nothing AndAlso GestionFichierXML.ConfigXMLSe.RecupIndexProfils(gstrNomUtilisateurProfilEnCours) <> -1 Then
 			strProfil = gstrNomUtilisateurProfilEnCours
 		End If
-		' Paths are taken from the profile only when profile management is off. The SQL Server
-		' settings below are always loaded.
-		If Not gblnGestionDesProfilsActivee Then
-			gstrCheminRemises = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINREMISES
-			gstrCheminAFB = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINAFB
-			gstrCheminDonnees = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINDONNEES
-		End If
+		' The paths and the SQL Server settings are taken from that profile, whether profile
+		' management is on or off.
+		gstrCheminRemises = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINREMISES
+		gstrCheminAFB = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINAFB
+		gstrCheminDonnees = GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)).CHEMINDONNEES
 		SQLHelper.GetParametresSQLServer(GestionFichierXML.ConfigXMLSe.PROFILSCollection.Item(GestionFichierXML.ConfigXMLSe.RecupIndexProfils(strProfil)))
 	End Sub
 

@@ -1,18 +1,6 @@
 ''' <summary>Config.XML, ses profils et sa signature (S2) ; fichiers ini (S3).</summary>
 Public Class ConfigurationTests
 
-    ''' <summary>Rend Config.XML et ConfigXMLSe tels que Environnement les a écrits, après un test qui les change.</summary>
-    Private Sub RestaurerConfiguration(ByVal configAvant As GestionFichierXML.CONFIG_SE)
-        For Each p In configAvant.PROFILSCollection.Cast(Of GestionFichierXML.PROFILS).Where(Function(x) x.NOM <> "_DEFAULT_").ToList()
-            configAvant.PROFILSCollection.Remove(p)
-        Next
-        Dim d = configAvant.PROFILSCollection(configAvant.RecupIndexProfils(Nothing))
-        d.SQL_SERVER_CONNECTION_STRING = Nothing : d.SQL_SERVER_LISTE_BDD = Nothing
-        GestionFichierXML.ConfigXMLSe = configAvant
-        EcrireConfiguration()
-        SQLHelper.GetParametresSQLServer(Nothing)
-    End Sub
-
     ''' <summary>S2 : la configuration s'écrit, se relit avec ses profils et ses paramètres SQL ; sa signature refuse un fichier modifié.</summary>
     <Fact>
     Public Sub LaConfigurationSeRelitParProfilEtSaSignatureLaProtege()

@@ -46,6 +46,18 @@ Public Module Environnement
         c.Serialize(Nothing, True)
     End Sub
 
+    ''' <summary>Rend Config.XML et ConfigXMLSe tels que Environnement les a écrits, après un test qui les change.</summary>
+    Public Sub RestaurerConfiguration(ByVal configAvant As GestionFichierXML.CONFIG_SE)
+        For Each p In configAvant.PROFILSCollection.Cast(Of GestionFichierXML.PROFILS).Where(Function(x) x.NOM <> "_DEFAULT_").ToList()
+            configAvant.PROFILSCollection.Remove(p)
+        Next
+        Dim d = configAvant.PROFILSCollection(configAvant.RecupIndexProfils(Nothing))
+        d.SQL_SERVER_CONNECTION_STRING = Nothing : d.SQL_SERVER_LISTE_BDD = Nothing
+        GestionFichierXML.ConfigXMLSe = configAvant
+        EcrireConfiguration()
+        SQLHelper.GetParametresSQLServer(Nothing)
+    End Sub
+
     ''' <summary>Les étapes de Sub Main qui suivent le contrôle du numéro de série (une seule fois).</summary>
     Public Sub Demarrer()
         If blnDemarre Then Return

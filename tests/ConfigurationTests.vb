@@ -59,6 +59,26 @@ Public Class ConfigurationTests
         Assert.True(BaseDeDonnees.IsFullSQL())
     End Sub
 
+    ''' <summary>S2 : le dossier accentué d'un profil se relit inchangé de Config.XML (locale fr_FR.UTF-8 du poste).</summary>
+    <Fact>
+    Public Sub LeDossierAccentueDUnProfilSeRelitInchange()
+        Demarrer()
+        Dim configAvant = GestionFichierXML.ConfigXMLSe
+        Dim strDossier = Path.Combine(DossierDonnees, "Données direction É")
+        Try
+            Dim p = configAvant.PROFILSCollection.Add()
+            p.NOM = "Direction" : p.CHEMINDONNEES = strDossier : p.CHEMINREMISES = strDossier
+            configAvant.Serialize(Nothing, True)
+            Assert.True(configAvant.Deserialize(Nothing, True))
+            Dim c = GestionFichierXML.ConfigXMLSe
+            Dim d = c.PROFILSCollection(c.RecupIndexProfils("DIRECTION"))
+            Assert.Equal(strDossier, d.CHEMINDONNEES)
+            Assert.Equal(strDossier, d.CHEMINREMISES)
+        Finally
+            RestaurerConfiguration(configAvant)
+        End Try
+    End Sub
+
     ''' <summary>S2 : une configuration sécurisée garde son hash dans la table SECURITE, qui refuse ensuite un fichier modifié.</summary>
     <Fact>
     Public Sub UneConfigurationSecuriseeGardeSonHashDansSECURITE()

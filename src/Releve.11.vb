@@ -171,7 +171,7 @@ Partial Public Module Releve
                                 RapportConformiteExtrait = "La somme totale des montants des écritures au crédit spécifiée dans le TransactionsSummary est différente de celle du nombre d'écriture au crédit contenu dans ce relevé"
                             End If
                         End If
-                        If RapportConformiteExtrait IsNot Nothing Then
+                        If RapportConformiteExtrait Is Nothing Then
                             If (MontantDebut - AmountNtriesDebitReel + AmountNtriesCreditReel) <> MontantFin Then
                                 RapportConformiteExtrait = "Le solde de début additionné au montant des opérations est différent du solde de fin"
                             End If

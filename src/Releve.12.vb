@@ -502,6 +502,8 @@ continueforeach:
         intCalculNb = 0
         intTotalNbEnreg = 0
         intTotalAlpha = 0
+        ' Compte nommé par un refus : celui du fichier contrôlé, jamais celui de l'intégration précédente
+        gstrCompteEnCoursIntegration = Nothing
 
         If System.IO.File.Exists(strFichierAIntegrer) = True Then
             'Gestion des CAMT 053
@@ -565,6 +567,7 @@ continueforeach:
                         strExpressionRegExp = Regex.Replace(Mid(strEnregistrement, 3, 5), "[^A-Za-z0-9]", "0") & _
                                               Regex.Replace(Mid(strEnregistrement, 12, 5), "[^A-Za-z0-9]", "0") & _
                                               Regex.Replace(Mid(strEnregistrement, 22, 11), "[^A-Za-z0-9]", "0")
+                        gstrCompteEnCoursIntegration = strExpressionRegExp & General.GeneralControlerRib(strExpressionRegExp & "00")
                         ' Decimals come from column 20. If it is blank, EUR uses 2 and other
                         ' currencies use 0. A non-digit there makes CInt throw out of this
                         ' function.

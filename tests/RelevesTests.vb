@@ -8,14 +8,16 @@ Public Class RelevesTests
     <Fact>
     Public Sub LeReleveCfonb120EstIntegreUneSeuleFoisEtLeReleveFauxRefuse()
         Dim d = Compte("FR7630004000010001234567830")
-        Deposer("cfonb.EXT", "cfonb_faux.EXT")
+        Deposer("cfonb.EXT")
+        Assert.True(Releve.RelevesGestionFichiersExtraits(False))
+        File.Copy(Donnee("releves/cfonb_faux.EXT"), Path.Combine(DossierAfb, "cfonb_faux.EXT")) ' relevé faux d'un autre compte, après celui-ci
         Assert.True(Releve.RelevesGestionFichiersExtraits(False))
         Assert.Equal({"06 -250,5 0", "05 120 0", "06 -250,5 1 FACTURE 2024-001"}, Lignes(Rel, "SELECT ECR_CODEOPE, ECR_MONTANT_TRANSMIS, ECR_05, ECR_COMPL FROM ECRITURE WHERE DOS_CODE = " & d & " ORDER BY ECR_05, ECR_NUM"))
         Dim r = Lignes(Rel, "SELECT REL_NUM, REL_SOLDE_DEBUT, REL_SOLDE_FIN, REL_DATE_FIN FROM RELEVE WHERE DOS_CODE = " & d).Single().Split(" "c)
         Assert.Equal({"1000", "869,5", "31/03/2024"}, r.Skip(1).Take(3))
         Assert.Equal({r(0) & " 869,5 31/03/2024"}, Lignes(Soc, "SELECT DOS_NUM_DERN_RLV, DOS_SOLDE_DERN_RLV, DOS_DATE_DERN_RLV FROM DOMICILIATION_SOCIETE WHERE DOS_CODE = " & d))
         Assert.True(File.Exists(Path.Combine(DossierAfb, "cfonb.BAK")) AndAlso File.Exists(Path.Combine(DossierAfb, "cfonb_faux.EXT")))
-        Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("cfonb_faux.EXT") AndAlso l.Contains("Erreur 1014"))
+        Assert.Contains(Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT LIBELLE_ACTION FROM LOG"), Function(l) l.Contains("cfonb_faux.EXT Compte concerné : 30004000010008765432102 - Erreur 1014"))
         Assert.Equal(2, Lignes(BaseDeDonnees.ListeBDD.LOG, "SELECT NOM_FICHIER FROM FICHIER_INTEGRE WHERE NOM_FICHIER IN ('cfonb.EXT', 'cfonb_faux.EXT')").Length)
         ' Le même fichier déposé à nouveau n'est pas intégré deux fois
         Deposer("cfonb.EXT")
@@ -43,6 +45,16 @@ Public Class RelevesTests
         Assert.Equal({"05 50 -1 02/04/2024"}, Lignes(Rel, "SELECT ECR_CODEOPE, ECR_MONTANT_TRANSMIS, ECR_PREV, ECR_DATEVAL FROM ECRITURE WHERE ECR_05 = 0 AND DOS_CODE = " & d))
         Assert.Equal({"1"}, Lignes(Soc, "SELECT DOS_GEN_SOLDE FROM DOMICILIATION_SOCIETE WHERE DOS_CODE = " & d))
         Assert.True(File.Exists(Path.Combine(DossierAfb, "camt052.BAK")))
+    End Sub
+
+    ''' <summary>Le contrôle d'un camt.052 écrit son rapport dans le détail des relevés à intégrer : le relevé faux n'y a que sa ligne 01.</summary>
+    <Fact>
+    Public Sub LeReleveCamt052AuSoldeDeFinIncoherentEstSignaleSansSesEcritures()
+        Deposer()
+        Dim f = Path.Combine(DossierAfb, "camt052_faux.EXJ")
+        File.WriteAllText(f, File.ReadAllText(Donnee("releves/camt052.EXJ")).Replace("250.00", "260.00"))
+        Releve.RelevesControleConformiteFichiersExtraits(f)
+        Assert.Equal({"01 Le solde de début additionné au montant des opérations est différent du solde de fin"}, Releve.TableDetailFichierAIntegrer.Select("Nom_Fichier = 'camt052_faux.EXJ'").Select(Function(r) r("Code_Enregistrement") & " " & r("RAPPORT_CONFORMITE_EXTRAIT").ToString))
     End Sub
 
     <Fact>

@@ -219,13 +219,17 @@ Public Class RemisesTests
         Assert.Equal({"SCT_V3.XML SCT _DEFAULT_", "VIR02.VIR VIR _DEFAULT_"}, lstSuivi)
         ' Le numéro d'ordre donné par la télétransmission ramène l'analyse du fichier envoyé
         Assert.Equal("SCT", ContenuFichier.GetClsContenuFichierFromOrderId(dt.Rows(0)("ORDER_ID").ToString).Type_Fichier)
-        ' Parapheur actif (module du numéro de série) : un fichier sans signature n'est pas envoyé
+        ' Un second envoi du même dossier ne renvoie pas ce qui a été envoyé (ses lignes de SUIVI_FLUX)
+        Assert.Contains("Envoi de 0 fichier.", RapportPendant(Sub() Transmission.EnvoyerToutFichiers("_DEFAULT_")))
+        ' Un fichier déposé ensuite est envoyé, mais pas sans signature quand le parapheur est actif (module du numéro de série)
+        Copier("VIR02.VIR", "VIR03.VIR", "REM0001", "REM0002")
         AccesModules.AccesModule.NumeroSerie.Parapheur = True
         Try
             Assert.Contains("Envoi de 0 fichier.", RapportPendant(Sub() Transmission.EnvoyerToutFichiers("_DEFAULT_")))
         Finally
             AccesModules.AccesModule.NumeroSerie.Parapheur = False
         End Try
+        Assert.Contains("Envoi de 1 fichier.", RapportPendant(Sub() Transmission.EnvoyerToutFichiers("_DEFAULT_")))
     End Sub
 
     <Fact>

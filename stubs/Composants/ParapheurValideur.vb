@@ -2,9 +2,10 @@
 ' commit): the members that the remittance code calls (Transmission, ContenuFichier, SuiviFlux, Acceuil); those that
 ' only the smartphone validation calls are in ParapheurValideur.Zalvinia.vb. The state of a file is read from what
 ' the program records itself: its analysis (CLSContenuFichier), its hash to validate
-' (ZALVINIA.CalculHashFichierAValider), its row of SYNC_FILE_ZALVINIA (validation state, validator, action and send
-' dates) and the signatures of the .sig file beside it. This library is built before SoldeLia, so it reaches
-' SoldeLia's members by their names.
+' (ZALVINIA.CalculHashFichierAValider), its row of SYNC_FILE_ZALVINIA (validation state, validator and action date),
+' the signatures of the .sig file beside it, and whether it was ever sent: a row of the flow tracking with its hash
+' (SUIVI_FLUX of the LOG base, written by SuiviFlux.AjoutSuiviFlux after a send). This library is built before
+' SoldeLia, so it reaches SoldeLia's members by their names.
 Namespace ParapheurValideur
 
     Public Enum EtatValidationFlux
@@ -50,8 +51,14 @@ Namespace ParapheurValideur
             Dim lstSignatures As Object = Membre("ZALVINIA", "SigToListOfZALVINIASignature", strFichier)
             FluxSigne = lstSignatures IsNot Nothing AndAlso lstSignatures.Count > 0
             Dim drFlux As Object = Membre("BaseDeDonnees", "RecupererDonneesDataRowMemoire", New Object() {Contenu_Fichier.Hash_Fichier_Valide}, New String() {"HASH_B64"}, Membre("BaseDeDonnees", "ListeBDDMemoire").ZALVINIA_SYNC_FILE_ZALVINIA)
+            ' Jamais envoyé : aucune ligne du suivi des flux (SuiviFlux.AjoutSuiviFlux, après un envoi) ne porte son hash
+            Dim strLog As String = Membre("BaseDeDonnees", "ListeBDD").LOG
+            Dim cmdSuivi As Object = Membre("BaseDeDonnees", "RecupererObjConnBases", strLog, True, -1).CreateCommand()
+            cmdSuivi.CommandText = "SELECT COUNT(*) FROM SUIVI_FLUX WHERE HASH_FICHIER = @HASH_FICHIER"
+            cmdSuivi.Parameters.AddWithValue("@HASH_FICHIER", If(Contenu_Fichier.Hash_Fichier, DBNull.Value))
+            cmdSuivi.Transaction = Membre("BaseDeDonnees", "RecupererTransaction", strLog)
+            FluxJamaisEnvoye = CInt(cmdSuivi.ExecuteScalar()) = 0
             If drFlux IsNot Nothing Then
-                FluxJamaisEnvoye = Convert.IsDBNull(drFlux("DATE_ENVOI"))
                 If Not Convert.IsDBNull(drFlux("ETAT")) Then FluxValide = If(drFlux("ETAT") = "REFUSED", EtatValidationFlux.Refuse, EtatValidationFlux.Valide)
                 If Not Convert.IsDBNull(drFlux("ACTEUR")) Then Valideur = drFlux("ACTEUR") : EquipementValideur = Valideur
                 If Not Convert.IsDBNull(drFlux("DATE_ACTION")) Then Date_Action = drFlux("DATE_ACTION")

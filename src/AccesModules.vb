@@ -568,7 +568,7 @@ Public Module AccesModules
         ''' <summary>
         ''' Sets every public Boolean property to False by reflection, and leaves String properties
         ''' such as Numero unchanged. Entries already stored in collectionAcces are not touched, so
-        ''' AccesAutoriser results stay the same.
+        ''' clsAccesModuleNumeroSerie.AccesAutoriser results stay the same.
         ''' </summary>
         Public Sub InitialiserAccesModule()
             Try
@@ -709,7 +709,7 @@ Public Module AccesModules
         Private collectionAcces As Collection = New Collection
         Public Overrides Function AccesAutoriser(ByVal strModule As String) As Boolean
             Try
-                Return CType(Me.collectionAcces.Item(strModule), Boolean)
+                Return CType(Me.collectionAcces.Item(strModule), Func(Of Boolean)).Invoke()
             Catch ex As Exception
                 Return False
             End Try
@@ -731,22 +731,22 @@ Public Module AccesModules
         Public Property SEPAmailRUBIS() As Boolean = False
 
         ''' <summary>
-        ''' Same rule as in clsAccesModuleNumeroSerie: each entry keeps the value its property had
-        ''' here. collectionAcces is private and filled only in this constructor.
+        ''' Unlike clsAccesModuleNumeroSerie, each entry reads its property's current value when
+        ''' AccesAutoriser is called. collectionAcces is private and filled only in this constructor.
         ''' </summary>
         Public Sub New()
-            Me.collectionAcces.Add(Me.Portefeuille, ListeModule.ModulePortefeuille.ValeurModule)
-            Me.collectionAcces.Add(Me.Virement, ListeModule.ModuleVirement.ValeurModule)
-            Me.collectionAcces.Add(Me.VirementEuropeen, ListeModule.ModuleVIREUR.ValeurModule)
-            Me.collectionAcces.Add(Me.VirementInternational, ListeModule.ModuleVIRINT.ValeurModule)
-            Me.collectionAcces.Add(Me.MT101, ListeModule.ModuleMT101.ValeurModule)
-            Me.collectionAcces.Add(Me.Prelevement, ListeModule.ModulePrelevement.ValeurModule)
-            Me.collectionAcces.Add(Me.Releve, ListeModule.ModuleReleve.ValeurModule)
-            Me.collectionAcces.Add(Me.Transmission, ListeModule.ModuleTransmission.ValeurModule)
-            Me.collectionAcces.Add(Me.Societe, ListeModule.ModuleSociete.ValeurModule)
-            Me.collectionAcces.Add(Me.SEPACreditTransfert, ListeModule.ModuleSEPACreditTransfert.ValeurModule)
-            Me.collectionAcces.Add(Me.SEPADebitDirect, ListeModule.ModuleSEPADebitDirect.ValeurModule)
-            Me.collectionAcces.Add(Me.SEPADebitDirectB2b, ListeModule.ModuleSEPADebitDirectB2B.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Portefeuille), ListeModule.ModulePortefeuille.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Virement), ListeModule.ModuleVirement.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.VirementEuropeen), ListeModule.ModuleVIREUR.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.VirementInternational), ListeModule.ModuleVIRINT.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.MT101), ListeModule.ModuleMT101.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Prelevement), ListeModule.ModulePrelevement.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Releve), ListeModule.ModuleReleve.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Transmission), ListeModule.ModuleTransmission.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Societe), ListeModule.ModuleSociete.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.SEPACreditTransfert), ListeModule.ModuleSEPACreditTransfert.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.SEPADebitDirect), ListeModule.ModuleSEPADebitDirect.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.SEPADebitDirectB2b), ListeModule.ModuleSEPADebitDirectB2B.ValeurModule)
         End Sub
     End Class
 
@@ -755,7 +755,7 @@ Public Module AccesModules
         Private collectionAcces As Collection = New Collection
         Public Overrides Function AccesAutoriser(ByVal strModule As String) As Boolean
             Try
-                Return CType(Me.collectionAcces.Item(strModule), Boolean)
+                Return CType(Me.collectionAcces.Item(strModule), Func(Of Boolean)).Invoke()
             Catch ex As Exception
                 Return False
             End Try
@@ -775,14 +775,14 @@ Public Module AccesModules
         ''' no entry, so "TRESO" reads False.
         ''' </summary>
         Public Sub New()
-            Me.collectionAcces.Add(Me.Portefeuille, ListeModule.ModulePortefeuille.ValeurModule)
-            Me.collectionAcces.Add(Me.Virement, ListeModule.ModuleVirement.ValeurModule)
-            Me.collectionAcces.Add(Me.VirementEuropeen, ListeModule.ModuleVIREUR.ValeurModule)
-            Me.collectionAcces.Add(Me.VirementInternational, ListeModule.ModuleVIRINT.ValeurModule)
-            Me.collectionAcces.Add(Me.MT101, ListeModule.ModuleMT101.ValeurModule)
-            Me.collectionAcces.Add(Me.Prelevement, ListeModule.ModulePrelevement.ValeurModule)
-            Me.collectionAcces.Add(Me.SCT, ListeModule.ModuleSEPACreditTransfert.ValeurModule)
-            Me.collectionAcces.Add(Me.Releve, ListeModule.ModuleReleve.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Portefeuille), ListeModule.ModulePortefeuille.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Virement), ListeModule.ModuleVirement.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.VirementEuropeen), ListeModule.ModuleVIREUR.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.VirementInternational), ListeModule.ModuleVIRINT.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.MT101), ListeModule.ModuleMT101.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Prelevement), ListeModule.ModulePrelevement.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.SCT), ListeModule.ModuleSEPACreditTransfert.ValeurModule)
+            Me.collectionAcces.Add(New Func(Of Boolean)(Function() Me.Releve), ListeModule.ModuleReleve.ValeurModule)
         End Sub
     End Class
 

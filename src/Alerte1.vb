@@ -2644,7 +2644,7 @@ Public Module Alerte1
                 ' 3450000 gives "3.45 Mo". The unit words are appended untranslated.
                 If ZALVINIA.gintTailleMaxPieceJointe < 1000 Then
                     sTexteAAfficher &= ZALVINIA.gintTailleMaxPieceJointe & " bytes"
-                ElseIf ZALVINIA.gintTailleMaxPieceJointe > 1000 AndAlso ZALVINIA.gintTailleMaxPieceJointe < 1000000 Then
+                ElseIf ZALVINIA.gintTailleMaxPieceJointe >= 1000 AndAlso ZALVINIA.gintTailleMaxPieceJointe < 1000000 Then
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxPieceJointe / 1000, 2) & " Ko"
                 Else
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxPieceJointe / 1000000, 2) & " Mo"
@@ -2675,7 +2675,7 @@ Public Module Alerte1
                 ' ZALVINIA.gintTailleMaxMandatNumerise.
                 If ZALVINIA.gintTailleMaxMandatNumerise < 1000 Then
                     sTexteAAfficher &= ZALVINIA.gintTailleMaxMandatNumerise & " bytes"
-                ElseIf ZALVINIA.gintTailleMaxMandatNumerise > 1000 AndAlso ZALVINIA.gintTailleMaxMandatNumerise < 1000000 Then
+                ElseIf ZALVINIA.gintTailleMaxMandatNumerise >= 1000 AndAlso ZALVINIA.gintTailleMaxMandatNumerise < 1000000 Then
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxMandatNumerise / 1000, 2) & " Ko"
                 Else
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxMandatNumerise / 1000000, 2) & " Mo"
@@ -2687,7 +2687,7 @@ Public Module Alerte1
                 ' Same byte-to-unit scheme as code 89692, applied to ZALVINIA.gintTailleMaxPJ_SMR.
                 If ZALVINIA.gintTailleMaxPJ_SMR < 1000 Then
                     sTexteAAfficher &= ZALVINIA.gintTailleMaxPJ_SMR & " bytes"
-                ElseIf ZALVINIA.gintTailleMaxPJ_SMR > 1000 AndAlso ZALVINIA.gintTailleMaxPJ_SMR < 1000000 Then
+                ElseIf ZALVINIA.gintTailleMaxPJ_SMR >= 1000 AndAlso ZALVINIA.gintTailleMaxPJ_SMR < 1000000 Then
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxPJ_SMR / 1000, 2) & " Ko"
                 Else
                     sTexteAAfficher &= Math.Round(ZALVINIA.gintTailleMaxPJ_SMR / 1000000, 2) & " Mo"
@@ -3014,14 +3014,17 @@ Public Module Alerte1
             MsgRawRtf = MsgRawRtf & "\fs3\par"
             MsgRawRtf = MsgRawRtf & "\fs17\par Une exception du type : " & ExceptionAGerer.GetType.ToString & " s'est produite. \par"
             MsgRawRtf = MsgRawRtf & "\fs3\par"
-            ' A backslash starts an RTF control word, so it is doubled to stay literal.
-            MsgRawRtf = MsgRawRtf & "\fs17 Le message que contient l'exception est : " & Replace(ExceptionAGerer.Message, "\", "\\") & "\par"
+            ' A backslash or a brace is RTF syntax, so it is escaped to stay literal.
+            MsgRawRtf = MsgRawRtf & "\fs17 Le message que contient l'exception est : " & Replace(Replace(Replace(ExceptionAGerer.Message, "\", "\\"), "{", "\{"), "}", "\}") & "\par"
             MsgRawRtf = MsgRawRtf & "\fs3\par"
             MsgRawRtf = MsgRawRtf & "\fs17 La source de l'exception est : " & ExceptionAGerer.TargetSite.Name & "\par"
             MsgRawRtf = MsgRawRtf & "\par"
             MsgRawRtf = MsgRawRtf & "\fs17 Pour avoir plus d'informations sur cette erreur et avoir une assistance : Veuillez contacter votre banque. \par}"
 
-            MessageBox.Show(MsgRawRtf)
+            Using rtbMessage As New RichTextBox
+                rtbMessage.Rtf = MsgRawRtf
+                MessageBox.Show(rtbMessage.Text)
+            End Using
 
         End Sub
     End Class

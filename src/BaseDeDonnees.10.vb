@@ -114,6 +114,7 @@ Partial Public Module BaseDeDonnees
             If Not (objConnSMR Is Nothing) AndAlso (objConnSMR.State = ConnectionState.Open) Then objConnSMR.Close()
             objConnSMR = Nothing
             If Not (objConnPJ_SMR Is Nothing) AndAlso (objConnPJ_SMR.State = ConnectionState.Open) Then objConnPJ_SMR.Close()
+            objConnPJ_SMR = Nothing
             If Not (objConnSDD Is Nothing) AndAlso (objConnSDD.State = ConnectionState.Open) Then objConnSDD.Close()
             objConnSDD = Nothing
             If Not (objConnMANDATS Is Nothing) AndAlso (objConnMANDATS.State = ConnectionState.Open) Then objConnMANDATS.Close()
@@ -154,6 +155,16 @@ Partial Public Module BaseDeDonnees
             objConnMANDATS_SQL = Nothing
             If Not (objConnPJ_SMR_SQL Is Nothing) AndAlso (objConnPJ_SMR_SQL.State = ConnectionState.Open) Then objConnPJ_SMR_SQL.Close()
             objConnPJ_SMR_SQL = Nothing
+            If Not (objConnVIR_SQL Is Nothing) AndAlso (objConnVIR_SQL.State = ConnectionState.Open) Then objConnVIR_SQL.Close()
+            objConnVIR_SQL = Nothing
+            If Not (objConnVIRINT_SQL Is Nothing) AndAlso (objConnVIRINT_SQL.State = ConnectionState.Open) Then objConnVIRINT_SQL.Close()
+            objConnVIRINT_SQL = Nothing
+            If Not (objConnPREL_SQL Is Nothing) AndAlso (objConnPREL_SQL.State = ConnectionState.Open) Then objConnPREL_SQL.Close()
+            objConnPREL_SQL = Nothing
+            If Not (objConnPAYSDEVISE_SQL Is Nothing) AndAlso (objConnPAYSDEVISE_SQL.State = ConnectionState.Open) Then objConnPAYSDEVISE_SQL.Close()
+            objConnPAYSDEVISE_SQL = Nothing
+            If Not (objConnSEMAPHORE_SQL Is Nothing) AndAlso (objConnSEMAPHORE_SQL.State = ConnectionState.Open) Then objConnSEMAPHORE_SQL.Close()
+            objConnSEMAPHORE_SQL = Nothing
             ' Runs only after all connections have been released, and is passed Nothing instead of
             ' a base name.
             PurgeBddMemoire(Nothing)

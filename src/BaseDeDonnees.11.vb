@@ -155,6 +155,7 @@ Partial Public Module BaseDeDonnees
             Case AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD() : Return "SE_SMR.ACCDB"
 
             Case ListeBDD.MANDATS : Return "SE_MANDATS.accdb"
+            Case ListeBDD.RELEVELCR : Return "SE_RELLCRW.accdb"
 
             ' Any other input is returned exactly as given, so the result may not be a file
             ' name at all.

@@ -436,9 +436,9 @@ Partial Public Module BaseDeDonnees
             Case 4 'element
                 ' Type 4 stamps every matching row of the société rather than the one row
                 ' found.
-                strRequeteSQL = "UPDATE connexion SET idUtilModif='" & gintIdUtilisateur & "', Heure='" & strTempsCourant & "' WHERE connexion.IdSociete= " & intIdSociete & " AND connexion.AccesSociete<>NULL" & " AND connexion.idUtilisateur<>'" & gintIdUtilisateur & "';"
+                strRequeteSQL = "UPDATE connexion SET idUtilModif='" & gintIdUtilisateur & "', Heure='" & strTempsCourant & "' WHERE connexion.IdSociete= " & intIdSociete & " AND connexion.AccesSociete IS NOT NULL" & " AND connexion.idUtilisateur<>'" & gintIdUtilisateur & "';"
             Case 5 'element
-                strRequeteSQL = "UPDATE connexion SET idUtilModif='" & gintIdUtilisateur & "', Heure='" & strTempsCourant & "' WHERE connexion.idConnexion= " & intLigneConnexionAUpdater & " AND connexion.AccesElement<>NULL" & " AND connexion.idUtilisateur<>'" & gintIdUtilisateur & "';"
+                strRequeteSQL = "UPDATE connexion SET idUtilModif='" & gintIdUtilisateur & "', Heure='" & strTempsCourant & "' WHERE connexion.idConnexion= " & intLigneConnexionAUpdater & " AND connexion.AccesElement IS NOT NULL" & " AND connexion.idUtilisateur<>'" & gintIdUtilisateur & "';"
         End Select
 
         'REQUETE d'insertion d'une nouvelle ligne
@@ -477,11 +477,10 @@ Partial Public Module BaseDeDonnees
                     ' Only the caller's own row for that element and type is removed.
                     strRequeteSQL = "DELETE FROM connexion WHERE connexion.idElement=" & intIdElementADeverrouiller & " AND connexion.TypeElement=" & intTypeElement & " AND connexion.idUtilisateur='" & intIdUtilisateur & "';"
                     Try
-                        ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION)
+                        blnDeverouillageOK = (ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION) <> -1)
                     Catch ex As Exception
                         blnDeverouillageOK = False
                     End Try
-                    blnDeverouillageOK = True
                 End If
             End If
 
@@ -515,11 +514,10 @@ Partial Public Module BaseDeDonnees
                 If intIdListeADeVerrouiller <> 0 Then
                     strRequeteSQL = "DELETE FROM connexion WHERE connexion.idListe=" & intIdListeADeVerrouiller & " AND connexion.TypeElement=" & intTypeElement & " AND connexion.idUtilisateur='" & intIdUtilisateur & "';"
                     Try
-                        ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION)
+                        blnDeverouillageOK = (ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION) <> -1)
                     Catch ex As Exception
                         blnDeverouillageOK = False
                     End Try
-                    blnDeverouillageOK = True
                 End If
             End If
 
@@ -540,11 +538,10 @@ Partial Public Module BaseDeDonnees
                     ' list or access value.
                     strRequeteSQL = "DELETE FROM connexion WHERE connexion.idSociete=" & intIdSocieteADeVerrouiller & " AND connexion.idUtilisateur='" & intIdUtilisateur & "';"
                     Try
-                        ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION)
+                        blnDeverouillageOK = (ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION) <> -1)
                     Catch ex As Exception
                         blnDeverouillageOK = False
                     End Try
-                    blnDeverouillageOK = True
                 End If
             End If
 
@@ -564,7 +561,7 @@ Partial Public Module BaseDeDonnees
         Dim strRequeteSQL As String = ""
         strRequeteSQL = "DELETE FROM connexion WHERE connexion.idElement=" & intIdElementADeverrouiller & " AND connexion.TypeElement=" & intTypeElementADeverrouiller & " AND connexion.idUtilisateur='" & intIdUtilisateur & "';"
         Try
-            ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION)
+            If ExecuterRequete(strRequeteSQL, ListeBDD.CONNEXION) = -1 Then Return (False)
         Catch ex As Exception
             Return (False)
         End Try

@@ -49,7 +49,7 @@ Partial Public Module BaseDeDonnees
 
         Try
             If Not String.IsNullOrEmpty(gstrConnectionString) Then
-                Dim conn As New SqlConnection(gstrConnectionString)
+                Using conn As New SqlConnection(gstrConnectionString)
 
                 Try
                     conn.Open()
@@ -73,6 +73,7 @@ Partial Public Module BaseDeDonnees
                     AddErreurSev2ToLog("SQL : Erreur lors de l'accès à la base de données " & SQLGetDbNameFromModule(strModule) & " : " & ex.Message & ex.StackTrace)
                     Throw
                 End Try
+                End Using
             End If
         Catch ex As Exception
             AddErreurSev2ToLog("SQL : OuvertureBaseDeDonneeZALVINIA_SQL > Erreur > " & ex.Message & ex.StackTrace)

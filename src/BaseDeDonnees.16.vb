@@ -200,7 +200,7 @@ Partial Public Module BaseDeDonnees
             Catch eTransaction As Exception
                 Try
                     transactionSQL.Rollback()
-                Catch eRollback As OleDb.OleDbException
+                Catch eRollback As Exception
                     If Not transactionSQL.Connection Is Nothing Then
                     End If
                 End Try
@@ -384,13 +384,13 @@ Partial Public Module BaseDeDonnees
                     General.AddErreurSev2ToLog("ExecuterTransaction SQL > Erreur > " + eTransaction.Message + eTransaction.StackTrace)
 
                     Try
-                        If Not transactionSQL Is Nothing Then
-                            transactionSQL.Rollback()
+                        If Not transactionCourante Is Nothing Then
+                            transactionCourante.Rollback()
                         End If
-                    Catch eRollback As SqlException
+                    Catch eRollback As Exception
                         General.AddErreurSev2ToLog("ExecuterTransaction SQL > Erreur 2 > " + eRollback.Message + eRollback.StackTrace)
 
-                        If Not transactionSQL.Connection Is Nothing Then
+                        If Not transactionCourante.Connection Is Nothing Then
                         End If
                     End Try
                     ConnectioNeedToBeChecked(strBase, True)
@@ -535,7 +535,7 @@ Partial Public Module BaseDeDonnees
                 General.LogSql("Erreur avec la requête " + requetePosition + " : " + eTransaction.Message + eTransaction.StackTrace)
                 Try
                     transactionSQL.Rollback()
-                Catch eRollback As SqlException
+                Catch eRollback As Exception
                     If Not transactionSQL.Connection Is Nothing Then
                     End If
                 End Try

@@ -36,7 +36,7 @@ Partial Public Module BaseDeDonnees
         ' on cherche la connexion liée à la requete si elle n'est pas présente
         If connexion Is Nothing Then
             ' recuperation de l'objet de connexion associ à la base
-            Dim Objet As Object = RecupererObjConnBases(strBase, True, -1)
+            Dim Objet As Object = RecupererObjConnBases(strBase, True, intIndiceBase)
             ' If the looked-up object is neither connection type, both stay Nothing, nothing runs
             ' and the function returns 0.
             If Objet.GetType Is GetType(System.Data.OleDb.OleDbConnection) Then

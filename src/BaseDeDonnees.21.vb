@@ -158,13 +158,14 @@ Partial Public Module BaseDeDonnees
             If objConn.GetType() Is GetType(System.Data.OleDb.OleDbConnection) Then
 
                 Dim olConnect As System.Data.OleDb.OleDbConnection = objConn
-                Dim olCmd As System.Data.OleDb.OleDbCommand = olConnect.CreateCommand
+                Using olCmd As System.Data.OleDb.OleDbCommand = olConnect.CreateCommand
                 ' With a pending local transaction on the connection, an OleDb command must carry
                 ' that same transaction, or ExecuteNonQuery throws.
                 olCmd.Transaction = RecupererTransaction(strBase)
 
                 olCmd.CommandText = strRequete
                 olCmd.ExecuteNonQuery()
+                End Using
 
                 'incrémentation des variables Transaction
                 IncrementTransaction(strBase)
@@ -178,7 +179,7 @@ Partial Public Module BaseDeDonnees
                 Else
                     sqConnect = objConn
                 End If
-                Dim sqCmd As System.Data.SqlClient.SqlCommand = sqConnect.CreateCommand
+                Using sqCmd As System.Data.SqlClient.SqlCommand = sqConnect.CreateCommand
                 ' A caller-supplied transaction must belong to the connection chosen above, or
                 ' ExecuteNonQuery throws.
                 If Not sqlTransaction Is Nothing Then
@@ -190,6 +191,7 @@ Partial Public Module BaseDeDonnees
 
                 sqCmd.CommandText = strRequete
                 sqCmd.ExecuteNonQuery()
+                End Using
 
                 'incrémentation des variables Transaction
                 IncrementTransaction(strBase)

@@ -111,6 +111,7 @@ Partial Public Module BaseDeDonnees
                     oleTransactiBDD.Commit()
                     oleTransactiBDD.Dispose()
                     FermerTransaction(strBase)
+                    Return True
                 End If
             Catch ex As Exception
                 ' A rollback failure for OleDb is swallowed, and only the commit error below is
@@ -132,6 +133,7 @@ Partial Public Module BaseDeDonnees
                     sqlTransactiBDD.Commit()
                     sqlTransactiBDD.Dispose()
                     FermerTransaction(strBase)
+                    Return True
                 End If
             Catch ex As Exception
                 ' For SQL Server a rollback failure is logged separately, ahead of the commit
@@ -165,7 +167,7 @@ Partial Public Module BaseDeDonnees
             If InStr(UCase(strFichierRes), ".ACCDB") <> 0 Then
                 If UCase(strFichierRes).Contains("SE_CUSTOM") Then
                     Try
-                        Dim DB As IO.Stream = AssemblyInstance.GetManifestResourceStream(strFichierRes)
+                        Using DB As IO.Stream = AssemblyInstance.GetManifestResourceStream(strFichierRes)
                         ' Every "SoldeLia." in the resource name is removed, ignoring case, and
                         ' the rest becomes the file name under strCheminExe.
                         Dim strFichier As String = Path.Combine(strCheminExe, Replace(strFichierRes, "SoldeLia.", "", , , CompareMethod.Text))
@@ -179,7 +181,7 @@ Partial Public Module BaseDeDonnees
                         If Not IO.File.Exists(strFichier) Then
                             ' CreateNew throws if the file appears after the Exists check. The
                             ' error is caught below and shown as an alert.
-                            Dim fs As FileStream = New FileStream(strFichier, FileMode.CreateNew) 'Force la non-destruction si le fichier existe deja
+                            Using fs As FileStream = New FileStream(strFichier, FileMode.CreateNew) 'Force la non-destruction si le fichier existe deja
                             'Create writer and reader objects
                             Dim writer As New BinaryWriter(fs)
                             Dim reader As New BinaryReader(DB)
@@ -190,7 +192,9 @@ Partial Public Module BaseDeDonnees
                             reader.Close()
                             writer.Close()
                             fs.Close()
+                            End Using
                         End If
+                        End Using
                     Catch ex As Exception
                         Alerte1.AlerteAfficherMessage(8338, ex.Message, "", "")
                     End Try
@@ -220,7 +224,7 @@ Partial Public Module BaseDeDonnees
             If InStr(UCase(strFichierRes), ".ACCDB") <> 0 Then
                 If UCase(strFichierRes).Contains("SE_SEMAPHORE") Then
                     Try
-                        Dim DB As IO.Stream = AssemblyInstance.GetManifestResourceStream(strFichierRes)
+                        Using DB As IO.Stream = AssemblyInstance.GetManifestResourceStream(strFichierRes)
                         Dim strFichier As String = Path.Combine(strCheminBases, Replace(strFichierRes, "SoldeLia.", "", , , CompareMethod.Text))
 
                         If Not IO.Directory.Exists(Path.GetDirectoryName(strFichier)) Then
@@ -228,7 +232,7 @@ Partial Public Module BaseDeDonnees
                         End If
 
                         If Not IO.File.Exists(strFichier) Then
-                            Dim fs As FileStream = New FileStream(strFichier, FileMode.CreateNew) 'Force la non-destruction si le fichier existe deja
+                            Using fs As FileStream = New FileStream(strFichier, FileMode.CreateNew) 'Force la non-destruction si le fichier existe deja
                             'Create writer and reader objects
                             Dim writer As New BinaryWriter(fs)
                             Dim reader As New BinaryReader(DB)
@@ -239,7 +243,9 @@ Partial Public Module BaseDeDonnees
                             reader.Close()
                             writer.Close()
                             fs.Close()
+                            End Using
                         End If
+                        End Using
                     Catch ex As Exception
                         Alerte1.AlerteAfficherMessage(8338, ex.Message, "", "")
                     End Try

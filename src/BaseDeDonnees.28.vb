@@ -522,12 +522,12 @@ Partial Public Module BaseDeDonnees
             If Not DataView_SDD_MANDAT Is Nothing Then
                 DataView_SDD_MANDAT.Dispose()
                 DataView_SDD_MANDAT = Nothing
-                If strBase Is Nothing OrElse strBase = ListeModule.ModuleSEPADebitDirect.BDD() OrElse strBase = ListeBDDMemoire.SDD_MANDAT_REF Then
-                    If Not DataView_SDD_MANDAT_REF Is Nothing Then
-                        DataView_SDD_MANDAT_REF.Dispose()
-                        DataView_SDD_MANDAT_REF = Nothing
-                    End If
-                End If
+            End If
+        End If
+        If strBase Is Nothing OrElse strBase = ListeModule.ModuleSEPADebitDirect.BDD() OrElse strBase = ListeBDDMemoire.SDD_MANDAT_REF Then
+            If Not DataView_SDD_MANDAT_REF Is Nothing Then
+                DataView_SDD_MANDAT_REF.Dispose()
+                DataView_SDD_MANDAT_REF = Nothing
             End If
         End If
 

@@ -6,6 +6,9 @@ Imports DAO
 
 Partial Public Module BaseDeDonnees
 
+    ' Date du dernier chargement de la vue SDD_MANDAT_REF
+    Private Date_Maj_SDD_MANDAT_REF_Cache As Date
+
     ' 1️⃣ Initialisation des tables et vues accéder en mémoire
     Public Sub InitialisationBase(ByVal strNomBase As String, ByVal linkedColumn() As String, ByVal strRequeteInit As String, Optional ByVal blnPurge As Boolean = False)
         ' Every failure below ends in the single Catch at the end of the Sub. This includes a
@@ -2247,7 +2250,7 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDDMemoire.SDD_MANDAT_REF
 
                     ' Instanciation du dataview (Requete transmise par flux NMT)
-                    If (DataView_SDD_MANDAT_REF Is Nothing) OrElse ((Now - Date_Maj_SDD_MANDAT).TotalMinutes >= 10) Then
+                    If (DataView_SDD_MANDAT_REF Is Nothing) OrElse ((Now - Date_Maj_SDD_MANDAT_REF_Cache).TotalMinutes >= 10) Then
 
                         ' The mandate reference view gets its own fresh table on each reload.
                         Dim tblCFONB_SDD_MANDAT_REF As New DataTable
@@ -2266,7 +2269,7 @@ Partial Public Module BaseDeDonnees
 
                         ' Instanciation du dataview
                         DataView_SDD_MANDAT_REF = New DataView(tblCFONB_SDD_MANDAT_REF)
-                        Date_Maj_SDD_MANDAT = Now()
+                        Date_Maj_SDD_MANDAT_REF_Cache = Now()
                     End If
                     If Not linkedColumn Is Nothing Then
                         ' Mise a jour du tri

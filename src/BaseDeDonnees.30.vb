@@ -7,7 +7,7 @@ Partial Public Module BaseDeDonnees
             Dim ret As String = ""
             Dim first As Boolean = True
             For Each obj As Object In objList
-                If obj.ToString.Trim <> "" Then
+                If obj IsNot Nothing AndAlso obj.ToString.Trim <> "" Then
                     If Not first Then ret += ", "
                     ret += obj.ToString
                     first = False

@@ -20,6 +20,8 @@ Partial Public Module BaseDeDonnees
     Public Function InsertionDonneesMemoire(ByVal colonnes As String(), ByVal valeurs As Object(), ByVal strNomTableDataView As String) As Boolean
         ' All failures, including null arrays, surface as False rather than an exception. The
         ' caller cannot tell a rejected call from one that failed partway through.
+        ' The row being added, cancelled in the Catch when it could not be committed.
+        Dim drvNouvelle As DataRowView = Nothing
         Try
             ' Columns and values are paired by position, so the two arrays must have the same
             ' length. Empty arrays are also rejected. This check runs before InitialisationBase,
@@ -33,14 +35,15 @@ Partial Public Module BaseDeDonnees
             InitialisationBase(strNomTableDataView, Nothing, Nothing, False)
 
             ' The match is on the exact string. A table name that matches no case adds nothing,
-            ' skips the Catch and still returns True. A new in-memory table therefore needs its
+            ' skips the Catch and returns False. A new in-memory table therefore needs its
             ' own case here to get a row.
             Select Case strNomTableDataView
                 Case ListeBDDMemoire.BANQUE_BANQUE
                     ' AddNew gives a new row view that is not yet part of the table. Columns are
                     ' filled on it, and EndEdit then commits it to the view's underlying table.
                     ' EndEdit is reached only when every assignment has succeeded.
-                    With DataView_300_BANQUE.AddNew
+                    drvNouvelle = DataView_300_BANQUE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             ' Each name must be a column of the view's table, and each value must
                             ' be acceptable to that column's type. Otherwise the assignment throws
@@ -65,21 +68,24 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDDMemoire.SE_SOC
                     ' The society tables follow the same pairing rule. Column names must match the
                     ' SOC view's table, not the bank table above.
-                    With DataView_SOC.AddNew
+                    drvNouvelle = DataView_SOC.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SE_SOC_DOMICILIATION
-                    With DataView_SOC_DOMICILIATION.AddNew
+                    drvNouvelle = DataView_SOC_DOMICILIATION.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SE_SOC_NO_EMETTEUR
-                    With DataView_SOC_NO_EMETTEUR.AddNew
+                    drvNouvelle = DataView_SOC_NO_EMETTEUR.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -90,7 +96,8 @@ Partial Public Module BaseDeDonnees
                     ' The view name is used exactly as it is declared. A case label and its view
                     ' must stay paired by hand, because nothing checks that they refer to the same
                     ' table.
-                    With DataView_VIR_SOCIETE_BENEFICAIRE.AddNew
+                    drvNouvelle = DataView_VIR_SOCIETE_BENEFICAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -99,7 +106,8 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDDMemoire.SE_VIREUR_SOCIETE_BENEFICIAIRE
                     Throw New Global.System.NotImplementedException()
                 Case ListeBDDMemoire.SE_VIR_DOMICILIATION_BENEFICIAIRE
-                    With DataView_VIR_DOMICILIATION_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_VIR_DOMICILIATION_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -108,14 +116,16 @@ Partial Public Module BaseDeDonnees
 
 
                 Case ListeBDDMemoire.VIR_BENEFICIAIRE
-                    With DataView_VIR_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_VIR_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.VIR_REPERE_BENEFICIAIRE
-                    With DataView_VIR_REPERE_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_VIR_REPERE_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -160,7 +170,8 @@ Partial Public Module BaseDeDonnees
 
 
                 Case ListeBDDMemoire.PRE_DESTINATAIRE
-                    With DataView_PRE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_PRE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -169,21 +180,24 @@ Partial Public Module BaseDeDonnees
 
 
                 Case ListeBDDMemoire.PRE_DOMICILIATION_DESTINATAIRE
-                    With DataView_PRE_DOMICILIATION_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_PRE_DOMICILIATION_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.PRE_REPERE_DESTINATAIRE
-                    With DataView_PRE_REPERE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_PRE_REPERE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.PRE_SOCIETE_DESTINATAIRE
-                    With DataView_PRE_SOCIETE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_PRE_SOCIETE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -191,14 +205,16 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SDD_DOMICILIATION_DESTINATAIRE
-                    With DataView_SDD_DOMICILIATION_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_DOMICILIATION_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_HISTO_MANDAT
-                    With DataView_SDD_HISTO_MANDAT.AddNew
+                    drvNouvelle = DataView_SDD_HISTO_MANDAT.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -206,7 +222,8 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SCT_DOMICILIATION_BENEFICIAIRE
-                    With DataView_SCT_DOMICILIATION_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_SCT_DOMICILIATION_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -214,28 +231,32 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SCT_BENEFICIAIRE
-                    With DataView_SCT_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_SCT_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SCT_SOCIETE_BENEFICIAIRE
-                    With DataView_SCT_SOCIETE_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_SCT_SOCIETE_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SCT_BANQUE
-                    With DataView_SCT_BANQUE.AddNew
+                    drvNouvelle = DataView_SCT_BANQUE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SCT_REPERE_BENEFICIAIRE
-                    With DataView_SCT_REPERE_BENEFICIAIRE.AddNew
+                    drvNouvelle = DataView_SCT_REPERE_BENEFICIAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -243,7 +264,8 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SMR_DOMICILIATION_DESTINATAIRE
-                    With DataView_SMR_DOMICILIATION_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SMR_DOMICILIATION_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -251,7 +273,8 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SMR_DESTINATAIRE
-                    With DataView_SMR_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SMR_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -262,14 +285,16 @@ Partial Public Module BaseDeDonnees
                     ' This view, like the other JOIN views below, takes a new row the same way as
                     ' a plain table view. The columns given must exist in the table behind the
                     ' view.
-                    With DataView_LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER.AddNew
+                    drvNouvelle = DataView_LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_DEMANDE_REGLEMENT
-                    With DataView_SMR_DEMANDE_REGLEMENT.AddNew
+                    drvNouvelle = DataView_SMR_DEMANDE_REGLEMENT.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -278,7 +303,8 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDDMemoire.SMR_DEMANDE_REGLEMENT_MSGID_MSVID
                     ' The case label and the view name differ here. Adding rows for this table
                     ' goes through the view named on this line.
-                    With DataView_SMR_SMR_DEMANDE_REGLEMENT_MSGID_MSVID.AddNew
+                    drvNouvelle = DataView_SMR_SMR_DEMANDE_REGLEMENT_MSGID_MSVID.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -287,42 +313,48 @@ Partial Public Module BaseDeDonnees
 
 
                 Case ListeBDDMemoire.SMR_REMISE_DRE
-                    With DataView_SMR_REMISE_DRE.AddNew
+                    drvNouvelle = DataView_SMR_REMISE_DRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_PARAMS_DIVERS
-                    With DataView_SMR_PARAMS_DIVERS.AddNew
+                    drvNouvelle = DataView_SMR_PARAMS_DIVERS.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_HISTO_DRE
-                    With DataView_SMR_HISTO_DRE.AddNew
+                    drvNouvelle = DataView_SMR_HISTO_DRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_SOCIETE_DESTINATAIRE
-                    With DataView_SMR_SOCIETE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SMR_SOCIETE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_BANQUE
-                    With DataView_SMR_BANQUE.AddNew
+                    drvNouvelle = DataView_SMR_BANQUE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SMR_REPERE_DESTINATAIRE
-                    With DataView_SMR_REPERE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SMR_REPERE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -330,7 +362,8 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SDD_DESTINATAIRE
-                    With DataView_SDD_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -339,7 +372,8 @@ Partial Public Module BaseDeDonnees
                 Case ListeBDDMemoire.SDD_DESTINATAIRE_LEFT_JOIN_DOMICILIATION_DESTINATAIRE
                     ' Rows for this combined name go to their own view. They are not added to the
                     ' separate SDD_DESTINATAIRE or SDD_DOMICILIATION_DESTINATAIRE views.
-                    With DataView_SDD_DESTINATAIRE_LEFT_JOIN_DOMICILIATION_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_DESTINATAIRE_LEFT_JOIN_DOMICILIATION_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -347,7 +381,8 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SDD_BANQUE
-                    With DataView_SDD_BANQUE.AddNew
+                    drvNouvelle = DataView_SDD_BANQUE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -355,21 +390,24 @@ Partial Public Module BaseDeDonnees
                     End With
 
                 Case ListeBDDMemoire.SDD_MANDAT
-                    With DataView_SDD_MANDAT.AddNew
+                    drvNouvelle = DataView_SDD_MANDAT.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_MANDAT_REF
-                    With DataView_SDD_MANDAT_REF.AddNew
+                    drvNouvelle = DataView_SDD_MANDAT_REF.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_SOCIETE_DESTINATAIRE
-                    With DataView_SDD_SOCIETE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_SOCIETE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
@@ -378,54 +416,64 @@ Partial Public Module BaseDeDonnees
 
 
                 Case ListeBDDMemoire.SDD_B2B_DOMICILIATION_DESTINATAIRE
-                    With DataView_SDD_B2B_DOMICILIATION_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_B2B_DOMICILIATION_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_B2B_DESTINATAIRE
-                    With DataView_SDD_B2B_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_B2B_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_B2B_BANQUE
-                    With DataView_SDD_B2B_BANQUE.AddNew
+                    drvNouvelle = DataView_SDD_B2B_BANQUE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_B2B_MANDAT
-                    With DataView_SDD_B2B_MANDAT.AddNew
+                    drvNouvelle = DataView_SDD_B2B_MANDAT.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_B2B_HISTO_MANDAT
-                    With DataView_SDD_B2B_HISTO_MANDAT.AddNew
+                    drvNouvelle = DataView_SDD_B2B_HISTO_MANDAT.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
                 Case ListeBDDMemoire.SDD_B2B_SOCIETE_DESTINATAIRE
-                    With DataView_SDD_B2B_SOCIETE_DESTINATAIRE.AddNew
+                    drvNouvelle = DataView_SDD_B2B_SOCIETE_DESTINATAIRE.AddNew
+                    With drvNouvelle
                         For index As Integer = 0 To colonnes.Length - 1
                             .Item(colonnes(index)) = valeurs(index)
                         Next
                         .EndEdit()
                     End With
+                Case Else
+                    Return False
             End Select
-            ' True means either that one row was committed to the matching view, or that the table
-            ' name matched no case.
+            ' True means that one row was committed to the matching view.
             Return True
         Catch ex As Exception
             ' Every exception ends up here, including those thrown by cases that do not support
             ' insertion. The exception detail is not kept, so the caller only sees False.
+            ' Without this the half-filled row stays pending and the next AddNew on that view
+            ' commits it.
+            If drvNouvelle IsNot Nothing Then drvNouvelle.CancelEdit()
             Return False
         End Try
     End Function

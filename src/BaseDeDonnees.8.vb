@@ -51,6 +51,7 @@ Partial Public Module BaseDeDonnees
             End Try
         Catch ex As Exception
             AddErreurSev2ToLog("SQL : OuvertureBaseDeDonneeSQLAutonome > Erreur > " & ex.Message & ex.StackTrace)
+            Throw
         End Try
     End Sub
 
@@ -96,6 +97,7 @@ Partial Public Module BaseDeDonnees
             End If
         Catch ex As Exception
             AddErreurSev2ToLog("SQL : OuvertureBaseDeDonneeZALVINIA_SQL > Erreur > " & ex.Message & ex.StackTrace)
+            Throw
         End Try
     End Sub
 

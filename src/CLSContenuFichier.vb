@@ -94,6 +94,8 @@ Public Class CLSContenuFichier
 
             If lstDevises.Count = 1 Then
                 Return lstDevises(0)
+            ElseIf lstDevises.Count = 0 Then
+                Return "Devise inconnue"
             Else
                 Return "Multi Devises"
             End If
@@ -399,7 +401,7 @@ Public Class CLSContenuFichier
                     'Inversion des codes opé pour les avis de débit
                     If objRemise.CodeOperationPourEcriture > 0 AndAlso objRemise.CodeOperationPourEcriture <= 3 AndAlso blnDebit Then objRemise.CodeOperationPourEcriture += 3
 
-                    If Not blnForcageLCRGlobal And Not IsEmpty(objRemise.Type_Remise_Lcr, True) And (blnIntegrationRemiseCompte Or Not IsEmpty(objRemise.Type_Remise_Lcr, True) Or objRemise.Operations.Count = 1) Then
+                    If Not (blnForcageLCRGlobal And Not IsEmpty(objRemise.Type_Remise_Lcr, True)) And (blnIntegrationRemiseCompte Or Not IsEmpty(objRemise.Type_Remise_Lcr, True) Or objRemise.Operations.Count = 1) Then
                         ' intégration par opération
                         For Each operTemp As ZALVINIA.Operation In objRemise.Operations
                             If operTemp.Devise_Operation <> objRemise.Compte_Emetteur.Devise_Compte AndAlso operTemp.ContreValeurEur <> 0 Then
@@ -416,6 +418,8 @@ Public Class CLSContenuFichier
                                     operTemp.Montant = operTemp.ContreValeurEur / contreValeur2Eur
 
                                 End If
+                                ' Le montant est désormais dans la devise du compte
+                                operTemp.Devise_Operation = If(IsEmpty(objRemise.Compte_Emetteur.Devise_Compte, True), "EUR", objRemise.Compte_Emetteur.Devise_Compte)
 
                             End If
                             Dim strRequeteEcritureTalnemexTresorerie As String = Me.GetRequeteInsertionEcriturePrevisionelle(operTemp, objRemise, strDosCode, blnDebit)
@@ -525,7 +529,7 @@ Public Class CLSContenuFichier
             Dim strTypeDecalage As String = Nothing
             Dim intDecalageDate As Integer = Releve.ReleveDecalageDate(remi.CodeOperationPourEcriture, strDosCode, strTypeDecalage)
             Dim intDecalageReel As Integer = intDecalageDate
-            If strTypeDecalage <> "Calendaire" AndAlso Not strTypeDecalage Is Nothing Then intDecalageReel = DecalageDateJourOuvre(ope.Date_Valeur, CInt(strTypeDecalage))
+            If strTypeDecalage <> "Calendaire" AndAlso Not strTypeDecalage Is Nothing Then intDecalageReel = DecalageDateJourOuvre(ope.Date_Valeur, intDecalageDate)
             Dim DateOperation As Date = ope.Date_Valeur
             Dim DateEffet As Date = ope.Date_Valeur.AddDays(intDecalageReel)
 
@@ -572,14 +576,14 @@ Public Class CLSContenuFichier
             Dim strTypeDecalage As String = Nothing
             Dim intDecalageDate As Integer = Releve.ReleveDecalageDate(remi.CodeOperationPourEcriture, strDosCode, strTypeDecalage)
             Dim intDecalageReel As Integer = intDecalageDate
-            If strTypeDecalage <> "Calendaire" AndAlso Not strTypeDecalage Is Nothing Then intDecalageReel = DecalageDateJourOuvre(remi.DateExecution, CInt(strTypeDecalage))
+            If strTypeDecalage <> "Calendaire" AndAlso Not strTypeDecalage Is Nothing Then intDecalageReel = DecalageDateJourOuvre(remi.DateExecution, intDecalageDate)
 
             Dim DateOperation As Date = remi.DateExecution
             Dim DateEffet As Date = remi.DateExecution.AddDays(intDecalageReel)
             If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
-                Return String.Format("INSERT INTO ECRITURE (DOS_CODE, ECR_DATEOPE, ECR_DATEVAL, ECR_PREV, ECR_MONTANT_TRANSMIS, ECR_LIBELLE, ECR_REF, ECR_NUMPIECE, ECR_CODEOPE,ECR_DEVISE_TRANSMISE) VALUES ({0},{1},{2},1,{3},'{4}','{5}','{6}','{7}','{8}')", strDosCode, FormaterDate(DateOperation, False), FormaterDate(DateEffet, False), BaseDeDonnees.FormaterMontantSQL(decMontant), "Remise de " & intNbOpe & " opération" & Pluriel(intNbOpe, False), CleanSqlArgument(remi.Reference_Remise, False), "", remi.CodeOperationPourEcriture, "EUR")
+                Return String.Format("INSERT INTO ECRITURE (DOS_CODE, ECR_DATEOPE, ECR_DATEVAL, ECR_PREV, ECR_MONTANT_TRANSMIS, ECR_LIBELLE, ECR_REF, ECR_NUMPIECE, ECR_CODEOPE,ECR_DEVISE_TRANSMISE) VALUES ({0},{1},{2},1,{3},'{4}','{5}','{6}','{7}','{8}')", strDosCode, FormaterDate(DateOperation, False), FormaterDate(DateEffet, False), BaseDeDonnees.FormaterMontantSQL(decMontant), "Remise de " & intNbOpe & " opération" & Pluriel(intNbOpe, False), CleanSqlArgument(remi.Reference_Remise, False), "", remi.CodeOperationPourEcriture, CleanSqlArgument(If(IsEmpty(remi.Compte_Emetteur.Devise_Compte, True), "EUR", remi.Compte_Emetteur.Devise_Compte), False))
             Else
-                Return String.Format("INSERT INTO ECRITURE (DOS_CODE, ECR_DATEOPE, ECR_DATEVAL, ECR_PREV, ECR_MONTANT_TRANSMIS, ECR_LIBELLE, ECR_REF, ECR_NUMPIECE, ECR_CODEOPE,ECR_DEVISE_TRANSMISE) VALUES ({0},{1},{2},-1,{3},'{4}','{5}','{6}','{7}','{8}')", strDosCode, FormaterDate(DateOperation, False), FormaterDate(DateEffet, False), BaseDeDonnees.FormaterMontantSQL(decMontant), "Remise de " & intNbOpe & " opération" & Pluriel(intNbOpe, False), CleanSqlArgument(remi.Reference_Remise, False), "", remi.CodeOperationPourEcriture, "EUR")
+                Return String.Format("INSERT INTO ECRITURE (DOS_CODE, ECR_DATEOPE, ECR_DATEVAL, ECR_PREV, ECR_MONTANT_TRANSMIS, ECR_LIBELLE, ECR_REF, ECR_NUMPIECE, ECR_CODEOPE,ECR_DEVISE_TRANSMISE) VALUES ({0},{1},{2},-1,{3},'{4}','{5}','{6}','{7}','{8}')", strDosCode, FormaterDate(DateOperation, False), FormaterDate(DateEffet, False), BaseDeDonnees.FormaterMontantSQL(decMontant), "Remise de " & intNbOpe & " opération" & Pluriel(intNbOpe, False), CleanSqlArgument(remi.Reference_Remise, False), "", remi.CodeOperationPourEcriture, CleanSqlArgument(If(IsEmpty(remi.Compte_Emetteur.Devise_Compte, True), "EUR", remi.Compte_Emetteur.Devise_Compte), False))
             End If
 
         Catch Exp As Exception

@@ -132,7 +132,7 @@ Public Class CLSRequeteInsert
     Public Sub addMontant(ByVal strNomChamp As String, ByVal strMontant As String)
         Dim dblTemp As Decimal = 0
         strMontant = strMontant.Replace(",", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(".", System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-        If strMontant.Contains(".") Then strMontant = strMontant.Replace(".", ",")
+        If strMontant.Contains(".") AndAlso System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator <> "." Then strMontant = strMontant.Replace(".", ",")
         If Not Decimal.TryParse(strMontant, dblTemp) Then dblTemp = General.TransformeCDec(strMontant, Decimal.Zero)
         If BaseDeDonnees.IsFullSQL Then
             dicPaireClesValeurs.Add(strNomChamp, BaseDeDonnees.FormaterMontantSQL(CStr(dblTemp)))
@@ -167,7 +167,11 @@ Public Class CLSRequeteInsert
 
     Public Sub add(ByVal strNomChamp As String, ByVal dateValeurChamp As Date)
         Dim dateInsertSql As String = Nothing
-        dateInsertSql = "#" & dateValeurChamp.Month.ToString.PadLeft(2, "0") & "/" & dateValeurChamp.Day.ToString.PadLeft(2, "0") & "/" & dateValeurChamp.Year.ToString & "#"
+        If BaseDeDonnees.IsFullSQL Then
+            dateInsertSql = General.SQLFormaterDate(dateValeurChamp)
+        Else
+            dateInsertSql = "#" & dateValeurChamp.Month.ToString.PadLeft(2, "0") & "/" & dateValeurChamp.Day.ToString.PadLeft(2, "0") & "/" & dateValeurChamp.Year.ToString & "#"
+        End If
         dicPaireClesValeurs.Add(strNomChamp, dateInsertSql)
         dicPaireClesValeursBrutes.Add(strNomChamp, dateInsertSql)
     End Sub

@@ -101,7 +101,7 @@ Public Class CLSRequeteUpdate
         If blnSupprimerChampsNuls Then
             Dim hsTemporaire As New Hashtable
             For Each cle As String In hs.Keys
-                If hs.Item(cle) <> "NULL" Then
+                If CStr(hs.Item(cle)) <> "NULL" Then
                     hsTemporaire.Add(cle, hs(cle))
                 End If
             Next
@@ -110,7 +110,7 @@ Public Class CLSRequeteUpdate
         If blnSupprimerChampsVides Then
             Dim hsTemporaire As New Hashtable
             For Each cle As String In hs.Keys
-                If hs.Item(cle) <> "''" Then
+                If CStr(hs.Item(cle)) <> "''" Then
                     hsTemporaire.Add(cle, hs(cle))
                 End If
             Next
@@ -128,7 +128,7 @@ Public Class CLSRequeteUpdate
         sbUpdate.Append(" WHERE ")
         If hsWhere.AllKeys.Length = 0 Then
             ' on est pas cens passer l mais bon, pour la forme
-            sbUpdate.Append("1")
+            sbUpdate.Append("1 = 1 AND ")
         Else
             For Each h As String In hsWhere
                 sbUpdate.Append(h).Append(" = ").Append(hsWhere(h)).Append(" AND ")

@@ -144,7 +144,7 @@ Partial Public Module ContenuFichier
                     ' different currencies compare.
                     SetMontantMax(ExtractionDetailRemiseVirementInternational, ope.ContreValeurEur)
                     Dim MT101codendOp As String = Mid(Ligne, 247, 1)
-                    If MT101codendOp <> 0 Then
+                    If Val(MT101codendOp) <> 0 Then
                         SetPaysMontantMax(ExtractionDetailRemiseVirementInternational, ope.ContreValeurEur, Mid(Ligne, 203, 2))
                     End If
                 ElseIf Left(Ligne, 2) = "05" Then
@@ -251,8 +251,10 @@ Partial Public Module ContenuFichier
                     ' 21-character one.
                     If Mid(Ligne, 135, 1) = "1" Then
                         ExtractionDetailRemiseLMC.Compte_Emetteur = Recuperation_Info_Compte(Trim(Mid(Ligne, 136, 34)), "EUR")
+                        remise.Compte_Emetteur = Recuperation_Info_Compte(Trim(Mid(Ligne, 136, 34)), "EUR")
                     Else
                         ExtractionDetailRemiseLMC.Compte_Emetteur = Recuperation_Info_Compte(Trim(Mid(Ligne, 136, 21)), "EUR")
+                        remise.Compte_Emetteur = Recuperation_Info_Compte(Trim(Mid(Ligne, 136, 21)), "EUR")
                     End If
                     remise.Reference_Remise = Mid(Ligne, 111, 24)
                 ElseIf Left(Ligne, 2) = "04" Then

@@ -145,11 +145,13 @@ Partial Public Module ContenuFichier
                                 .Numero_Compte = objInfoCreditTransfert.CdtrAcct.Id.Item
                                 ' on recupere le BIC de la banque du destinataire
                                 If Not IsNothing(objInfoCreditTransfert.CdtrAgt) AndAlso Not IsNothing(objInfoCreditTransfert.CdtrAgt.FinInstnId) Then
-                                    ' Only a GenericIdentification3 id is copied. Any other
-                                    ' identifier form leaves Code_Bic as the new Compte_Emetteur
-                                    ' holds it.
+                                    ' Only a GenericIdentification3 id or a plain BIC is copied.
+                                    ' Any other identifier form leaves Code_Bic as the new
+                                    ' Compte_Emetteur holds it.
                                     If TypeOf objInfoCreditTransfert.CdtrAgt.FinInstnId.Item Is SCT.GenericIdentification3 Then
                                         .Code_Bic = CType(objInfoCreditTransfert.CdtrAgt.FinInstnId.Item, SCT.GenericIdentification3).Id
+                                    ElseIf TypeOf objInfoCreditTransfert.CdtrAgt.FinInstnId.Item Is String Then
+                                        .Code_Bic = TransformeCStr(objInfoCreditTransfert.CdtrAgt.FinInstnId.Item, False, True)
                                     End If
                                 Else
                                     .Code_Bic = "NOTPROVIDED"
@@ -331,7 +333,7 @@ Partial Public Module ContenuFichier
                         objOperation.Montant = objInfoDebitTransfert.InstdAmt.Value
                         objOperation.Date_Valeur = objInfoPaiemnt.ReqdColltnDt
                         objOperation.Reference = objInfoDebitTransfert.PmtId.EndToEndId
-                        If Not IsNothing(objInfoDebitTransfert.RmtInf.UstrdCollection) AndAlso objInfoDebitTransfert.RmtInf.UstrdCollection.Count > 0 Then
+                        If Not IsNothing(objInfoDebitTransfert.RmtInf) AndAlso Not IsNothing(objInfoDebitTransfert.RmtInf.UstrdCollection) AndAlso objInfoDebitTransfert.RmtInf.UstrdCollection.Count > 0 Then
                             objOperation.Libelle = objInfoDebitTransfert.RmtInf.UstrdCollection(0)
                         End If
                         objOperation.Devise_Operation = objInfoDebitTransfert.InstdAmt.Ccy

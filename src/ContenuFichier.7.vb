@@ -83,7 +83,7 @@ Partial Public Module ContenuFichier
                 uneRemise.Compte_Emetteur = Recuperation_Info_Compte(monPaymentInstructionInformation.DbtrAcct.Id.IBAN, monPaymentInstructionInformation.DbtrAcct.Ccy, "")
                 If (monPaymentInstructionInformation.DbtrAgt IsNot Nothing AndAlso monPaymentInstructionInformation.DbtrAgt.FinInstnId IsNot Nothing AndAlso monPaymentInstructionInformation.DbtrAgt.FinInstnId.BIC IsNot Nothing) Then
                     uneRemise.Compte_Emetteur.Code_Bic = General.TransformeCStr(monPaymentInstructionInformation.DbtrAgt.FinInstnId.BIC, False, True)
-                Else
+                ElseIf uneRemise.Compte_Emetteur.Code_Bic Is Nothing Then
                     uneRemise.Compte_Emetteur.Code_Bic = "NOTPROVIDED"
                 End If
 
@@ -100,7 +100,7 @@ Partial Public Module ContenuFichier
                     tmpOperation.Date_Valeur = monPaymentInstructionInformation.ReqdExctnDt
                     tmpOperation.Reference = monCreditTransfer.PmtId.EndToEndId
                     ' Only the first unstructured remittance line becomes the label.
-                    If Not IsNothing(monCreditTransfer.RmtInf) AndAlso monCreditTransfer.RmtInf.UstrdCollection.Count > 0 Then
+                    If Not IsNothing(monCreditTransfer.RmtInf) AndAlso Not IsNothing(monCreditTransfer.RmtInf.UstrdCollection) AndAlso monCreditTransfer.RmtInf.UstrdCollection.Count > 0 Then
                         tmpOperation.Libelle = monCreditTransfer.RmtInf.UstrdCollection.Item(0)
                     End If
                     tmpOperation.Devise_Operation = monCreditTransfer.Amt.InstdAmt.Ccy
@@ -468,9 +468,11 @@ Partial Public Module ContenuFichier
                 End With
 
             Catch ex As Exception
-
+                Throw
             Finally
-                objFileStream.Close()
+                If objFileStream IsNot Nothing Then
+                    objFileStream.Close()
+                End If
             End Try
 
             '#####################################################

@@ -158,6 +158,7 @@ Partial Public Module ContenuFichier
                     ' A batch only reaches RemiseCollection when its "T " line is read. A header
                     ' with no trailer is dropped, and so are its amounts.
                     [rem] = New Remise
+                    FoundNonEur = False
                     ' Operations read before the next "FO" line in this batch get no supplier
                     ' name.
                     NomFournisseur = Nothing
@@ -191,7 +192,7 @@ Partial Public Module ContenuFichier
                             Dim strGuichet As String = General.TransformeCStr(dt.Rows(0)("DOS_CG"), False, True)
                             Dim strIban As String = General.TransformeCStr(dt.Rows(0)("DOS_IBAN"), False, True)
                             accountNumber = strBanque & strGuichet & cpte
-                            If String.IsNullOrEmpty(accountNumber) AndAlso Not String.IsNullOrEmpty(strIban) Then
+                            If String.IsNullOrEmpty(strBanque & strGuichet) AndAlso Not String.IsNullOrEmpty(strIban) Then
                                 accountNumber = strIban
                             End If
                             RIB = accountNumber
@@ -231,8 +232,8 @@ Partial Public Module ContenuFichier
                     [rem].Nombre_Operations += 1
                     Dim ErrorOnAmount As Decimal = 0
                     ' The amount at column 386 is in hundredths: "000000000012345" gives 123.45.
-                    ' When parsing fails, the amount is not added and FoundNonEur is set. Nothing
-                    ' ever clears that flag, so it stays set for every later batch in the file.
+                    ' When parsing fails, the amount is not added and FoundNonEur is set. The
+                    ' flag is cleared at each batch header.
                     Dim read As String = Trim(Mid(Buffer, 386, 15))
                     If Decimal.TryParse(read, ErrorOnAmount) = True Then
                         [rem].Montant_Remise.Value += (ErrorOnAmount / 100)

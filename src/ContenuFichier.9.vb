@@ -42,7 +42,7 @@ Partial Public Module ContenuFichier
                     ' on one line. An empty file gives Nothing here, and the Split below throws
                     ' into the Catch.
                     Dim Line As String = sr.ReadLine
-                    Dim SplitLine As String() = Line.Split(CStr("'"))
+                    Dim SplitLine As String() = SplitEdifact(Line, CChar("'"))
                     Dim positionUNH As New List(Of Integer)
                     Dim i As Integer = 0
                     For Each Segment As String In SplitLine
@@ -66,7 +66,7 @@ Partial Public Module ContenuFichier
                         ' pieces, the first message scans 3 to 9 and the second scans 10 to 14.
                         Dim indexFinSegment As Integer = If(j < positionUNH.Count - 1, positionUNH(j + 1), SplitLine.Length - 1)
                         For k As Integer = indexdebutSegment To indexFinSegment
-                            Dim subSplitline As String() = SplitLine(k).Split(CStr("+"))
+                            Dim subSplitline As String() = SplitEdifact(SplitLine(k), CChar("+"))
                             Select Case subSplitline(0)
                                 Case "DTM"
                                     Dim SubSubSplitLine As String() = subSplitline(1).Split(CStr(":"))
@@ -86,6 +86,7 @@ Partial Public Module ContenuFichier
                                     End Select
                                 Case "MOA"
                                     Dim SubSubSplitLine As String() = subSplitline(1).Split(":".ToCharArray)
+                                    If SubSubSplitLine.Length < 3 Then ReDim Preserve SubSubSplitLine(2) : SubSubSplitLine(2) = ""
                                     Select Case SubSubSplitLine(0)
                                         Case "9" 'montant de l'opération
                                             operation.Montant = TransformeCDec(SubSubSplitLine(1))
@@ -112,7 +113,7 @@ Partial Public Module ContenuFichier
                                             'Activation du nombre de décimale en fonction de la devise
                                             If operation.Devise_Operation <> vDevise Then
                                                 vDevise = operation.Devise_Operation.ToUpper
-                                                If vDevise = "EUR" Then
+                                                If vDevise = "EUR" OrElse vDevise = "" Then
                                                     decinb = 2
                                                 Else
                                                     ' Quotes are doubled so the currency code stays
@@ -191,7 +192,7 @@ Partial Public Module ContenuFichier
 
                 clscontenu.RemiseCollection.Add(remise)
             Catch ex As Exception
-
+                Return Nothing
             End Try
         Else
             Try
@@ -199,7 +200,7 @@ Partial Public Module ContenuFichier
                 remise.Type_Remise = "Virement commercial EDIFACT"
                 Using sr As StreamReader = New StreamReader(Nom_fichier)
                     Dim Line As String = sr.ReadLine
-                    Dim SplitLine As String() = Line.Split(CStr("'"))
+                    Dim SplitLine As String() = SplitEdifact(Line, CChar("'"))
                     Dim positionUNH As New List(Of Integer)
                     Dim i As Integer = 0
                     For Each Segment As String In SplitLine
@@ -215,7 +216,7 @@ Partial Public Module ContenuFichier
                         Dim indexdebutSegment As Integer = positionUNH(j) + 1
                         Dim indexFinSegment As Integer = If(j < positionUNH.Count - 1, positionUNH(j + 1), SplitLine.Length - 1)
                         For k As Integer = indexdebutSegment To indexFinSegment
-                            Dim subSplitline As String() = SplitLine(k).Split(CStr("+"))
+                            Dim subSplitline As String() = SplitEdifact(SplitLine(k), CChar("+"))
                             Select Case subSplitline(0)
                                 Case "DTM"
                                     Dim SubSubSplitLine As String() = subSplitline(1).Split(CStr(":"))
@@ -239,6 +240,7 @@ Partial Public Module ContenuFichier
                                     End Select
                                 Case "MOA"
                                     Dim SubSubSplitLine As String() = subSplitline(1).Split(":".ToCharArray)
+                                    If SubSubSplitLine.Length < 3 Then ReDim Preserve SubSubSplitLine(2) : SubSubSplitLine(2) = ""
                                     Select Case SubSubSplitLine(0)
                                         Case "9" 'montant de l'opération
                                             remise.Montant_Remise.Value = remise.Montant_Remise.Value + TransformeCDec(SubSubSplitLine(1))
@@ -293,9 +295,8 @@ Partial Public Module ContenuFichier
 
                 clscontenu.RemiseCollection.Add(remise)
             Catch ex As Exception
-                ' In summary mode any parsing error returns Nothing. In full-detail mode the error
-                ' is swallowed and the partly filled content is still returned, so callers must
-                ' handle both outcomes.
+                ' In summary mode any parsing error returns Nothing. Full-detail mode does the
+                ' same.
                 Return Nothing
             End Try
         End If

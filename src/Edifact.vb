@@ -47,7 +47,7 @@ Public Module Edifact
         ' split on the apostrophe terminator.
         Using SRdr1 As New StreamReader(strCheminFichier)
             Dim strLigne As String = SRdr1.ReadLine
-            Dim aSegments() As String = strLigne.Split(CChar("'"))
+            Dim aSegments() As String = SplitEdifact(strLigne, CChar("'"))
             ' Each UNH segment starts one message, and each message becomes one row.
             Dim alIndexSegmentsUNH As New List(Of Integer)
             Dim idxSegment As Integer = 0
@@ -84,7 +84,7 @@ Public Module Edifact
 
                 For j As Integer = intIdxDTM To intIdxFin
 
-                    Dim strLigneOp() As String = aSegments(j).Split(CChar("+"))
+                    Dim strLigneOp() As String = SplitEdifact(aSegments(j), CChar("+"))
 
                     ' When a tag and qualifier repeat within a message, the later segment
                     ' overwrites the earlier value.
@@ -107,7 +107,7 @@ Public Module Edifact
                             If strMOAValue(0) = "9" Then
                                 drow("MONTANT_OPERATION") = TransformeCDec(strMOAValue(1), 0)
                                 drow("MONTANT_TOTAL_REMISE") = TransformeCDec(strMOAValue(1), 0)
-                                drow("VIR_DEVISE") = strMOAValue(2)
+                                If strMOAValue.Length > 2 Then drow("VIR_DEVISE") = strMOAValue(2)
                             End If
 
                         Case "FII"
@@ -226,7 +226,7 @@ Public Module Edifact
         Using SRdr1 As New StreamReader(strFichier)
 
             Dim strLigne As String = SRdr1.ReadLine
-            Dim aSegments() As String = strLigne.Split(CChar("'"))
+            Dim aSegments() As String = SplitEdifact(strLigne, CChar("'"))
 
             'Entete
             If aSegments(0).StartsWith("UNB") Then
@@ -286,7 +286,7 @@ Public Module Edifact
 
                 For j As Integer = intIdxDTM To intIdxFin
 
-                    Dim strLigneOp() As String = aSegments(j).Split(CChar("+"))
+                    Dim strLigneOp() As String = SplitEdifact(aSegments(j), CChar("+"))
 
                     Select Case strLigneOp(0)
                         Case "DTM"
@@ -301,7 +301,7 @@ Public Module Edifact
                             Dim strMOAValue() As String = strLigneOp(1).Split(CChar(":"))
                             If strMOAValue(0) = "9" Then
                                 drowDetail("VIR_MONTANT") = TransformeCDec(strMOAValue(1), 0)
-                                drowDetail("VIR_DEVISE") = strMOAValue(2)
+                                If strMOAValue.Length > 2 Then drowDetail("VIR_DEVISE") = strMOAValue(2)
                             End If
 
                         Case "FII"
@@ -347,6 +347,30 @@ Public Module Edifact
     Private Function PredicateEqualsUNH(ByVal s As String) As Boolean
         ' True only for the bare tag. A segment with data, such as "UNH+1+...", does not match.
         Return s = "UNH"
+    End Function
+
+    ''' <summary>
+    ''' Découpe une chaîne sur un séparateur en tenant compte du caractère de libération "?"
+    ''' </summary>
+    Friend Function SplitEdifact(ByVal s As String, ByVal cSep As Char) As String()
+        Dim lst As New List(Of String)
+        Dim sb As New System.Text.StringBuilder
+        Dim k As Integer = 0
+        While k < s.Length
+            If s(k) = "?"c AndAlso k + 1 < s.Length Then
+                sb.Append(s(k)).Append(s(k + 1))
+                k += 2
+            ElseIf s(k) = cSep Then
+                lst.Add(sb.ToString())
+                sb.Length = 0
+                k += 1
+            Else
+                sb.Append(s(k))
+                k += 1
+            End If
+        End While
+        lst.Add(sb.ToString())
+        Return lst.ToArray()
     End Function
 
 

@@ -27,7 +27,7 @@ Partial Public Module General
 		Try
 			' The first four characters (country code and check digits) are moved to the end
 			' before conversion, as the IBAN check requires. A string shorter than four characters
-			' throws here, and "22" is returned.
+			' throws here, and an empty string is returned.
 			pValeur = pValeur.Substring(4, pValeur.Length - 4) & pValeur.Substring(0, 4)
 			'Boucle de transfo des lettres en chiffre 
 			strConv = ""
@@ -58,10 +58,11 @@ Partial Public Module General
 			strClef = Format(98 - intMod, "00")
 
 		Catch ex As Exception
+			strClef = String.Empty
 		End Try
 
-		' On any exception the function returns the initial "22" rather than failing, so callers
-		' cannot tell a computed "22" from an error.
+		' On any exception the function returns an empty string, so callers can tell a computed
+		' key from an error.
 		Return strClef
 
 	End Function
@@ -276,6 +277,7 @@ Partial Public Module General
 		Dim intTaille As Integer = CInt(DtPosition.Rows(0)("TAILLE"))
 		' BankIdentifierPosition is 1-based, hence the minus one. TAILLE is the length of the bank
 		' identifier read from that position.
+		If strIban.Length < intPositionBic - 1 + intTaille Then : Return Nothing : End If
 		Dim strBicData As String = strIban.Substring(intPositionBic - 1, intTaille)
 		If strIban.Length < intTaille + 4 Then : Return Nothing : End If
 
@@ -734,9 +736,9 @@ Partial Public Module General
 	Public Function isBic(ByVal Bic As String) As Boolean
 		' Eight characters, or eleven with a branch code. The seventh character excludes 0 and 1,
 		' and the eighth excludes O. Lowercase letters never match.
-		Dim pattern As String = "[A-Z]{6}[A-Z2-9][A-NP-Z0-9]([A-Z0-9]{3}){0,1}"
-		' The pattern has no ^ or $, so IsMatch succeeds when a matching sequence appears anywhere
-		' in Bic. A Nothing Bic throws ArgumentNullException.
+		Dim pattern As String = "^[A-Z]{6}[A-Z2-9][A-NP-Z0-9]([A-Z0-9]{3}){0,1}\z"
+		' The pattern is anchored, so IsMatch succeeds only when the whole of Bic matches. A
+		' Nothing Bic throws ArgumentNullException.
 		Dim valid As Boolean = Regex.IsMatch(Bic, pattern)
 
 		Return valid

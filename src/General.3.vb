@@ -451,7 +451,7 @@ Partial Public Module General
                     Exit Sub
                 End If
                 Dim nomFichier As String = System.IO.Path.GetFileName(strCheminCompletFichier)
-                Dim strCheminPourArchivageFichier As String = System.IO.Path.Combine(strDossierArchivage, nomFichier & "_" & Format(System.DateTime.Now, "yyyy-MM-dd hh.mm.ss") & ".bak")
+                Dim strCheminPourArchivageFichier As String = System.IO.Path.Combine(strDossierArchivage, nomFichier & "_" & Format(System.DateTime.Now, "yyyy-MM-dd HH.mm.ss") & ".bak")
                 If System.IO.File.Exists(strCheminPourArchivageFichier) Then
                     System.IO.File.Delete(strCheminPourArchivageFichier)
                 End If

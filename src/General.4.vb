@@ -134,11 +134,10 @@ Partial Public Module General
         Dim blnOK As Boolean
         'Vérification que la date du jour est ouvrable (pas samedi, dimanche ou jour férié)
 
-        Do
-            ' The step is the remaining count, not one day, and it only shrinks by one when a
-            ' working day is hit, so a non-working day repeats the same step. Example: Friday with
-            ' 1 gives Saturday, Sunday, then Monday, where the count reaches 0.
-            dtDateOrigin = dtDateOrigin.AddDays(intJourDecalage)
+        Do While intJourDecalage > 0
+            ' The step is one day, and the count only shrinks by one when a working day is hit.
+            ' Example: Friday with 1 gives Saturday, Sunday, then Monday, where the count reaches 0.
+            dtDateOrigin = dtDateOrigin.AddDays(1)
             nbJourDecalage += 1
             blnOK = True
 
@@ -153,26 +152,30 @@ Partial Public Module General
             'Victoire 1945
             If dtDateOrigin.Day = 8 AndAlso dtDateOrigin.Month = 5 Then blnOK = False
             'Fete Nationale
-            If dtDateOrigin.Day = 7 AndAlso dtDateOrigin.Month = 7 Then blnOK = False
+            If dtDateOrigin.Day = 14 AndAlso dtDateOrigin.Month = 7 Then blnOK = False
+            'Assomption
+            If dtDateOrigin.Day = 15 AndAlso dtDateOrigin.Month = 8 Then blnOK = False
             'Jour des saints
             If dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 11 Then blnOK = False
             'Armistice 1918
             If dtDateOrigin.Day = 11 AndAlso dtDateOrigin.Month = 11 Then blnOK = False
+            'Noel
+            If dtDateOrigin.Day = 25 AndAlso dtDateOrigin.Month = 12 Then blnOK = False
 
             'fetes religieuses
 
             'Lundis de Pâques
-            If (dtDateOrigin.Day = 8 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2012) _
-            OrElse (dtDateOrigin.Day = 31 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2013) _
-            OrElse (dtDateOrigin.Day = 20 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2014) _
-            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2015) _
-            OrElse (dtDateOrigin.Day = 27 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2016) _
-            OrElse (dtDateOrigin.Day = 16 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2017) _
-            OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2018) _
-            OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2019) _
-            OrElse (dtDateOrigin.Day = 12 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2020) _
-            OrElse (dtDateOrigin.Day = 4 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2021) _
-            OrElse (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2022) Then blnOK = False
+            If (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2012) _
+            OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2013) _
+            OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2014) _
+            OrElse (dtDateOrigin.Day = 6 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2015) _
+            OrElse (dtDateOrigin.Day = 28 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2016) _
+            OrElse (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2017) _
+            OrElse (dtDateOrigin.Day = 2 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2018) _
+            OrElse (dtDateOrigin.Day = 22 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2019) _
+            OrElse (dtDateOrigin.Day = 13 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2020) _
+            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2021) _
+            OrElse (dtDateOrigin.Day = 18 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2022) Then blnOK = False
 
             'Ascension
             If (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2012) _
@@ -190,10 +193,10 @@ Partial Public Module General
             'Lundis de Pentecote
             If (dtDateOrigin.Day = 28 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2012) _
             OrElse (dtDateOrigin.Day = 20 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2013) _
-            OrElse (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2014) _
-            OrElse (dtDateOrigin.Day = 14 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2015) _
+            OrElse (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2014) _
+            OrElse (dtDateOrigin.Day = 25 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2015) _
             OrElse (dtDateOrigin.Day = 16 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2016) _
-            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2017) _
+            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2017) _
             OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2018) _
             OrElse (dtDateOrigin.Day = 10 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2019) _
             OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2020) _
@@ -203,11 +206,11 @@ Partial Public Module General
             If blnOK Then intJourDecalage -= 1
 
 
-        Loop Until intJourDecalage <= 0
+        Loop
 
-        ' The loop runs at least once and stops when the count is zero or below, so this returns
-        ' that remaining count rather than the number of days moved.
-        Return intJourDecalage
+        ' The loop stops when the count reaches zero (a count of zero or below moves no day), so
+        ' this returns the number of days moved.
+        Return nbJourDecalage
 
     End Function
 
@@ -241,26 +244,30 @@ Partial Public Module General
             'Victoire 1945
             If dtDateOrigin.Day = 8 AndAlso dtDateOrigin.Month = 5 Then blnOK = False
             'Fete Nationale
-            If dtDateOrigin.Day = 7 AndAlso dtDateOrigin.Month = 7 Then blnOK = False
+            If dtDateOrigin.Day = 14 AndAlso dtDateOrigin.Month = 7 Then blnOK = False
+            'Assomption
+            If dtDateOrigin.Day = 15 AndAlso dtDateOrigin.Month = 8 Then blnOK = False
             'Jour des saints
             If dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 11 Then blnOK = False
             'Armistice 1918
             If dtDateOrigin.Day = 11 AndAlso dtDateOrigin.Month = 11 Then blnOK = False
+            'Noel
+            If dtDateOrigin.Day = 25 AndAlso dtDateOrigin.Month = 12 Then blnOK = False
 
             'fetes religieuses
 
             'Lundis de Pâques
-            If (dtDateOrigin.Day = 8 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2012) _
-            OrElse (dtDateOrigin.Day = 31 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2013) _
-            OrElse (dtDateOrigin.Day = 20 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2014) _
-            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2015) _
-            OrElse (dtDateOrigin.Day = 27 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2016) _
-            OrElse (dtDateOrigin.Day = 16 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2017) _
-            OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2018) _
-            OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2019) _
-            OrElse (dtDateOrigin.Day = 12 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2020) _
-            OrElse (dtDateOrigin.Day = 4 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2021) _
-            OrElse (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2022) Then blnOK = False
+            If (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2012) _
+            OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2013) _
+            OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2014) _
+            OrElse (dtDateOrigin.Day = 6 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2015) _
+            OrElse (dtDateOrigin.Day = 28 AndAlso dtDateOrigin.Month = 3 And dtDateOrigin.Year = 2016) _
+            OrElse (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2017) _
+            OrElse (dtDateOrigin.Day = 2 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2018) _
+            OrElse (dtDateOrigin.Day = 22 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2019) _
+            OrElse (dtDateOrigin.Day = 13 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2020) _
+            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2021) _
+            OrElse (dtDateOrigin.Day = 18 AndAlso dtDateOrigin.Month = 4 And dtDateOrigin.Year = 2022) Then blnOK = False
 
             'Ascension
             If (dtDateOrigin.Day = 17 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2012) _
@@ -278,10 +285,10 @@ Partial Public Module General
             'Lundis de Pentecote
             If (dtDateOrigin.Day = 28 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2012) _
             OrElse (dtDateOrigin.Day = 20 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2013) _
-            OrElse (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2014) _
-            OrElse (dtDateOrigin.Day = 14 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2015) _
+            OrElse (dtDateOrigin.Day = 9 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2014) _
+            OrElse (dtDateOrigin.Day = 25 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2015) _
             OrElse (dtDateOrigin.Day = 16 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2016) _
-            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2017) _
+            OrElse (dtDateOrigin.Day = 5 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2017) _
             OrElse (dtDateOrigin.Day = 21 AndAlso dtDateOrigin.Month = 5 And dtDateOrigin.Year = 2018) _
             OrElse (dtDateOrigin.Day = 10 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2019) _
             OrElse (dtDateOrigin.Day = 1 AndAlso dtDateOrigin.Month = 6 And dtDateOrigin.Year = 2020) _
@@ -325,6 +332,7 @@ Partial Public Module General
             Dim drAutorisation As DataRow = RecupererDonneesDataRow("SELECT * FROM PROFILS_SE WHERE PROFIL_SE = '" & CleanSqlArgument(strProfil, False) & "'", ListeModule.ModuleSociete.BDD, Nothing, True, -1, Nothing, Nothing)
 
             With profil
+                .NOM = strProfil
                 .DROITS_ADMINISTRATEUR = BooleanToCodeCrypte(TransformeCBool(drAutorisation.Item("DROIT_ADMIN")))
                 .PASSWORD = TransformeCStr(drAutorisation.Item("MDP"), False, True)
                 .DROITS_MANAGER_RISQUE = BooleanToCodeCrypte(TransformeCBool(drAutorisation.Item("DROIT_GESTIONNAIRE_RISQUE")))

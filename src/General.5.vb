@@ -20,7 +20,7 @@ Partial Public Module General
         ''' The output is eleven semicolon-separated whole-millisecond fields, in this order:
         ''' tempsSynchronisationSem, average association, flux retrieval, average flux send, sync
         ''' date reception, statement send, four smartphone averages, then the total. A list that is
-        ''' Nothing yields 0 for its fields.
+        ''' Nothing or empty yields 0 for its fields.
         ''' </summary>
         Public Overrides Function ToString() As String
             Dim lstr As New Text.StringBuilder
@@ -28,7 +28,7 @@ Partial Public Module General
             lstr.Append(";")
 
             Dim tempsTotal As Double = 0
-            If Not (tempsAssociationSmartphone Is Nothing) Then
+            If Not (tempsAssociationSmartphone Is Nothing) AndAlso tempsAssociationSmartphone.Count > 0 Then
                 For Each temp As TimeSpan In tempsAssociationSmartphone
                     ' Each timing is rounded to whole milliseconds before summing, and CInt rounds
                     ' halves to even, so 2.5 ms counts as 2.
@@ -48,7 +48,7 @@ Partial Public Module General
             lstr.Append(";")
 
             Dim tempsTotalEnvoiFlux As Double = 0
-            If Not (tempsEnvoiFlux Is Nothing) Then
+            If Not (tempsEnvoiFlux Is Nothing) AndAlso tempsEnvoiFlux.Count > 0 Then
                 For Each temp As TimeSpan In tempsEnvoiFlux
                     tempsTotalEnvoiFlux += CInt(temp.TotalMilliseconds)
                 Next
@@ -74,7 +74,7 @@ Partial Public Module General
             If Not (smartphones Is Nothing) AndAlso smartphones.Count > 0 Then
                 For Each smartphone As LogSmartphone In General.log.smartphones
                     tempsReceptionListeFlux += CInt(smartphone.tempsReceptionListeFlux.TotalMilliseconds)
-                    If Not (smartphone.tempsReceptionFlux Is Nothing) Then
+                    If Not (smartphone.tempsReceptionFlux Is Nothing) AndAlso smartphone.tempsReceptionFlux.Count > 0 Then
                         Dim tempsReception As Decimal = 0
                         For Each temp As TimeSpan In smartphone.tempsReceptionFlux
                             tempsReception += CInt(temp.TotalMilliseconds)
@@ -91,7 +91,7 @@ Partial Public Module General
                 Next
                 ' Convert.ToInt32 on a Decimal rounds halves to even. The four averages are
                 ' divided by the number of smartphones, including phones whose tempsReceptionFlux
-                ' is Nothing and so added nothing to the flux sum.
+                ' is Nothing or empty and so added nothing to the flux sum.
                 lstr.Append(Convert.ToInt32(tempsReceptionListeFlux / smartphones.Count) & ";" & Convert.ToInt32(tempsReceptionFlux / smartphones.Count) & ";" & Convert.ToInt32(tempsReceptionReleve / smartphones.Count) & ";" & Convert.ToInt32(tempsActionFlux / smartphones.Count))
                 tempsReceptionListeFlux /= smartphones.Count
                 tempsReceptionFlux /= smartphones.Count
@@ -319,12 +319,12 @@ Partial Public Module General
         'Pour les manipulations sur la base du param diver par exemple
         Sub New(ByVal strChaineInputPP As String, ByVal strModulePP As String, ByVal strTablePP As String, ByVal strChampSQLPP As String)
             _Chaine = strChaineInputPP
-            CorrelationChaineTableau("CHAINE", "06_Constructeur2")
             _strModule = strModulePP
             _strTable = strTablePP
             _strChampSQL = strChampSQLPP
-            ' The string is parsed before the target fields are set, so this call is the one that
-            ' writes it to _strTable.
+            CorrelationChaineTableau("CHAINE", "06_Constructeur2")
+            ' The string is parsed after the target fields are set, so parsing already writes it
+            ' to _strTable and this call writes it again.
             MajTableSQL("07_Constructeur2")
         End Sub
 
@@ -347,8 +347,7 @@ Partial Public Module General
                     _Chaine = dt.Rows(0)(_strChampSQL).ToString
                 Else
                     ' Only PARAM_DIVERS in AccesModules.ListeModule.ModuleReleve is seeded with
-                    ' default settings. _Chaine is not loaded from that row in this call, so it
-                    ' stays empty here.
+                    ' default settings. _Chaine is then read back from the seeded row.
                     If dt.Rows.Count = 0 AndAlso _strModule = AccesModules.ListeModule.ModuleReleve.BDD() AndAlso _strTable = "PARAM_DIVERS" Then
 
                         'On a rien : Erreur de développement : 
@@ -367,6 +366,10 @@ Partial Public Module General
                         Console.WriteLine(sql)
 
                         BaseDeDonnees.ExecuterRequete(sql, AccesModules.ListeModule.ModuleReleve.BDD())
+                        dt = BaseDeDonnees.RecupererDonneesBase("SELECT " & _strChampSQL & " FROM " & _strTable, _strModule)
+                        If Not (dt Is Nothing) AndAlso dt.Rows.Count > 0 Then
+                            _Chaine = dt.Rows(0)(_strChampSQL).ToString
+                        End If
 
                     ElseIf Not (dt Is Nothing) Then
                         sql = "CREATE TABLE " & _strTable & " ("
@@ -421,7 +424,7 @@ Partial Public Module General
                         Dim strValeur As String = _TableauChaine.Item(strCle)
                         _Chaine &= strCle & "=" & strValeur & "|"
                     Next
-                    _Chaine = _Chaine.Substring(0, _Chaine.Length - 1)
+                    If _Chaine.Length > 0 Then _Chaine = _Chaine.Substring(0, _Chaine.Length - 1)
             End Select
             MajTableSQL(From)
         End Sub
@@ -663,6 +666,7 @@ Partial Public Module General
                     Catch ex As Exception
                         AddErreurSev2ToLog("Erreur lors de la création du dossier d'archivage '" & CheminDossierArchivage & " : " & ex.Message)
                         CheminDossierArchivage = System.IO.Path.GetDirectoryName(Chemin_Complet_Fichier)
+                        deplacerDuFichier = False
                         'On continue l'intégration du relevé sans archiver
                     End Try
                 End If
@@ -688,9 +692,8 @@ Partial Public Module General
                     Nouveau_Nom_Fichier = System.IO.Path.GetFileNameWithoutExtension(Chemin_Complet_Fichier) & ".BAK"
                 Case Else
                     Dim Horodattage As String
-                    ' "hh" is the 12-hour clock, so 9:05:07 in the morning and in the evening both
-                    ' give 09.05.07.
-                    Horodattage = Format(Date.Now, "yyyy-MM-dd hh.mm.ss")
+                    ' "HH" is the 24-hour clock, so 9:05:07 in the evening gives 21.05.07.
+                    Horodattage = Format(Date.Now, "yyyy-MM-dd HH.mm.ss")
                     Nouveau_Nom_Fichier = System.IO.Path.GetFileNameWithoutExtension(Chemin_Complet_Fichier) & "_" & Horodattage & ".BAK"
             End Select
             Dim Nouveau_Chemin_Fichier As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Chemin_Complet_Fichier), Nouveau_Nom_Fichier)

@@ -37,12 +37,12 @@ Partial Public Module General
     ''' </summary>
     Public Function GeneralControlerValiditeIBAN(ByVal strNumeroCompte As String) As String
 
-        If strNumeroCompte.Length < 2 OrElse Not strNumeroCompte.StartsWith("FR") Then
+        If strNumeroCompte.Length < 9 OrElse Not strNumeroCompte.StartsWith("FR") Then
             Return Nothing
         End If
 
-        ' Runs outside the Try, so an FR number shorter than 9 characters makes Substring throw to
-        ' the caller.
+        ' Numbers shorter than 9 characters returned Nothing above, so the bank code is always
+        ' present here.
         Dim strCodeBanque = strNumeroCompte.Substring(4, 5)
         Dim strcheminFichier As String = ""
         Dim DtCorrespondanceBanque As New DataTable
@@ -202,9 +202,8 @@ Partial Public Module General
     ''' </summary>
     Public Function GeneralControlerLongueurIban(ByVal strNumeroCompte As String, Optional ByRef objTable As DataTable = Nothing) As String
 
-        ' Runs outside the Try, so an input under 2 characters makes Substring throw to the
-        ' caller.
-        Dim strCodePays = strNumeroCompte.Substring(0, 2)
+        ' Cut inside the Try, so an input under 2 characters ends in the Catch.
+        Dim strCodePays As String
         Dim strErreur As String = ""
         Dim strQuery As String
         Dim IntLongueurEgale As Integer
@@ -213,6 +212,7 @@ Partial Public Module General
         Try
 
 
+            strCodePays = strNumeroCompte.Substring(0, 2)
             If objTable Is Nothing Then
                 strQuery = "SELECT FOR_CODE,FOR_LONGUEUR FROM CODE_PAYS_EUROPE "
                 objTable = BaseDeDonnees.RecupererDonneesBase(strQuery, BaseDeDonnees.ListeBDD.BPEURO, True, Nothing, -1, Nothing, Nothing)
@@ -354,6 +354,7 @@ Partial Public Module General
 
         ' BankIdentifierPosition is 1-based, hence the -1. With position 5 and size 5, characters
         ' 5 to 9 of the IBAN are taken.
+        If strIBAN.Length < intDebCodeBanque - 1 + CInt(dtTailleBanque.Rows(0)("TAILLE")) Then Return Nothing
         Dim strCodeBanqueInternational As String = strIBAN.Substring(intDebCodeBanque - 1, dtTailleBanque.Rows(0)("TAILLE"))
         If strCodeBanqueInternational = "" Then Return Nothing
 
@@ -466,6 +467,7 @@ Partial Public Module General
         Dim intDebCodeBanque = 0
         intDebCodeBanque = rowTailleBanque("BankIdentifierPosition")
 
+        If strIBAN.Length < intDebCodeBanque - 1 + CInt(rowTailleBanque("TAILLE")) Then Return Nothing
         Dim strCodeBanqueInternational As String = strIBAN.Substring(intDebCodeBanque - 1, rowTailleBanque("TAILLE"))
         If strCodeBanqueInternational = "" Then Return Nothing
 

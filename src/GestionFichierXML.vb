@@ -92,10 +92,10 @@ Public Module GestionFichierXML
                 ' ?><D><H/><Stmt>2</Stmt></BkToCstmrStmt></D>" becomes
                 ' "<D><H/><Stmt>1</Stmt><Stmt>2</Stmt></BkToCstmrStmt></D>".
                 strFichier2 = Mid(strFichier, CInt(intStartPosInstr), CInt(intFinPos - intStartPosInstr))
-                ' AppendAllText adds to whatever the file already holds, so the target must be
-                ' absent or empty before this function runs. It writes UTF-8, while the text was
-                ' decoded with the ANSI code page.
-                File.AppendAllText(strPathFichier, strFichier2)
+                ' WriteAllBytes with append adds to whatever the file already holds, so the target
+                ' must be absent or empty before this function runs. GetBytes encodes with the
+                ' same default code page the text was decoded with, and adds no byte order mark.
+                My.Computer.FileSystem.WriteAllBytes(strPathFichier, System.Text.Encoding.Default.GetBytes(strFichier2), True)
                 intStartPosInstr = intDebutPos
                 ' The +1 offsets keep each search from finding the match it started on. The next
                 ' closing tag is looked for after the new start, and the next start after that
@@ -110,7 +110,7 @@ Public Module GestionFichierXML
             ' length 100 and start 41 it is Right(s, 60), characters 41 to 100. With a single
             ' document the loop never runs, the whole text is written here, and the function
             ' returns 1.
-            File.AppendAllText(strPathFichier, Right(strFichier, CInt(strFichier.Length + 1 - intStartPosInstr)))
+            My.Computer.FileSystem.WriteAllBytes(strPathFichier, System.Text.Encoding.Default.GetBytes(Right(strFichier, CInt(strFichier.Length + 1 - intStartPosInstr))), True)
 
             ' Number of documents merged into the file.
             Return i
@@ -139,7 +139,7 @@ Public Module GestionFichierXML
             ' Number of declarations: the pieces minus the leading one.
             Dim intNbrFichiers As Integer = filesNull.Length - 1
             'Si il n'y a qu'une seule balise alors on permet de continuer le processus en sauvegardant le fichier
-            If intNbrFichiers = 1 Then
+            If intNbrFichiers <= 1 Then
                 File.WriteAllBytes(strPathFichier, BytesFichier)
                 strFichier = Nothing
                 Return 1
@@ -151,11 +151,11 @@ Public Module GestionFichierXML
                 ' f_1.xml and f_2.xml.
                 If strContenant.Length > 0 Then
                     If i = 0 Then
-                        ' Split removed the "<?xml" marker, so it is put back. WriteAllText
-                        ' overwrites and writes UTF-8.
-                        File.WriteAllText(strPathFichier, "<?xml" & strContenant)
+                        ' Split removed the "<?xml" marker, so it is put back. WriteAllBytes
+                        ' overwrites, in the default code page the text was decoded with.
+                        File.WriteAllBytes(strPathFichier, System.Text.Encoding.Default.GetBytes("<?xml" & strContenant))
                     Else
-                        File.WriteAllText(Path.Combine(Path.GetDirectoryName(strPathFichier), Path.GetFileNameWithoutExtension(strPathFichier) & "_" & i & Path.GetExtension(strPathFichier)), "<?xml" & strContenant)
+                        File.WriteAllBytes(Path.Combine(Path.GetDirectoryName(strPathFichier), Path.GetFileNameWithoutExtension(strPathFichier) & "_" & i & Path.GetExtension(strPathFichier)), System.Text.Encoding.Default.GetBytes("<?xml" & strContenant))
                     End If
                     i += 1
                 End If
@@ -244,7 +244,7 @@ Public Module GestionFichierXML
 
                         ' AppendAllText adds to any existing file of the same name, so earlier
                         ' pieces with these names must not be present.
-                        File.AppendAllText(Path.Combine(Path.GetDirectoryName(strPathFichier), Path.GetFileNameWithoutExtension(strPathFichier) & "_" & instructionCounter & Path.GetExtension(strPathFichier)), strFichier.Substring(posDepartOld - 1, If(posDepart = 0, strFichier.Length - posDepartOld - 1, posDepart - posDepartOld - 1)))
+                        File.AppendAllText(Path.Combine(Path.GetDirectoryName(strPathFichier), Path.GetFileNameWithoutExtension(strPathFichier) & "_" & instructionCounter & Path.GetExtension(strPathFichier)), strFichier.Substring(posDepartOld - 1, If(posDepart = 0, strFichier.Length - posDepartOld + 1, posDepart - posDepartOld)))
                     Else
                         'Le bloc complet appartient à la structure en cours
                         File.AppendAllText(Path.Combine(Path.GetDirectoryName(strPathFichier), Path.GetFileNameWithoutExtension(strPathFichier) & "_" & instructionCounter & Path.GetExtension(strPathFichier)), strFichier)
@@ -263,6 +263,7 @@ Public Module GestionFichierXML
 
             Return instructionCounter
         Catch ex As Exception
+            If FileStreamSource IsNot Nothing Then FileStreamSource.Close()
             ' On failure, the source stays in place, pieces already written remain, and 0 is
             ' returned.
             GestionLogs.Ecrit_Log_Exception("Erreur pendant la fusion des blocs XML : " & ex.Message)
@@ -946,12 +947,12 @@ Public Module GestionFichierXML
             Get
                 ' NUM_SERIE must not be Nothing. The result is the text between the second and the
                 ' last hyphen: "AB-12-XYZ-9" gives "XYZ". With one hyphen, "AB-12" gives "AB".
-                ' With exactly two hyphens the length is negative and Substring throws.
+                ' With exactly two hyphens the text between them is empty and "" is returned.
                 If NUM_SERIE.Trim = "" OrElse NUM_SERIE.Contains("-") = False Then
                     Return ""
                 Else
                     'Extraire la matricule de NUM_SERIE 
-                    Return NUM_SERIE.Substring(NUM_SERIE.IndexOf("-", NUM_SERIE.IndexOf("-") + 1) + 1, NUM_SERIE.LastIndexOfAny("-") - NUM_SERIE.IndexOf("-", NUM_SERIE.IndexOf("-") + 1) - 1)
+                    Return NUM_SERIE.Substring(NUM_SERIE.IndexOf("-", NUM_SERIE.IndexOf("-") + 1) + 1, Math.Max(0, NUM_SERIE.LastIndexOfAny("-") - NUM_SERIE.IndexOf("-", NUM_SERIE.IndexOf("-") + 1) - 1))
                 End If
             End Get
         End Property
@@ -1163,6 +1164,11 @@ Public Module GestionFichierXML
                 thisTextWriter.Close()
             Catch ex As Exception
                 General.AddErreurSev2ToLog("Erreur lors de l'enregistrement du Config.xml : " & strfichierXMLCible & vbNewLine & ex.Message)
+                ' Closing flushes, which can fail again (full disk); the restore must still run.
+                Try
+                    If thisTextWriter IsNot Nothing Then thisTextWriter.Close()
+                Catch
+                End Try
                 If blnSauvegardeConfigXML Then gesOutput.RestaurerSauvegardeFichier()
             Finally
                 'Suppression du fichier de backup
@@ -1184,7 +1190,7 @@ Public Module GestionFichierXML
         ''' <remarks></remarks>
         Public Sub Serialize(ByRef objConfigXML As CONFIG_SE)
             Dim thisSerialize As XmlSerializer
-            Dim thisTextWriter As StreamWriter
+            Dim thisTextWriter As StreamWriter = Nothing
 
             ' Writes objConfigXML to its own FichierConfig, always with a backup.
             ' AutreFichierConfigXML = True leaves the external hash store untouched, so only the
@@ -1198,6 +1204,10 @@ Public Module GestionFichierXML
                 thisSerialize.Serialize(thisTextWriter, objConfigXML)
                 thisTextWriter.Close()
             Catch ex As Exception
+                Try
+                    If thisTextWriter IsNot Nothing Then thisTextWriter.Close()
+                Catch
+                End Try
                 gesOutput.RestaurerSauvegardeFichier()
             Finally
                 'Suppression du fichier de backup
@@ -2013,9 +2023,12 @@ Public Class CONF_CERT
             reader = XmlReader.Create(strFichier, settings)
 
             ' Parse the file. 
-            While (reader.Read())
-            End While
-            reader.Close()
+            Try
+                While (reader.Read())
+                End While
+            Finally
+                reader.Close()
+            End Try
         End Sub
 
         Public Sub booksSettingsValidationEventHandler(ByVal sender As Object, ByVal e As ValidationEventArgs)

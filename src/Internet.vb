@@ -69,6 +69,9 @@ Public Module Internet
 
             Return Nothing
 
+        Finally
+            If Flux IsNot Nothing Then Flux.Close()
+            If Resp IsNot Nothing Then Resp.Close()
         End Try
 
         Return page
@@ -87,6 +90,8 @@ Public Module Internet
         'Préparation des fichiers
         Dim fstream As New FileStream(Filename, FileMode.Create)
         Dim Buf(999) As Byte
+        Dim resp As System.Net.HttpWebResponse = Nothing
+        Dim Flux As System.IO.Stream = Nothing
         Try
             'Progress Bar
             If BarreProgression IsNot Nothing Then
@@ -103,11 +108,11 @@ Public Module Internet
             req.PreAuthenticate = True
 
             req.AllowAutoRedirect = True
-            Dim resp As System.Net.HttpWebResponse = req.GetResponse
-            Dim Flux As System.IO.Stream = req.GetResponse.GetResponseStream
+            resp = req.GetResponse
+            Flux = req.GetResponse.GetResponseStream
 
             'On passe la taille du fichier à la barre de progression
-            If BarreProgression IsNot Nothing Then
+            If BarreProgression IsNot Nothing AndAlso resp.ContentLength >= 0 Then
                 BarreProgression.Maximum = resp.ContentLength
             End If
 
@@ -169,6 +174,10 @@ Public Module Internet
             Return False
         Catch ex As System.Exception 'Autre erreur
             Return False
+        Finally
+            fstream.Close()
+            If Flux IsNot Nothing Then Flux.Close()
+            If resp IsNot Nothing Then resp.Close()
         End Try
         If BarreProgression IsNot Nothing Then
             BarreProgression.Visible = False
@@ -234,20 +243,23 @@ Public Module Internet
             Dim WebResp As System.Net.HttpWebResponse = DirectCast(WebR.GetResponse, System.Net.HttpWebResponse)
             Dim Flux As System.IO.Stream = WebR.GetResponse.GetResponseStream
 
-            Do
-                'Récupération du texte par 1000 caractère
-                Read = Flux.Read(Buf, 0, 1000)
-                'Par packet de 1000, conversion en asci
-                For I As Integer = 0 To Read - 1
-                    page = page + Chr(Buf(I))
-                Next
-                'Ajout du fichier à la variable
-                Application.DoEvents()
-            Loop Until Read = 0
+            Try
+                Do
+                    'Récupération du texte par 1000 caractère
+                    Read = Flux.Read(Buf, 0, 1000)
+                    'Par packet de 1000, conversion en asci
+                    For I As Integer = 0 To Read - 1
+                        page = page + Chr(Buf(I))
+                    Next
+                    'Ajout du fichier à la variable
+                    Application.DoEvents()
+                Loop Until Read = 0
 
 
-            Flux.Close()
-            WebResp.Close()
+            Finally
+                Flux.Close()
+                WebResp.Close()
+            End Try
             Return page
 
         Catch ex As System.Net.WebException

@@ -320,7 +320,7 @@ Module LanceurGeneral
                         ' FichierConfig is module-wide, so every later Deserialize and hash step
                         ' uses the shared file.
                         ConfigXMLSe.FichierConfig = sver_Fic_PathConfigHide
-                        LanceurGeneralTestPresenceConfigXML(False)
+                        Return LanceurGeneralTestPresenceConfigXML(False)
                     End If
                 End If
             End If

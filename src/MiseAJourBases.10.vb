@@ -51,14 +51,14 @@ Partial Public Module MiseAJourBases
             Dim intBdd As Integer
             intBdd = CInt(ListeModule.ModuleReleve.BDD)
             If Not glstBddSql Is Nothing AndAlso glstBddSql.Contains(SQLGetDbNameFromModule(CStr(intBdd))) Then
-                If Not RechercherColonne("DECALAGE_INTEGRATION_PREV", "DECALAGE_INTEGRATION_PREV", ListeModule.ModuleReleve.BDD) Then
+                If RechercherColonne("DECALAGE_INTEGRATION_PREV", "ECR_CODEOPE", ListeModule.ModuleReleve.BDD) Then
                     ' Widening to 250 characters keeps existing values. The statement text is
                     ' the same in both dialects.
                     Dim strRequete = "ALTER TABLE DECALAGE_INTEGRATION_PREV ALTER COLUMN ECR_CODEOPE varchar(250)"
                     ExecuterRequete(strRequete, ListeModule.ModuleReleve.BDD)
                 End If
             Else
-                If Not RechercherColonne("DECALAGE_INTEGRATION_PREV", "DECALAGE_INTEGRATION_PREV", ListeModule.ModuleReleve.BDD) Then
+                If RechercherColonne("DECALAGE_INTEGRATION_PREV", "ECR_CODEOPE", ListeModule.ModuleReleve.BDD) Then
                     Dim strRequete = "ALTER TABLE DECALAGE_INTEGRATION_PREV ALTER COLUMN ECR_CODEOPE varchar(250)"
                     ' On Access a failed ALTER returns False and version 16 is not recorded.
                     If ExecuterRequete(strRequete, ListeModule.ModuleReleve.BDD) = -1 Then Return False

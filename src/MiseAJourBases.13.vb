@@ -25,8 +25,8 @@ Partial Public Module MiseAJourBases
                     ' La colonne n'existe pas
                     strRequete = "ALTER TABLE SYNC_FILE_ZALVINIA ADD COLUMN ETAT VARCHAR(255);"
 
-                    ' In this branch the result of ExecuterRequete is not checked, so a failed
-                    ' ALTER does not stop the step; only an exception does. The Access branch
+                    ' In this branch the result of ExecuterRequete is not checked; the new
+                    ' columns are looked up again before the copy. The Access branch
                     ' below returns False on -1 instead.
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
                 End If
@@ -43,6 +43,10 @@ Partial Public Module MiseAJourBases
 
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
                 End If
+
+                If RechercherColonne("SYNC_FILE_ZALVINIA", "ETAT", ListeModule.ModuleZALVINIA.BDD()) = False OrElse
+                    RechercherColonne("SYNC_FILE_ZALVINIA", "DATE_ACTION", ListeModule.ModuleZALVINIA.BDD()) = False OrElse
+                    RechercherColonne("SYNC_FILE_ZALVINIA", "ACTEUR", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
 
                 ' The copy only runs while all three old columns still exist. If an earlier run
                 ' dropped even one of them, this block is skipped and those rows keep an empty
@@ -74,9 +78,8 @@ Partial Public Module MiseAJourBases
                         End If
                     Next
 
-                    ' The drops below run whatever this transaction returns; only an exception
-                    ' stops the step before them.
-                    ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing)
+                    ' The drops below run only when this transaction succeeds.
+                    If ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing) = -1 Then Return False
                 End If
 
                 If RechercherColonne("SYNC_FILE_ZALVINIA", "REFUS", ListeModule.ModuleZALVINIA.BDD()) And
@@ -100,7 +103,7 @@ Partial Public Module MiseAJourBases
                         End If
                     Next
 
-                    ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing)
+                    If ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing) = -1 Then Return False
                 End If
 
                 ' On va supprimer les colonnes obsolètes
@@ -192,7 +195,7 @@ Partial Public Module MiseAJourBases
                         End If
                     Next
 
-                    ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing)
+                    If ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing) = -1 Then Return False
                 End If
 
                 If RechercherColonne("SYNC_FILE_ZALVINIA", "REFUS", ListeModule.ModuleZALVINIA.BDD()) And
@@ -213,7 +216,7 @@ Partial Public Module MiseAJourBases
                         End If
                     Next
 
-                    ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing)
+                    If ExecuterTransaction(lstInsert, ListeModule.ModuleZALVINIA.BDD(), Nothing) = -1 Then Return False
                 End If
 
                 ' On va supprimer les colonnes obsolètes
@@ -287,6 +290,7 @@ Partial Public Module MiseAJourBases
                     ' La colonne n'existe pas
                     strRequete = "ALTER TABLE AUTH_SEV2 ADD COLUMN DATE_REFERENCE VARCHAR(255);"
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("AUTH_SEV2", "DATE_REFERENCE", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
                 ' CERTIFICAT
                 If RechercherColonne("AUTH_SEV2", "CERTIFICAT", ListeModule.ModuleZALVINIA.BDD()) = False Then
@@ -296,6 +300,7 @@ Partial Public Module MiseAJourBases
                     ' CERTIFICAT is text here and memo in the Access branch, the long-text type of
                     ' each engine.
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("AUTH_SEV2", "CERTIFICAT", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
             Else
                 ' DATE_REFERENCE
@@ -338,6 +343,7 @@ Partial Public Module MiseAJourBases
                     ' La colonne n'existe pas
                     strRequete = "ALTER TABLE SYNC_FILE_ZALVINIA ADD COLUMN ENVOYEUR VARCHAR(255);"
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("SYNC_FILE_ZALVINIA", "ENVOYEUR", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
                 ' DATE_ENVOI
                 If RechercherColonne("SYNC_FILE_ZALVINIA", "DATE_ENVOI", ListeModule.ModuleZALVINIA.BDD()) = False Then
@@ -345,6 +351,7 @@ Partial Public Module MiseAJourBases
                     strRequete = "ALTER TABLE SYNC_FILE_ZALVINIA ADD COLUMN DATE_ENVOI DateTime;"
 
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("SYNC_FILE_ZALVINIA", "DATE_ENVOI", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
                 ' SIGNATURES
                 If RechercherColonne("SYNC_FILE_ZALVINIA", "SIGNATURES", ListeModule.ModuleZALVINIA.BDD()) = False Then
@@ -352,6 +359,7 @@ Partial Public Module MiseAJourBases
                     strRequete = "ALTER TABLE SYNC_FILE_ZALVINIA ADD COLUMN SIGNATURES text;"
 
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("SYNC_FILE_ZALVINIA", "SIGNATURES", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
             Else
                 ' ENVOYEUR
@@ -399,6 +407,7 @@ Partial Public Module MiseAJourBases
                     strRequete = "ALTER TABLE AUTH_SEV2 ADD COLUMN SYNCHRONISATION_FLUX_SIGNE bit;"
 
                     ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD(), True, Nothing, True, -1, Nothing)
+                    If RechercherColonne("AUTH_SEV2", "SYNCHRONISATION_FLUX_SIGNE", ListeModule.ModuleZALVINIA.BDD()) = False Then Return False
                 End If
             Else
                 If RechercherColonne("AUTH_SEV2", "SYNCHRONISATION_FLUX_SIGNE", ListeModule.ModuleZALVINIA.BDD()) = False Then

@@ -321,12 +321,10 @@ Partial Public Module MiseAJourBases
 
                         General.AddErreurSev2ToLog(strMessageErreur)
 
-                        ' The copy is moved back only when nothing is at the original path. An
-                        ' existing file there is never overwritten.
+                        ' The copy is put back over the compacted file at the original path.
                         If File.Exists(strNomBaseCopySMR) Then
-                            If Not File.Exists(strChemin) Then
-                                File.Move(strNomBaseCopySMR, strChemin)
-                            End If
+                            If connectionSMR IsNot Nothing Then connectionSMR.Close()
+                            File.Copy(strNomBaseCopySMR, strChemin, True)
                         End If
 
                         blnretour = False

@@ -107,6 +107,7 @@ Partial Public Module MiseAJourBases
                 If intNumVersionSMR < 3 Then blnMaJForcee = True
 
                 ' detection si blnTurboUpdateNecessaire
+                If intNumVersionCOFACERATING > 1 Then blnTurboUpdateNecessaire = True
                 If intNumVersionSMR > 3 Then blnTurboUpdateNecessaire = True
                 If intNumVersionCONNEXION > 2 Then blnTurboUpdateNecessaire = True
                 If intNumVersionETEW > 8 Then blnTurboUpdateNecessaire = True

@@ -180,23 +180,29 @@ Partial Public Module MiseAJourBases
 
         Catch ex As Exception
             AddErreurSev2ToLog("Problème lors du test de '" & Path.Combine(gstrCheminDonnees, UCase(strNomBase)) & "' remplacement de la base par ca copie : " & ex.ToString)
+            If dbConnexion IsNot Nothing AndAlso dbConnexion.State = ConnectionState.Open Then dbConnexion.Close()
             ' Overwrites the file with the copy made by EffectuerBackUpBDD before the change.
-            RestaurerBackUpBDD(strBDD)
+            ' A failed restore keeps the .bak.
+            Try
+                RestaurerBackUpBDD(strBDD)
+            Catch exRestauration As Exception
+                strBAK = Nothing
+            End Try
         Finally
             If dbConnexion IsNot Nothing Then
                 If dbConnexion.State = ConnectionState.Open Then dbConnexion.Close()
             End If
         End Try
 
-        ' Runs after both success and restore, so the .bak never outlives the test. File.Delete
-        ' does nothing when the file is absent.
-        File.Delete(strBAK)
+        ' Runs after both success and restore; the .bak is kept only when the restore failed or its
+        ' path was never built. File.Delete does nothing when the file is absent.
+        If strBAK IsNot Nothing Then File.Delete(strBAK)
     End Sub
 
 
     ''' <summary>
     ''' Overwrites the local Access file of strBDD with its .bak and leaves the .bak in place.
-    ''' SQL-hosted bases are skipped and every error is swallowed.
+    ''' SQL-hosted bases are skipped; any error is logged and thrown to the caller.
     ''' </summary>
     Sub RestaurerBackUpBDD(ByVal strBDD As String)
         Try
@@ -222,6 +228,7 @@ Partial Public Module MiseAJourBases
                 Case ListeBDD.PJ_SMR : strNomBase = "SE_PJ_SMR.accdb"
                 Case ListeBDD.PAYSDEVISE : strNomBase = "SE_PaysDevise.accdb"
                 Case ListeBDD.CUSTOM : strNomBase = "SE_CUSTOM.accdb"
+                Case ListeModule.ModuleSEPAmailRUBIS.BDD : strNomBase = "SE_SMR.ACCDB"
             End Select
 
             Dim MyNomBDD As String = strNomBase.ToUpper().Replace(".ACCDB", "")
@@ -247,7 +254,8 @@ Partial Public Module MiseAJourBases
             fl.CopyTo(strSource, True)
             fl = Nothing
         Catch ex As Exception
-
+            AddErreurSev2ToLog("Erreur lors de la restauration de la base " & strBDD & " > " & ex.ToString)
+            Throw
         End Try
     End Sub
 

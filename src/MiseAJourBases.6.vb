@@ -29,13 +29,15 @@ Partial Public Module MiseAJourBases
                     ' A column is added only when RechercherColonne reports it missing, so running
                     ' this function again on a database already upgraded changes no schema.
                     strRequete = "ALTER TABLE SIGN_SUPER_SIGNATAIRE ADD COLUMN PLAFOND float;"
-                    BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing)
+                    If BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing) = -1 Then
+                        Return False
+                    End If
                     ' The ceiling is filled only in the same block that adds the column, so a
                     ' rerun never overwrites ceilings set since. 999999999999 is 10^12 - 1, far
                     ' below 2^53, so both float and double hold it exactly.
                     strRequete = "UPDATE SIGN_SUPER_SIGNATAIRE SET PLAFOND = 999999999999"
-                    ' In this branch the ALTER's own return value is not tested; only a -1 from
-                    ' the UPDATE ends the upgrade with False, before the version is recorded.
+                    ' Here a -1 from either the ALTER or the UPDATE ends the upgrade with False,
+                    ' before the version is recorded.
                     If BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing) = -1 Then
                         Return False
                     End If
@@ -395,12 +397,16 @@ Partial Public Module MiseAJourBases
             If Not BaseDeDonnees.glstBddSql Is Nothing AndAlso BaseDeDonnees.glstBddSql.Contains(BaseDeDonnees.SQLGetDbNameFromModule(IdModule)) Then
                 If RechercherColonne("RELANCE", "IDEXE", IdModule) = False Then
                     strRequete = "ALTER TABLE RELANCE ADD COLUMN IDEXE int;"
-                    BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing)
+                    If BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing) = -1 Then
+                        Return False
+                    End If
 
                     ' The index is created only inside the block that adds IDEXE, so a rerun never
                     ' tries to create indexIDEXE again, which would fail on a name already in use.
                     strRequete = "CREATE INDEX indexIDEXE  ON RELANCE  (IDEXE)"
-                    BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing)
+                    If BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing) = -1 Then
+                        Return False
+                    End If
                 End If
 
                 If RechercherColonne("RELANCE", "TIMESTAMP_EXE", IdModule) = False Then
@@ -409,7 +415,9 @@ Partial Public Module MiseAJourBases
                     '********************************************************************
                     'Exécuter la requete sans fenetre de warning
                     '********************************************************************
-                    BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing)
+                    If BaseDeDonnees.ExecuterRequete(strRequete, IdModule, True, Nothing, True, -1, Nothing) = -1 Then
+                        Return False
+                    End If
                 End If
             Else
                 '******************************************************

@@ -24,12 +24,11 @@ Partial Public Module MiseAJourBases
             If SoldeLia.BaseDeDonnees.glstBddSql IsNot Nothing AndAlso SoldeLia.BaseDeDonnees.glstBddSql.Contains(BaseDeDonnees.SQLGetDbNameFromModule(BDD_TS)) Then '//MGR-RELW-13
 
                 ' Each column is added only when RechercherColonne reports it missing, so the
-                ' upgrade can run again on a partly upgraded database. In this branch most
-                ' ALTER results are not checked. Only the backfill UPDATEs, the
-                ' DAT_BMT_CDN_ID_CONTACT ALTER and the CREATE TABLEs stop the upgrade on -1.
+                ' upgrade can run again on a partly upgraded database. In this branch every
+                ' ALTER, backfill UPDATE and CREATE TABLE stops the upgrade on -1.
                 If RechercherColonne("PORTEFEUILLE_SOLUTION", "ID_GROUPE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE PORTEFEUILLE_SOLUTION ADD ID_GROUPE int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 ' Runs on every pass, not only in the pass that adds ID_GROUPE, so all rows in
                 ' PORTEFEUILLE_SOLUTION are removed each time this upgrade runs. Its result is
@@ -39,19 +38,19 @@ Partial Public Module MiseAJourBases
 
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "COMPTE_TITRE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD COMPTE_TITRE varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "ID_CONTACT", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD ID_CONTACT int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "SIGNATAIRE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD SIGNATAIRE varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DOS_CPT_PLACEMENT", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DOS_CPT_PLACEMENT int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     ' Backfills the new column from DOS_CPT_PIVOT, which must already exist in
                     ' GROUPE_EQUILIBRAGE, or this statement fails and the upgrade returns
                     ' False. It runs only in the pass that adds the column, so values set
@@ -66,15 +65,15 @@ Partial Public Module MiseAJourBases
                     ' bit here matches YesNo in the Access branch. Existing rows get NULL,
                     ' because no default is written.
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DEPASSEMENT_PIED_COMPTE bit"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DEPASSEMENT_DECOUVERT", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DEPASSEMENT_DECOUVERT bit"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "CDN_MONTANT_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD CDN_MONTANT_MIN float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     ' There is no WHERE clause, so every existing group gets 150000. Rows
                     ' inserted later get NULL, because the column has no DEFAULT. The same
                     ' holds for every backfill in this block.
@@ -83,7 +82,7 @@ Partial Public Module MiseAJourBases
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "CDN_DUREE_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD CDN_DUREE_MIN int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     ' Each minimum duration pairs with the step set just after it. CDN gets 1
                     ' with 'JOUR', BMT gets 1 with 'AN', and DAT gets 1 with 'MOIS'.
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET CDN_DUREE_MIN = 1"
@@ -91,90 +90,90 @@ Partial Public Module MiseAJourBases
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "CDN_DUREE_PAS", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD CDN_DUREE_PAS varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET CDN_DUREE_PAS = 'JOUR'"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "BMT_MONTANT_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD BMT_MONTANT_MIN float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET BMT_MONTANT_MIN = 150000"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "BMT_DUREE_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD BMT_DUREE_MIN int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET BMT_DUREE_MIN = 1"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "BMT_DUREE_PAS", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD BMT_DUREE_PAS varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET BMT_DUREE_PAS = 'AN'"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DAT_MONTANT_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DAT_MONTANT_MIN float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     ' DAT gets 1500, a different default from the 150000 given to CDN and BMT.
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET DAT_MONTANT_MIN = 1500"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DAT_DUREE_MIN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DAT_DUREE_MIN int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET DAT_DUREE_MIN = 1"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DAT_DUREE_PAS", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DAT_DUREE_PAS varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                     strSQL = "UPDATE GROUPE_EQUILIBRAGE SET DAT_DUREE_PAS = 'MOIS'"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "DAT_BMT_CDN_ID_CONTACT", ListeModule.ModuleReleve.BDD) = False Then
-                    ' Unlike the neighbouring ALTERs in this branch, a failure here returns
+                    ' As with the neighbouring ALTERs in this branch, a failure here returns
                     ' False.
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD DAT_BMT_CDN_ID_CONTACT integer"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "PRC_REPARTITION_SICAV", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD PRC_REPARTITION_SICAV float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "PRC_REPARTITION_DAT_BMT_CDN", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD PRC_REPARTITION_DAT_BMT_CDN float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "PRC_REPARTITION_EPARGNE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD PRC_REPARTITION_EPARGNE float"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "TYPE_REPARTITION", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD TYPE_REPARTITION varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("GROUPE_EQUILIBRAGE", "LETTRE_DAT", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE GROUPE_EQUILIBRAGE ADD LETTRE_DAT varchar(255)"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
 
                 ' There is no backfill, so existing fund history rows keep NULL in ID_GROUPE
                 ' and ID_REMISE.
                 If RechercherColonne("HISTO_SICAV", "ID_GROUPE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE HISTO_SICAV ADD ID_GROUPE int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
                 If RechercherColonne("HISTO_SICAV", "ID_REMISE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE HISTO_SICAV ADD ID_REMISE int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
 
                 ' There is no backfill, so existing transfer history rows keep NULL in
                 ' ID_GROUPE.
                 If RechercherColonne("VIR_EQUI_HISTO", "ID_GROUPE", ListeModule.ModuleReleve.BDD) = False Then
                     strSQL = "ALTER TABLE VIR_EQUI_HISTO ADD ID_GROUPE int"
-                    SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing)
+                    If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If
 
                 ' Created only when RechercherTable reports it missing. IDENTITY(1,1) numbers
@@ -209,7 +208,7 @@ Partial Public Module MiseAJourBases
                 If RechercherColonne("PORTEFEUILLE_SOLUTION", "ID_GROUPE", ListeModule.ModuleReleve.BDD) = False Then
                     ' Access DDL uses integer, string, double, YesNo and autoincrement where
                     ' the SQL Server branch uses int, varchar(255), float, bit and IDENTITY.
-                    ' Unlike that branch, every ALTER result here is checked.
+                    ' As in that branch, every ALTER result here is checked.
                     strSQL = "ALTER TABLE PORTEFEUILLE_SOLUTION ADD ID_GROUPE integer"
                     If SoldeLia.BaseDeDonnees.ExecuterRequete(strSQL, ListeModule.ModuleReleve.BDD, True, Nothing, True, -1, Nothing) = -1 Then Return False
                 End If

@@ -417,11 +417,10 @@ Partial Public Module MiseAJourBases
                     ' The query takes the accounts flagged for balancing plus the pivot account,
                     ' the same filter as the ID_GROUPE update below. With no such account, the
                     ' group table stays empty.
-                    If dtaResult.Rows.Count > 0 Then
-                        ' If accounts were found but none has DOS_PIVOT_ESCLAVE = 'P', drPivot is
-                        ' empty and drPivot(0) throws. The Catch then returns False and version 10
-                        ' is not recorded. With several pivot rows, only the first one found names
-                        ' the group.
+                    If dtaResult.Select("DOS_PIVOT_ESCLAVE = 'P'").Length > 0 Then
+                        ' The group is seeded only when a row has DOS_PIVOT_ESCLAVE = 'P'; otherwise
+                        ' the group table stays empty. With several pivot rows, only the first one
+                        ' found names the group.
                         Dim drPivot As DataRow() = dtaResult.Select("DOS_PIVOT_ESCLAVE = 'P'")
                         Dim lngCodePivot As Integer = drPivot(0)("DOS_CODE")
 
@@ -466,7 +465,7 @@ Partial Public Module MiseAJourBases
                     ' with 1.
                     Dim dtaResult As DataTable = RecupererDonneesBase("SELECT DOS_CODE, DOS_PIVOT_ESCLAVE FROM VIR_EQUI WHERE DOS_A_EQUILIBRER = True OR DOS_PIVOT_ESCLAVE = 'P'", ListeModule.ModuleReleve.BDD(), True, Nothing, -1, Nothing, Nothing)
 
-                    If dtaResult.Rows.Count > 0 Then
+                    If dtaResult.Select("DOS_PIVOT_ESCLAVE = 'P'").Length > 0 Then
                         Dim drPivot As DataRow() = dtaResult.Select("DOS_PIVOT_ESCLAVE = 'P'")
                         Dim lngCodePivot As Integer = drPivot(0)("DOS_CODE")
 

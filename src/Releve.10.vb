@@ -223,11 +223,12 @@ Partial Public Module Releve
         Dim strRequete As String
 
         Dim blnResult As Boolean = False
+        Dim blnEchecCommentaire As Boolean = False
 
         If Not SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
-            ' When IsBaseSQL is false, this module opens its own transaction and commits it after
-            ' the loop. Otherwise the inserts use the connection and transaction passed in by the
-            ' caller.
+            ' When IsBaseSQL is false, this module opens its own transaction and commits it once the
+            ' entries are written; a failed entry leaves it open for the caller to roll back.
+            ' Otherwise the inserts use the connection and transaction passed in by the caller.
             BaseDeDonnees.OuvrirTransaction(AccesModules.ListeModule.ModuleReleve.BDD())
         End If
 
@@ -606,26 +607,29 @@ Partial Public Module Releve
 
                     strRequete = insb1Releve.ToRequeteString(False, False)
                     Dim strErrorLigneECC As String = String.Empty
-                    ' A failed comment entry is only logged and the loop goes on. blnResult keeps
-                    ' the outcome of the last insert run, so only that insert decides whether the
-                    ' balances are recalculated after the loop.
+                    ' A failed comment entry is logged and the loop goes on. Any such failure
+                    ' makes the function return False after the loop without recalculating the
+                    ' balances.
                     blnResult = BaseDeDonnees.AddRequeteTransaction(strRequete, AccesModules.ListeModule.ModuleReleve.BDD(), True, strErrorLigneECC, sqlConnection, sqlTransaction)
                     If Not blnResult Then
                         AddErreurSev2ToLog("Erreur lors de l'insertion de l'écriture complémentaire ou de commentaire : " & strErrorLigneECC)
+                        blnEchecCommentaire = True
                     End If
                 Next
 
             Next
 
+            ' This check comes before the commit, so a failed entry leaves the transaction to the
+            ' caller's rollback and the balance calculation is skipped.
+            If Not blnResult OrElse blnEchecCommentaire Then
+                Return False
+            End If
+
             If Not SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
                 BaseDeDonnees.CommitTransaction(AccesModules.ListeModule.ModuleReleve.BDD())
             End If
-
-            ' This check comes after the commit, so entries already inserted stay in place when
-            ' the balance calculation is skipped.
-            If Not blnResult Then
-                Return blnResult
-            End If
+        ElseIf Not SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
+            BaseDeDonnees.CommitTransaction(AccesModules.ListeModule.ModuleReleve.BDD())
         End If
         ' ---------------------------------------------------------------------------------------------
         ' Calcul des soldes suite à l'integration de toutes les ecritures.

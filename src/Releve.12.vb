@@ -134,8 +134,8 @@ Partial Public Module Releve
                         RecupererTransaction(AccesModules.ListeModule.ModuleReleve.BDD).Rollback()
                         bErreurIntegration = True
                         AddEntreeErreurIntegration(GetMessageErreur(890001, "", ""))
-                        ' The counters are not reduced when the rollback discards accounts
-                        ' integrated earlier in the same file.
+                        ' Accounts integrated earlier in the same file are moved to the rejected
+                        ' count below, since the rollback discards them.
                         intNBExtraitsRejetes += 1
                         Exit For
                     Else
@@ -150,6 +150,8 @@ Partial Public Module Releve
             ' imported completely or not at all.
             If bErreurCompte OrElse bErreurIntegration Then
                 bErreurGlobale = True
+                intNBExtraitsRejetes += intNBExtraitsIntegres
+                intNBExtraitsIntegres = 0
                 Return False
             End If
 
@@ -544,6 +546,7 @@ continueforeach:
             ' Encoding.Default is the system ANSI code page, which the fixed-width positions below
             ' rely on.
             sr = New System.IO.StreamReader(fichierRlv.FullName, System.Text.Encoding.Default)
+            Try
             intLigne = 0
             While sr.Peek() >= 0
                 intLigne = intLigne + 1
@@ -623,7 +626,9 @@ continueforeach:
                 End Select
             End While
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Dim int1 As Integer = 1
             Do While InStr(int1, strFichierAIntegrer, "\", CompareMethod.Text) <> 0

@@ -126,6 +126,8 @@ Partial Public Module Releve
 
 
         For Each Lrow_Cpt_Perso As DataRow In T_Solde.Rows
+            ' Each code leaves the list on its first row, so later rows of the same account are passed over.
+            If Not ListeCptPerso.Remove(Lrow_Cpt_Perso.Item("DOS_CODE")) Then Continue For
             ' Accounts with no first statement number are skipped. Their rows were already
             ' deleted, and their flag is still cleared at ProchainCompte.
             If Lrow_Cpt_Perso.Item("DOS_NUM_PREM_RLV") Is Convert.DBNull Then
@@ -932,7 +934,8 @@ Partial Public Module Releve
                     If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
                         ' The SQL Server variant writes numbers unquoted and turns decimal commas
                         ' into points, so a comma-decimal culture still yields a valid literal.
-                        sSQL = String.Format("INSERT INTO TRESO_DETAILLEE (DOS_CODE, CODE_OPE_GROUPE, DATE_VALEUR, MONTANT_VALEUR, MONTANT_VALEUR_PREV) VALUES ( {0}, '{1}', '{2}', {3}, {4});",
+                        ' SQLFormaterDate gives the date already quoted.
+                        sSQL = String.Format("INSERT INTO TRESO_DETAILLEE (DOS_CODE, CODE_OPE_GROUPE, DATE_VALEUR, MONTANT_VALEUR, MONTANT_VALEUR_PREV) VALUES ( {0}, '{1}', {2}, {3}, {4});",
                                                     Lrow_DetailLigne.Item("ID_COMPTE"), _
                                                     Lrow_DetailLigne.Item("CODE_GROUPE"), _
                                                     General.SQLFormaterDate(CDate(Lrow_DetailLigne.Item("ECR_DATEVAL"))), _
@@ -955,10 +958,10 @@ Partial Public Module Releve
                                CStr(Math.Abs(DirectCast(Lrow_DetailLigne.Item("MONTANTPREV"), Double))))
 
                     If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleReleve.BDD()) Then
-                        sSQL = String.Format("INSERT INTO TRESO_DETAILLEE_QUOTA (DOS_CODE, CODE_OPE_GROUPE, DATE_VALEUR, MONTANT_VALEUR, MONTANT_VALEUR_PREV) VALUES ( {0}, '{1}', '{2}', {3}, {4});",
+                        sSQL = String.Format("INSERT INTO TRESO_DETAILLEE_QUOTA (DOS_CODE, CODE_OPE_GROUPE, DATE_VALEUR, MONTANT_VALEUR, MONTANT_VALEUR_PREV) VALUES ( {0}, '{1}', {2}, {3}, {4});",
                                Lrow_DetailLigne.Item("ID_COMPTE"), _
                                Lrow_DetailLigne.Item("CODE_GROUPE"), _
-                               Lrow_DetailLigne.Item("ECR_DATEVAL"), _
+                               General.SQLFormaterDate(CDate(Lrow_DetailLigne.Item("ECR_DATEVAL"))), _
                                General.TransformeCStr(Math.Abs(DirectCast(Lrow_DetailLigne.Item("MONTANT"), Double)), False, True).Replace(",", "."), _
                                General.TransformeCStr(Math.Abs(DirectCast(Lrow_DetailLigne.Item("MONTANTPREV"), Double)), False, True).Replace(",", "."))
                     End If

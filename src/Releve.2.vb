@@ -22,7 +22,7 @@ Partial Public Module Releve
 
         ' ajout iban
         If strIbanSelected <> "" Then
-            strSQL = "SELECT *" & "FROM Domiciliation_Societe, Societe " & "WHERE Domiciliation_Societe.DOS_Compte='" & EchapperSQL(strIbanSelected) & "'"
+            strSQL = "SELECT * " & "FROM Domiciliation_Societe, Societe " & "WHERE Domiciliation_Societe.DOS_Compte='" & EchapperSQL(strIbanSelected) & "' AND domiciliation_societe.SOC_CODE=societe.SOC_CODE "
             rtblnfoCbanque = RecupererDonneesBase(strSQL, AccesModules.ListeModule.ModuleSociete.BDD())
             ' The RIB key is computed over the bank code, branch code and account with "00" in the
             ' key position. The result becomes the last two characters of the new RIB.

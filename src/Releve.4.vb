@@ -403,7 +403,10 @@ Partial Public Module Releve
                 End If
                 Dim DRE_NUM_SQL As String = drvDemande.Item("DRE_NUM").ToString()
                 ' on supprime le dernier caractère (la dernière virgule)
-                strRequeteMAJDemnade = CutString(strRequeteMAJDemnade, strRequeteMAJDemnade.Length - 1)
+                Dim bolChampsAMettreAJour As Boolean = strRequeteMAJDemnade.EndsWith(",")
+                If bolChampsAMettreAJour Then
+                    strRequeteMAJDemnade = CutString(strRequeteMAJDemnade, strRequeteMAJDemnade.Length - 1)
+                End If
 
                 '-----------------------------------------------------------------------------------
                 ' FIN 3)
@@ -413,7 +416,7 @@ Partial Public Module Releve
                 '-----------------------------------------------------------------------------------
                 'EXECUTION DE LA REQUETE 
                 '-----------------------------------------------------------------------------------
-                If Not BaseDeDonnees.AddRequeteTransaction(strRequeteMAJDemnade, AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD(), True, "", Nothing, Nothing) Then
+                If bolChampsAMettreAJour AndAlso Not BaseDeDonnees.AddRequeteTransaction(strRequeteMAJDemnade, AccesModules.ListeModule.ModuleSEPAmailRUBIS.BDD(), True, "", Nothing, Nothing) Then
                     rapportEntry.isCorrect = False
                     rapportEntry.ajouterCommentaire("Erreur lors de la mise à jour de la table des demandes de règlement")
                     rapportEntry.write()

@@ -238,6 +238,7 @@ Partial Public Module Releve
 
                 ' Encoding.Default is the system ANSI code page.
                 SR = New StreamReader(FIC_EXTRAIT.FullName, System.Text.Encoding.Default)
+                Try
                 lngNumLigne = 0
                 intNBExtraitsIntegres = 0
                 intNBExtraitsRejetes = 0
@@ -339,13 +340,19 @@ Partial Public Module Releve
                                 End If
                             Case 0, 3
                                 blnIntegrationDuReleveSignalee = False
+                                ' The file is refused and kept; statements already integrated
+                                ' are complete and stay, so none is deleted below.
+                                If blnReleveIntegre Then intIDPremiereEcritureTraiter = 0
+                                blnReleveIntegre = False
                                 Exit Do
                         End Select
                     End If
                 Loop
 
-                'fermer le fichier
-                SR.Close()
+                Finally
+                    'fermer le fichier
+                    SR.Close()
+                End Try
             Else
                 AddEntreeErreurIntegration(Alerte1.GetMessageErreur(8415, "", ""))
                 Return False
@@ -431,7 +438,7 @@ Partial Public Module Releve
                 ' The currency defaults to EUR when the account carries none.
                 Dim strDevise As String = If(stmtAccount.Acct.Ccy IsNot Nothing, stmtAccount.Acct.Ccy.ToString, "EUR")
                 Dim strCodeBIC As String = stmtAccount.Acct.Svcr.FinInstnId.BIC
-                Dim strTitulaire As String = stmtAccount.Acct.Ownr.Nm
+                Dim strTitulaire As String = If(stmtAccount.Acct.Ownr IsNot Nothing, stmtAccount.Acct.Ownr.Nm, Nothing)
                 gstrCompteEnCoursIntegration = strCodeIBAN
 
                 '//Nombre d'écritures du relevé
@@ -518,6 +525,8 @@ Partial Public Module Releve
             ' including statements that succeeded earlier.
             If blnMessageUtilisateur OrElse blnReleveEnErreur Then
                 blnBugDansTraitement = True
+                intNBExtraitsRejetes += intNBExtraitsIntegres
+                intNBExtraitsIntegres = 0
                 Return False
             Else
                 '//Archiver le relevé

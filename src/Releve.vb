@@ -49,9 +49,9 @@ Partial Public Module Releve
                 Return "CHEQUE RETOURNE 'NPAI' (N'HABITE PAS A L'ADRESSE INDIQUEE)"
             Case "D"
                 Return "CHEQUE A REMBOURSER"
-            ' "X" and "Y" give the same label.
+            ' "Y" is a cancelled cheque that was refunded.
             Case "Y"
-                Return "CHEQUE ANNULE"
+                Return "CHEQUE ANNULE REMBOURSE"
             Case "Q"
                 Return "CHEQUE A REMBOURSER OPPOSE"
             ' Unknown codes give an empty label, not an error, so callers cannot tell an unknown
@@ -266,7 +266,7 @@ Partial Public Module Releve
         Dim strNouvelIban As String = ""
         Dim strCodeSociete As String = ""
 
-        strRequete = "SELECT *FROM Domiciliation_Societe, Societe WHERE Domiciliation_Societe.DOS_Compte='" & ProtegerSql(strCompte) & "'"
+        strRequete = "SELECT *FROM Domiciliation_Societe, Societe WHERE Domiciliation_Societe.DOS_Compte='" & ProtegerSql(strCompte) & "' AND domiciliation_societe.SOC_CODE=societe.SOC_CODE "
 
         ' Only accounts listed in the dictionary are rewritten. The account number stays the same
         ' while the bank and branch codes, the RIB key, the IBAN, the BIC and DOS_TYPE change.

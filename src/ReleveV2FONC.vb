@@ -254,7 +254,7 @@ Partial Public Module Releve
                 If drDonneeSociete("DOS_BANQUE").ToString.Trim = "" Then Continue For
                 ' Each DOS_CODE may appear only once, or Hashtable.Add throws. Accounts with a
                 ' blank bank are skipped and later fall back to 'rien'.
-                lstDosCodeBanque.Add(drDonneeSociete("DOS_CODE").ToString, drDonneeSociete("DOS_BANQUE").ToString)
+                lstDosCodeBanque.Add(drDonneeSociete("DOS_CODE").ToString, drDonneeSociete("DOS_BANQUE").ToString.Trim)
                 Dim drDecalageIntegSociete() As DataRow = SelectionTable(dtDecalageIntegration, "DOS_BANQUE = '" & drDonneeSociete("DOS_BANQUE").ToString.Replace("'", "''") & "'", "")
                 If drDecalageIntegSociete.Length > 0 Then
                     If Not strBanqueEncRecAjoutee = drDonneeSociete("DOS_BANQUE").ToString.Trim Then

@@ -10,9 +10,10 @@ Module SEPAMAIL_RUBIS
             ns.Add("pain013", "urn:iso:std:iso:20022:tech:xsd:pain.013.001.01")
             ' Passing False overwrites any existing file. Encoding.UTF8 writes a byte-order mark
             ' first.
-            Dim objStreamWriter As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
-            oSmrSerializer.Serialize(objStreamWriter, Missive, ns)
-            objStreamWriter.Close()
+            Using objStreamWriter As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
+                oSmrSerializer.Serialize(objStreamWriter, Missive, ns)
+                objStreamWriter.Close()
+            End Using
 
         Catch ex As Exception
             ' Errors are shown to the user and reported to the caller only as False. No exception
@@ -70,9 +71,10 @@ Module SEPAMAIL_RUBIS
                     ns.Add("pain009", "urn:iso:std:iso:20022:tech:xsd:pain.009.001.01")
                 End If
             End If
-            Dim objStreamWriter As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
-            oSmrFileserialiser.Serialize(objStreamWriter, MissiveFile, ns)
-            objStreamWriter.Close()
+            Using objStreamWriter As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
+                oSmrFileserialiser.Serialize(objStreamWriter, MissiveFile, ns)
+                objStreamWriter.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox("erreur serialize : " & ex.Message)
@@ -117,7 +119,7 @@ Module SEPAMAIL_RUBIS
         Dim MissiveFile As New SEPAMAIL.SEPAMAIL_Fichier
         ' The time is local, with no offset and no fraction of a second. The T in the format
         ' string is not a format specifier, so it is written literally.
-        MissiveFile.DatTim = Now.ToString("yyyy-MM-ddTHH:mm:ss")
+        MissiveFile.DatTim = Now.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
 
         MissiveFile.Partner.Receiver = "NATXFRPPXXX"
 
@@ -136,7 +138,7 @@ Module SEPAMAIL_RUBIS
                     .IBAN = "QX44NATXFRPPXXX2718VK4T12F5OPK3ZCI"
                 End With
 
-                .SndDtTm = Now.ToString("yyyy-MM-ddTHH:mm:ss")
+                .SndDtTm = Now.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
 
                 With .Rcv
                     .BIC = "CEPAFRPP313"
@@ -149,12 +151,12 @@ Module SEPAMAIL_RUBIS
                     .MsgId = "TEST_DRE_001"
                     .MsgTyp = smr.MessageType.activationrequestpaymentactivation
                     ' The message expires one month after it is created.
-                    .MsgExpiry = Now.AddMonths(1).ToString("yyyy-MM-ddTHH:mm:ss")
+                    .MsgExpiry = Now.AddMonths(1).ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                 End With
 
                 With .MsgBdy.PaymentActivationRequest.sepamail_message_payment_activation_request_001
                     With .Header
-                        .CreDtTm = Now.ToString("yyyy-MM-ddTHH:mm:ss")
+                        .CreDtTm = Now.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                         .NbOfRequests = "1"
                         With .Documents
                             .Type = smr.DocumentType.information
@@ -204,9 +206,9 @@ Module SEPAMAIL_RUBIS
             With .GrpHdr
                 .MsgId = "TEST_PAIN013_001"
                 ' Formatting Now and parsing it back drops the sub-second part.
-                .CreDtTm = CDate(Now.ToString("yyyy-MM-ddTHH:mm:ss"))
+                .CreDtTm = Date.Parse(Now.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), System.Globalization.CultureInfo.InvariantCulture)
                 .NbOfTxs = "1"
-                .CtrlSum = 125.36D
+                .CtrlSum = 12D
                 .InitgPty.Nm = "CREANCIER DEMO"
             End With
 

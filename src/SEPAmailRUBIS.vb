@@ -129,6 +129,7 @@ Public Module SEPAmailRUBIS
 
         Catch ex As Exception
             strErreur = ex.Message
+            General.AddErreurSev2ToLog("Erreur lors du chargement du fichier SMR " & strPath & " : " & strErreur)
             Return Nothing
         Finally
             ' The Finally also runs after the Return in Catch. The reader is closed before its

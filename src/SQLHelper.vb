@@ -551,6 +551,7 @@ Public Class SQLHelper
                 ' A missing ini file is created with overwriting disabled, so a first run never
                 ' replaces existing SQL data.
                 gestionIniAccessToSQLServer.EcrireINI("GENERAL", "EcrasementDonnees", "False")
+                isFirstLaunch = True
             End If
 
 
@@ -584,10 +585,10 @@ Public Class SQLHelper
                 ' Numbered mandate files start at 02 and are probed in sequence up to 999; PadLeft
                 ' gives 2 -> "02" and 100 -> "100". The first missing number stops the scan, so
                 ' SE_MANDATS_04 is not found when SE_MANDATS_03 is absent. Entries added here are
-                ' full paths, unlike the names from strListeBdd.
+                ' base names without extension, like the names from strListeBdd.
                 Dim cheminBaseAccess As String = Path.Combine(CheminAccess, "SE_MANDATS_" & intNumeroBaseMandats.ToString.PadLeft(2, "0") & ".accdb")
                 If File.Exists(cheminBaseAccess) Then
-                    lstBase.Add(cheminBaseAccess)
+                    lstBase.Add(Path.GetFileNameWithoutExtension(cheminBaseAccess))
                 Else
                     Exit Do
                 End If
@@ -878,6 +879,8 @@ Public Class SQLHelper
                             End If
                         Next
 
+
+                        If profil Is Nothing Then Throw New Exception("Aucun profil du config XML ne correspond au chemin " & CheminAccess)
 
                         'Sauvegarde du CONFIG XML
                         Try

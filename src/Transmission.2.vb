@@ -2317,7 +2317,7 @@ NEXT_remise_400_3:
                                         ' column ends up holding just the field.
                                         drLigne("CODE_POSTAL_OPERANT") = drLigne("CODE_POSTAL_OPERANT").ToString() & Trim(Mid(strEnregistrement, 232, 5))
 
-                                        drLigne("VILLE_OPERANT") = drLigne("VILLE_OPERANT").ToString() & Trim(Mid(strEnregistrement, 236, 23))
+                                        drLigne("VILLE_OPERANT") = drLigne("VILLE_OPERANT").ToString() & Trim(Mid(strEnregistrement, 237, 23))
 
                                         ' Unlike the other formats, bank, branch, account and key
                                         ' are joined without spaces, up to 5 + 5 + 11 + 2 = 23
@@ -2596,9 +2596,9 @@ NEXT_remise_400_3:
                     Case "SDD"
                         ''Debit direct
                         Dim objGestionFichierSDD As New GestionDesFichiers.GestionFichier(System.IO.Path.GetDirectoryName(strFichierDeRemise), System.IO.Path.GetFileName(strFichierDeRemise))
-                        ' Nothing is passed for the error argument here, so strErreur keeps the
-                        ' value it had before the call.
-                        objDebitDirect = DebitDirect.DeserialiserXMLDebitDirect(objGestionFichierSDD, objGestionFichierSDD.RecupererCheminFichierRemise(), Nothing)
+                        ' strErreur is passed for the error argument here, so it receives the
+                        ' deserialiser's error text.
+                        objDebitDirect = DebitDirect.DeserialiserXMLDebitDirect(objGestionFichierSDD, objGestionFichierSDD.RecupererCheminFichierRemise(), strErreur)
                         If Not IsNothing(objDebitDirect) Then
                             TransmissionRemplirTable(objDebitDirect, strFichierDeRemise, strErreur)
                         Else

@@ -68,11 +68,13 @@ Partial Public Module Transmission
         Try
             Dim SRdr As FileStream
             SRdr = New FileStream(StrPathFile, FileMode.Open, FileAccess.Read)
-            If SRdr.Length < 3 Then Return False
-            Dim Tampon(3) As Byte
-            SRdr.Read(Tampon, 0, 3)
-            SRdr.Close()
-            Return IsBOM(Tampon)
+            Using SRdr
+                If SRdr.Length < 3 Then Return False
+                Dim Tampon(3) As Byte
+                SRdr.Read(Tampon, 0, 3)
+                SRdr.Close()
+                Return IsBOM(Tampon)
+            End Using
         Catch ex As Exception
             Return False
         End Try
@@ -111,7 +113,7 @@ Partial Public Module Transmission
 
             Return Chaine_Filtree
         Catch ex As Exception
-            Return False
+            Return Chaine_Filtree
         End Try
     End Function
 
@@ -257,12 +259,14 @@ Partial Public Module Transmission
                                     Dim OrganisationIdentification2 As New SCT.OrganisationIdentification2
                                     OrganisationIdentification2 = CType(PaymentInstructionInformation1.UltmtDbtr.Id.Items(i), SCT.OrganisationIdentification2)
                                     Dim GenericIdentification3 As New SCT.GenericIdentification3
-                                    GenericIdentification3 = OrganisationIdentification2.PrtryId
+                                    If Not OrganisationIdentification2.PrtryId Is Nothing Then
+                                        GenericIdentification3 = OrganisationIdentification2.PrtryId
 
-                                    GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
+                                        GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
 
-                                    OrganisationIdentification2.PrtryId = GenericIdentification3
-                                    PaymentInstructionInformation1.UltmtDbtr.Id.Items(i) = OrganisationIdentification2
+                                        OrganisationIdentification2.PrtryId = GenericIdentification3
+                                        PaymentInstructionInformation1.UltmtDbtr.Id.Items(i) = OrganisationIdentification2
+                                    End If
                                 End If
                             Next
                         End If
@@ -309,7 +313,7 @@ Partial Public Module Transmission
                     End If
 
                     If Not IsNothing(CreditTransferTransactionInformation1.RgltryRptg) Then
-                        If CreditTransferTransactionInformation1.RgltryRptg.Length > 0 Then
+                        If CreditTransferTransactionInformation1.RgltryRptg.Length > 0 AndAlso Not IsNothing(CreditTransferTransactionInformation1.RgltryRptg(0).RgltryDtls) Then
                             ' Only the code of the first regulatory-reporting entry is filtered.
                             CreditTransferTransactionInformation1.RgltryRptg(0).RgltryDtls.Cd = FiltrageSlashXML(CreditTransferTransactionInformation1.RgltryRptg(0).RgltryDtls.Cd)
                         End If
@@ -324,12 +328,14 @@ Partial Public Module Transmission
                                         Dim OrganisationIdentification2 As New SCT.OrganisationIdentification2
                                         OrganisationIdentification2 = CType(CreditTransferTransactionInformation1.UltmtDbtr.Id.Items(i), SCT.OrganisationIdentification2)
                                         Dim GenericIdentification3 As New SCT.GenericIdentification3
-                                        GenericIdentification3 = OrganisationIdentification2.PrtryId
+                                        If Not OrganisationIdentification2.PrtryId Is Nothing Then
+                                            GenericIdentification3 = OrganisationIdentification2.PrtryId
 
-                                        GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
+                                            GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
 
-                                        OrganisationIdentification2.PrtryId = GenericIdentification3
-                                        CreditTransferTransactionInformation1.UltmtDbtr.Id.Items(i) = OrganisationIdentification2
+                                            OrganisationIdentification2.PrtryId = GenericIdentification3
+                                            CreditTransferTransactionInformation1.UltmtDbtr.Id.Items(i) = OrganisationIdentification2
+                                        End If
                                     End If
                                 Next
                             End If
@@ -344,12 +350,14 @@ Partial Public Module Transmission
                                         Dim OrganisationIdentification2 As New SCT.OrganisationIdentification2
                                         OrganisationIdentification2 = CType(CreditTransferTransactionInformation1.UltmtCdtr.Id.Items(i), SCT.OrganisationIdentification2)
                                         Dim GenericIdentification3 As New SCT.GenericIdentification3
-                                        GenericIdentification3 = OrganisationIdentification2.PrtryId
+                                        If Not OrganisationIdentification2.PrtryId Is Nothing Then
+                                            GenericIdentification3 = OrganisationIdentification2.PrtryId
 
-                                        GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
+                                            GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
 
-                                        OrganisationIdentification2.PrtryId = GenericIdentification3
-                                        CreditTransferTransactionInformation1.UltmtCdtr.Id.Items(i) = OrganisationIdentification2
+                                            OrganisationIdentification2.PrtryId = GenericIdentification3
+                                            CreditTransferTransactionInformation1.UltmtCdtr.Id.Items(i) = OrganisationIdentification2
+                                        End If
                                     End If
                                 Next
                             End If
@@ -364,12 +372,14 @@ Partial Public Module Transmission
                                         Dim OrganisationIdentification2 As New SCT.OrganisationIdentification2
                                         OrganisationIdentification2 = CType(CreditTransferTransactionInformation1.Cdtr.Id.Items(i), SCT.OrganisationIdentification2)
                                         Dim GenericIdentification3 As New SCT.GenericIdentification3
-                                        GenericIdentification3 = OrganisationIdentification2.PrtryId
+                                        If Not OrganisationIdentification2.PrtryId Is Nothing Then
+                                            GenericIdentification3 = OrganisationIdentification2.PrtryId
 
-                                        GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
+                                            GenericIdentification3.Id = FiltrageSlashXML(GenericIdentification3.Id)
 
-                                        OrganisationIdentification2.PrtryId = GenericIdentification3
-                                        CreditTransferTransactionInformation1.Cdtr.Id.Items(i) = OrganisationIdentification2
+                                            OrganisationIdentification2.PrtryId = GenericIdentification3
+                                            CreditTransferTransactionInformation1.Cdtr.Id.Items(i) = OrganisationIdentification2
+                                        End If
                                     End If
                                 Next
                             End If

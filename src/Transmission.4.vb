@@ -371,8 +371,8 @@ Partial Public Module Transmission
                         End While
 
                     Catch ex As Exception
-                        ' The rethrown exception is caught by the outer Catch, which returns
-                        ' False. This log entry is the only trace of the failure.
+                        ' The rethrown exception is caught by the outer Catch, which logs it
+                        ' again and returns False.
                         AddErreurSev2ToLog("Erreur lors de la création du nouveau fichier CFONB" & Longueur & ", " & strFicDestination & "(Function: TransmissionConversionFichier => message: " & ex.Message.ToString & ")")
                         Throw New Exception("Erreur dans la création du nouveau fichier CFONB" & Longueur)
                     Finally
@@ -461,6 +461,7 @@ Partial Public Module Transmission
             ' FileClose without arguments closes every handle opened with FileOpen, including any
             ' left open by the branch that failed. This is done before the destination is deleted.
             FileClose()
+            AddErreurSev2ToLog("Erreur lors de la conversion du fichier CFONB" & Longueur & ", " & Fic_source & "(Function: TransmissionConversionFichier => message: " & ex.Message.ToString & ")")
             If Dir(strFicDestination) <> "" Then
                 My.Computer.FileSystem.DeleteFile(strFicDestination)
             End If
@@ -509,9 +510,11 @@ Partial Public Module Transmission
         ' XML files go through no structure check and no conversion.
         If IsNothing(monfic.XDoc) = False Then
             'fichier XML donc pas de tests effectués
+            monfic.CloseFile()
             fichierInfo = Nothing
             Return
         End If
+        monfic.CloseFile()
 
         Dim fichreader As New StreamReader(fichierInfo.FullName, Encoding.Default, True)
         ' Only the first line is examined, because the loop always exits after one pass. A first

@@ -150,7 +150,7 @@ Partial Public Module Transmission
 							If Not IsNothing(PymtInfrmtn.UltmtDbtr.PstlAdr) Then
 								' Only the first two address lines are kept. Any further lines in
 								' the file are ignored.
-								If PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine.Length > 0 Then
+								If Not IsNothing(PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine) AndAlso PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine.Length > 0 Then
 									ligneFichier("SOC_AD1_BIS") = PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine(0)
 									If PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine.Length > 1 Then
 										ligneFichier("SOC_AD2_BIS") = PymtInfrmtn.UltmtDbtr.PstlAdr.AdrLine(1)
@@ -193,7 +193,7 @@ Partial Public Module Transmission
 										If socCode = -1 Then
 											ligneFichier("DOS_BANQUE") = PymtInfrmtn.DbtrAgt.FinInstnId.Item
 
-											If Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr.AdrLine) Then
+											If Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr) AndAlso Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr.AdrLine) Then
 												If PymtInfrmtn.Dbtr.PstlAdr.AdrLine.Length > 0 Then
 													ligneFichier("SOC_AD1") = PymtInfrmtn.Dbtr.PstlAdr.AdrLine(0)
 													If PymtInfrmtn.Dbtr.PstlAdr.AdrLine.Length > 1 Then
@@ -375,7 +375,7 @@ Partial Public Module Transmission
 
 							'CODE_ECO
 							If Not IsNothing(CdtTrfTxInf.RgltryRptg) Then
-								If (CdtTrfTxInf.RgltryRptg.Length > 0) Then
+								If (CdtTrfTxInf.RgltryRptg.Length > 0) AndAlso Not IsNothing(CdtTrfTxInf.RgltryRptg(0).RgltryDtls) Then
 									' Only the first regulatory reporting entry is used for
 									' CODE_ECO.
 									ligneFichier("CODE_ECO") = CdtTrfTxInf.RgltryRptg(0).RgltryDtls.Cd
@@ -384,7 +384,7 @@ Partial Public Module Transmission
 
 
 							'VIR_MOTIF1
-							If Not IsNothing(CdtTrfTxInf.RmtInf) Then
+							If Not IsNothing(CdtTrfTxInf.RmtInf) AndAlso Not IsNothing(CdtTrfTxInf.RmtInf.Ustrd) AndAlso CdtTrfTxInf.RmtInf.Ustrd.Length > 0 Then
 								' Only the first unstructured remittance line is copied into
 								' VIR_MOTIF1.
 								ligneFichier("VIR_MOTIF1") = CdtTrfTxInf.RmtInf.Ustrd(0)
@@ -396,11 +396,11 @@ Partial Public Module Transmission
 								'ADRESSE_OPERANT_BIS
 								If Not IsNothing(CdtTrfTxInf.UltmtCdtr.PstlAdr) Then
 									'ADRESSE1_OPERANT_BIS
-									If CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine.Length > 0 Then
+									If Not IsNothing(CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine) AndAlso CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine.Length > 0 Then
 										ligneFichier("ADRESSE1_OPERANT_BIS") = CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine(0)
 									End If
 									'ADRESSE2_OPERANT_BIS
-									If CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine.Length > 1 Then
+									If Not IsNothing(CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine) AndAlso CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine.Length > 1 Then
 										ligneFichier("ADRESSE2_OPERANT_BIS") = CdtTrfTxInf.UltmtCdtr.PstlAdr.AdrLine(1)
 									End If
 									'CODE_PAYS_OPERANT_BIS
@@ -544,7 +544,7 @@ Partial Public Module Transmission
 										If socCode = -1 Then
 											ligneFichier("DOS_BANQUE") = PymtInfrmtn.DbtrAgt.FinInstnId.BIC
 
-											If Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr.AdrLineCollection) Then
+											If Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr) AndAlso Not IsNothing(PymtInfrmtn.Dbtr.PstlAdr.AdrLineCollection) Then
 												If PymtInfrmtn.Dbtr.PstlAdr.AdrLineCollection.Count > 0 Then
 													ligneFichier("SOC_AD1") = PymtInfrmtn.Dbtr.PstlAdr.AdrLineCollection(0)
 													If PymtInfrmtn.Dbtr.PstlAdr.AdrLineCollection.Count > 1 Then
@@ -710,7 +710,7 @@ Partial Public Module Transmission
 
 
 							'VIR_MOTIF1
-							If Not IsNothing(CdtTrfTxInf.RmtInf) Then
+							If Not IsNothing(CdtTrfTxInf.RmtInf) AndAlso Not IsNothing(CdtTrfTxInf.RmtInf.UstrdCollection) Then
 								If CdtTrfTxInf.RmtInf.UstrdCollection.Count > 0 Then
 									ligneFichier("VIR_MOTIF1") = CdtTrfTxInf.RmtInf.UstrdCollection(0)
 								End If
@@ -864,7 +864,7 @@ Partial Public Module Transmission
 										If socCode = -1 Then
 											ligneFichier("DOS_BANQUE") = PymtInfrmtn.CdtrAgt.FinInstnId.BIC
 
-											If Not IsNothing(PymtInfrmtn.Cdtr.PstlAdr.AdrLineCollection) Then
+											If Not IsNothing(PymtInfrmtn.Cdtr.PstlAdr) AndAlso Not IsNothing(PymtInfrmtn.Cdtr.PstlAdr.AdrLineCollection) Then
 												If PymtInfrmtn.Cdtr.PstlAdr.AdrLineCollection.Count > 0 Then
 													ligneFichier("SOC_AD1") = PymtInfrmtn.Cdtr.PstlAdr.AdrLineCollection(0)
 													If PymtInfrmtn.Cdtr.PstlAdr.AdrLineCollection.Count > 1 Then
@@ -1022,12 +1022,12 @@ Partial Public Module Transmission
 							End If
 
 							'CODE_ECO
-							If (Not IsNothing(DrctDbtInfrmtn.RgltryRptgCollection) AndAlso (DrctDbtInfrmtn.RgltryRptgCollection.Count() > 0)) Then
+							If (Not IsNothing(DrctDbtInfrmtn.RgltryRptgCollection) AndAlso (DrctDbtInfrmtn.RgltryRptgCollection.Count() > 0) AndAlso Not IsNothing(DrctDbtInfrmtn.RgltryRptgCollection(0).DtlsCollection) AndAlso DrctDbtInfrmtn.RgltryRptgCollection(0).DtlsCollection.Count > 0) Then
 								ligneFichier("CODE_ECO") = DrctDbtInfrmtn.RgltryRptgCollection(0).DtlsCollection(0).Cd
 							End If
 
 							'VIR_MOTIF1
-							If (Not IsNothing(DrctDbtInfrmtn.RmtInf.UstrdCollection) AndAlso DrctDbtInfrmtn.RmtInf.UstrdCollection.Count > 0) Then
+							If (Not IsNothing(DrctDbtInfrmtn.RmtInf) AndAlso Not IsNothing(DrctDbtInfrmtn.RmtInf.UstrdCollection) AndAlso DrctDbtInfrmtn.RmtInf.UstrdCollection.Count > 0) Then
 								ligneFichier("VIR_MOTIF1") = DrctDbtInfrmtn.RmtInf.UstrdCollection(0)
 							End If
 

@@ -481,6 +481,7 @@ Partial Public Module Transmission
             Dim FlagAjoutSlisLeft As Boolean = False
             Dim FlagAjoutSlisLeft_PremierCaractere As Boolean = True
             Dim FinPrecedentIsSlash As String = ""
+            Dim DecodeurUTF8 As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
 
             For I As Integer = 0 To NbChunks - 1
                 Dim buffer_bloc(ChunkSize - 1) As Byte
@@ -498,9 +499,9 @@ Partial Public Module Transmission
                 ' A UTF-8 BOM in the first chunk is skipped (3 bytes), so the rewritten file has
                 ' no BOM.
                 If I = 0 AndAlso IsBOM(buffer_bloc) Then
-                    StrFormatee = General.ReplaceAccent(System.Text.Encoding.UTF8.GetString(buffer_bloc, 3, buffer_bloc.Length - 3))
+                    StrFormatee = General.ReplaceAccent(DecoderBloc(DecodeurUTF8, buffer_bloc, 3, buffer_bloc.Length - 3, I = NbChunks - 1))
                 Else
-                    StrFormatee = General.ReplaceAccent(System.Text.Encoding.UTF8.GetString(buffer_bloc))
+                    StrFormatee = General.ReplaceAccent(DecoderBloc(DecodeurUTF8, buffer_bloc, 0, buffer_bloc.Length, I = NbChunks - 1))
                     ' The hash of the raw chunk is compared with the hash of the re-encoded text,
                     ' so any change made by ReplaceAccent or by UTF-8 decoding marks the file as
                     ' modified. The BOM chunk skips this test and relies on the length check
@@ -511,7 +512,7 @@ Partial Public Module Transmission
                 End If
 
                 If System.Text.RegularExpressions.Regex.IsMatch(StrFormatee, "[\*&]") Then
-                    StrFormatee = System.Text.RegularExpressions.Regex.Replace(StrFormatee, "[[\*&]", "?")
+                    StrFormatee = System.Text.RegularExpressions.Regex.Replace(StrFormatee, "[\*&]", "?")
                     FichierModifie = True
                 End If
 
@@ -565,6 +566,12 @@ Partial Public Module Transmission
             If IO.File.Exists(fic_tmp) Then IO.File.Delete(fic_tmp)
             Return (False)
         End Try
+    End Function
+
+    Private Function DecoderBloc(ByVal decodeur As System.Text.Decoder, ByVal octets() As Byte, ByVal index As Integer, ByVal nombre As Integer, ByVal dernier As Boolean) As String
+        Dim caracteres(decodeur.GetCharCount(octets, index, nombre, dernier)) As Char
+        Dim nb As Integer = decodeur.GetChars(octets, index, nombre, caracteres, 0, dernier)
+        Return New String(caracteres, 0, nb)
     End Function
 
 #End Region

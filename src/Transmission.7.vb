@@ -145,6 +145,10 @@ Partial Public Module Transmission
         Catch ex As Exception
             AddErreurSev2ToLog("Erreur lors de la création du fichier tampon " & filenameDest & " (function : CreationFichierAccesDirectTampon => " & ex.Message.ToString & ")")
             ' Deletes the partly written copy.
+            Try
+                If Not (sw Is Nothing) Then sw.Close()
+            Catch
+            End Try
             My.Computer.FileSystem.DeleteFile(filenameDest)
         Finally
             If Not (sr Is Nothing) Then sr.Close()

@@ -155,7 +155,7 @@ Partial Public Module Transmission
          ' With Wait set to False, Shell returns as soon as the program starts.
          ' DERNIER_ESSAI_ENVOI therefore records the launch time, not a finished or successful
          ' send.
-         Call Shell(strEtebac & " " & strParam, AppWinStyle.MinimizedFocus, False, -1)
+         Call Shell(Chr(34) & strEtebac & Chr(34) & " " & strParam, AppWinStyle.MinimizedFocus, False, -1)
 
          'On met à jour l'envoi des fichiers
          Dim lstSql As New List(Of String)
@@ -218,10 +218,10 @@ Partial Public Module Transmission
          If General.isLectureRepertoireAuthorisee(System.IO.Path.GetDirectoryName(strCheminCompletFichierOperation)) AndAlso General.isLectureFichierAuthorisee(strCheminCompletFichierOperation) AndAlso System.IO.Directory.Exists(Path.GetDirectoryName(strCheminCompletFichierOperation)) AndAlso IO.Directory.GetFiles(Path.GetDirectoryName(strCheminCompletFichierOperation), Path.GetFileName(strCheminCompletFichierOperation)).Length > 0 Then
             Dim ghITDirectoryEtebac As New DirectoryInfo(Path.GetDirectoryName(strCheminCompletFichierOperation))
 
-            ' The pattern only gates the match test above. Every file of that folder is checked,
-            ' not just the ones matching it.
+            ' The pattern gates the match test above. Every file of that folder matching it is
+            ' checked.
             If strCheminCompletFichierOperation.Contains("*") OrElse strCheminCompletFichierOperation.Contains("?") Then
-               For Each ghFichierRemise In ghITDirectoryEtebac.GetFiles("*")
+               For Each ghFichierRemise In ghITDirectoryEtebac.GetFiles(Path.GetFileName(strCheminCompletFichierOperation))
                   TransmissionControleConformiteFichiersDeRemise(ghFichierRemise.FullName)
                Next
             Else

@@ -84,9 +84,9 @@ Partial Public Module ZALVINIA
                                 ListeRequetesEnvoi.Add(strRequete)
 
                                 'Enregistrement des listeurs Flux
-                                If Not ListeurFileExiste(gstrId, Environment.MachineName, Environment.UserName, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(strID_SEM), idFlux) Then
-                                    strRequete = "INSERT INTO LISTEUR_FILE_ZALVINIA ( ID_SUITE,NOM_MACHINE,NOM_USER, PROFIL_SE, ID_DONNEE)" &
-                                                        " VALUES('" & Replace(gstrId, "'", "''") & "','" & Environment.MachineName & "','" & Replace(Environment.UserName, "'", "''") & "','" & Replace(RecupererProfilSeAssocierAvecSmartphoneZALVINIA(strID_SEM), "'", "''") & "'," & idFlux & ")"
+                                strRequete = "INSERT INTO LISTEUR_FILE_ZALVINIA ( ID_SUITE,NOM_MACHINE,NOM_USER, PROFIL_SE, ID_DONNEE)" &
+                                                    " VALUES('" & Replace(gstrId, "'", "''") & "','" & Environment.MachineName & "','" & Replace(Environment.UserName, "'", "''") & "','" & Replace(RecupererProfilSeAssocierAvecSmartphoneZALVINIA(strID_SEM), "'", "''") & "'," & idFlux & ")"
+                                If Not ListeurFileExiste(gstrId, Environment.MachineName, Environment.UserName, RecupererProfilSeAssocierAvecSmartphoneZALVINIA(strID_SEM), idFlux) AndAlso Not ListeRequetesEnvoi.Contains(strRequete) Then
                                     ListeRequetesEnvoi.Add(strRequete)
                                 End If
                             Next
@@ -316,10 +316,10 @@ Partial Public Module ZALVINIA
     ''' Test si le flux a déjà été envoyé au SEM
     ''' </summary>
     Public Function IsUpdate(strID_SMARTPHONE As String, strNomFichier As String, blnValidation As Boolean) As Boolean
-        ' This overload queries SYNC_FLUX_TS, not SYNC_FILE_ZALVINIA. blnValidation is concatenated as
-        ' the text True or False.
+        ' This overload queries SYNC_FLUX_TS, not SYNC_FILE_ZALVINIA. blnValidation is written as 1 or 0
+        ' on SQL Server, and as the text True or False on the other backend.
         Dim strRequete As String = "SELECT ID FROM SYNC_FLUX_TS WHERE ID_SMARTPHONE = '" & Replace(strID_SMARTPHONE, "'", "''") & _
-                                    "' AND NOM_FICHIER = '" & Replace(strNomFichier, "'", "''") & "' AND VALIDATION = " & blnValidation
+                                    "' AND NOM_FICHIER = '" & Replace(strNomFichier, "'", "''") & "' AND VALIDATION = " & If(SQLHelper.IsBaseSQL(ListeModule.ModuleZALVINIA.BDD), If(blnValidation, "1", "0"), CStr(blnValidation))
         Dim dtRes As DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, -1, Nothing, Nothing)
         If dtRes Is Nothing OrElse dtRes.Rows.Count = 0 Then Return False
         Return True

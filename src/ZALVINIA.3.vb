@@ -77,10 +77,11 @@ Partial Public Module ZALVINIA
             ' rather than go into the batch. Otherwise the row would not exist yet and the
             ' LISTEUR_FILE_ZALVINIA insert would get no ID.
             Dim strIdSyncFile As String = BaseDeDonnees.RecupererDonneeChamp(AccesModules.ListeModule.ModuleZALVINIA.BDD, "SYNC_FILE_ZALVINIA", "ID", "HASH_B64='" & hash & "'")
-            If Not ListeurFileExiste(gstrId, Environment.MachineName, Environment.UserName, "ALL", strIdSyncFile) Then
-                ' ID_DONNEE is written unquoted, as a number. The profile is always "ALL", and
-                ' ListeurFileExiste is queried with that same value.
-                strQuery = String.Format("INSERT INTO LISTEUR_FILE_ZALVINIA ( ID_SUITE,NOM_MACHINE,NOM_USER, PROFIL_SE, ID_DONNEE) VALUES('{0}','{1}','{2}','{3}',{4})", Replace(gstrId, "'", "''"), Replace(Environment.MachineName, "'", "''"), Replace(Environment.UserName, "'", "''"), "ALL", strIdSyncFile)
+            ' ID_DONNEE is written unquoted, as a number. The profile is always "ALL", and
+            ' ListeurFileExiste is queried with that same value. Two files with the same content
+            ' share one row, so an insert already queued is not queued again.
+            strQuery = String.Format("INSERT INTO LISTEUR_FILE_ZALVINIA ( ID_SUITE,NOM_MACHINE,NOM_USER, PROFIL_SE, ID_DONNEE) VALUES('{0}','{1}','{2}','{3}',{4})", Replace(gstrId, "'", "''"), Replace(Environment.MachineName, "'", "''"), Replace(Environment.UserName, "'", "''"), "ALL", strIdSyncFile)
+            If Not ListeurFileExiste(gstrId, Environment.MachineName, Environment.UserName, "ALL", strIdSyncFile) AndAlso Not lstQuery.Contains(strQuery) Then
                 lstQuery.Add(strQuery)
             End If
         Next
@@ -495,9 +496,6 @@ Partial Public Module ZALVINIA
         Dim strRetour As String = ""
 
         For Each strDosCode As String In arrDosCodes
-            If strRetour.Length > 0 Then
-                strRetour &= ";"
-            End If
             Dim objIntitule As Object = Nothing
             Dim intDosCode As Integer
             ' NumberStyles.Integer accepts surrounding spaces and a sign. The output keeps the
@@ -506,6 +504,9 @@ Partial Public Module ZALVINIA
                 objIntitule = BaseDeDonnees.RecupererDonneeChamp(AccesModules.ListeModule.ModuleSociete.BDD, "DOMICILIATION_SOCIETE", "DOS_INTITULE", "DOS_CODE = " & intDosCode.ToString(System.Globalization.CultureInfo.InvariantCulture))
             End If
             If objIntitule IsNot Nothing Then
+                If strRetour.Length > 0 Then
+                    strRetour &= ";"
+                End If
                 strRetour &= strDosCode & ";" & objIntitule.ToString
             End If
         Next

@@ -76,29 +76,6 @@ Partial Public Module ZALVINIA
                     intNbCourantOperation = 0
 
                     Select Case CStr(drLigne("CODE_OPERATION"))
-                        Case "VC"
-                            ' Virement et SDD
-                            If (CStr(drLigne("CODE_ENREGISTREMENT")) = "04") Then
-
-                                Reference_Remise = CStr(drLigne("LIBELLE_OPERATION")) & " - " & CStr(drLigne("SIREN_OPERANT"))
-                                Code_Banque = drLigne("DOS_CB")
-                                Devise_Remise = CStr(drLigne("DOS_DEVISE")).Trim
-                                ' A blank currency defaults to EUR. The same rule applies in every
-                                ' branch.
-                                If Devise_Remise.Trim = "" Then
-                                    Devise_Remise = "EUR"
-                                End If
-                                If drLigne("DATE_CREATION_FICHIER") IsNot DBNull.Value Then
-                                    Date_Remise = drLigne("DATE_CREATION_FICHIER")
-                                End If
-                                ' An amount that cannot be converted becomes zero rather than
-                                ' raising an error.
-                                Montant_Total = TransformeCDec(drLigne("MONTANT_A_PAYER").ToString(), Decimal.Zero)
-                                Type_Remise = drLigne("TYPE_FICHIER").ToString
-                                Societe = drLigne("RAISON_SOCIALE").ToString
-                                Compte = drLigne("DOS_INTITULE").ToString
-
-                            End If
                         Case "SCT", "SCTv4", "SDD"
                             If (CStr(drLigne("CODE_ENREGISTREMENT")) = "PII") Then
                                 ' Sct
@@ -140,7 +117,7 @@ Partial Public Module ZALVINIA
 
                             End If
                         Case Else
-
+                            ' Also the 400-character "VC" remittance, whose "H " header is stored as "03".
                             If (CStr(drLigne("CODE_ENREGISTREMENT")) = "03") Then
 
                                 Reference_Remise = drLigne("REF_REMISE").ToString
@@ -418,8 +395,8 @@ Partial Public Module ZALVINIA
 
                     End If
 
-                    ' After an access exception, only a report entry is written and no Flux is
-                    ' assigned here.
+                    ' After an access exception, a report entry is written, recipients are cleared
+                    ' and the constructor leaves without assigning a Flux.
                     If Not IsExceptionAcces(oContenuFichier.TypeExceptionAnalyse) Then
 
                         Me.orderDataClair = oContenuFichier.ToFluxZALVINIA(Me.Order_Id)
@@ -430,6 +407,8 @@ Partial Public Module ZALVINIA
 
                     Else
                         AddEntreeRapport("Problème de listage du fichier '" & strCheminFichier & "' : " & oContenuFichier.TypeExceptionAnalyse.ToString(), Nothing, False, True, False)
+                        Me.Destinataire_Ids = ""
+                        Exit Sub
                     End If
 
                 Case Type_Message_ZALVINIA.DATE_RECEPTION_RELEVE

@@ -102,7 +102,7 @@ Partial Public Module ZALVINIA
                        Optional ByVal btClef As Byte() = Nothing,
                        Optional ByVal btSign As Byte() = Nothing,
                        Optional ByRef strProfilSE As String = Nothing)
-            Timestamp = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK")
+            Timestamp = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK", System.Globalization.CultureInfo.InvariantCulture)
             Select Case typeFichier
                 Case ZALVINIA.Type_Message_ZALVINIA.CREATION_OTA
                     ProfilSE = strProfilSE

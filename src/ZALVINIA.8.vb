@@ -79,9 +79,9 @@ Partial Public Module ZALVINIA
                     lstSqlParams.Add(New SqlClient.SqlParameter("@APP_VERS", General.TransformeCStr(Version_Sem, False, True)))
                     lstSqlParams.Add(New SqlClient.SqlParameter("@ID_ZALVINIA", General.TransformeCStr(Id_Sem, False, True)))
                     lstSqlParams.Add(New SqlClient.SqlParameter("@DATE_ACTIVATION", If(Id_Sem Is Nothing, DBNull.Value, Date_Valide)) With {.DbType = DbType.DateTime})
-                    ' Here DATE_INVALIDE is written whenever Id_Sem is set. The text branch below
-                    ' writes it only when the device is also Invalide.
-                    lstSqlParams.Add(New SqlClient.SqlParameter("@DATE_INVALIDE", If(Id_Sem Is Nothing, DBNull.Value, Date_Invalide.ToString("yyyy-MM-dd'T'HH:mm:ss"))))
+                    ' As in the text branch below, DATE_INVALIDE is written only when Id_Sem is set
+                    ' and the device is also Invalide.
+                    lstSqlParams.Add(New SqlClient.SqlParameter("@DATE_INVALIDE", If(Id_Sem Is Nothing OrElse Not Invalide, DBNull.Value, Date_Invalide.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))))
                     lstSqlParams.Add(New SqlClient.SqlParameter("@OTP", General.TransformeCStr(Ota, False, True)))
                     BaseDeDonnees.ExecuterRequete(strRequete, ListeModule.ModuleZALVINIA.BDD, True, Nothing, True, -1, lstSqlParams)
                     ' The resend flag comes from NeedToUpdate. The device is queued for resending

@@ -328,7 +328,7 @@ Partial Public Module ZALVINIA
         Response.Close()
 
         Dim deserializer As New XmlSerializer(GetType(Zalvinia_Xml))
-        Dim memoryStream As New MemoryStream(New ASCIIEncoding().GetBytes(lResponseContent))
+        Dim memoryStream As New MemoryStream(New UTF8Encoding().GetBytes(lResponseContent))
 
         Try
             strZalviniaXml = CType(deserializer.Deserialize(memoryStream), Zalvinia_Xml)
@@ -398,7 +398,7 @@ Partial Public Module ZALVINIA
 
                         If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleZALVINIA.BDD()) Then
                             ' SQL Server receives an ISO 8601 timestamp literal.
-                            lstRequetesInvalideSemSuiteZALVINIA.Add("UPDATE SMARTPHONES SET STATE = 'KO', DATE_INVALIDE = '" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss") & "' WHERE ID_ZALVINIA = '" & Replace(TransformeCStr(drSmartphone("ID_ZALVINIA"), False, True), "'", "''") & "'")
+                            lstRequetesInvalideSemSuiteZALVINIA.Add("UPDATE SMARTPHONES SET STATE = 'KO', DATE_INVALIDE = '" & Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' WHERE ID_ZALVINIA = '" & Replace(TransformeCStr(drSmartphone("ID_ZALVINIA"), False, True), "'", "''") & "'")
                         Else
                             lstRequetesInvalideSemSuiteZALVINIA.Add("UPDATE SMARTPHONES SET STATE = 'KO', DATE_INVALIDE = " & FormaterDate(Now, True) & " WHERE ID_ZALVINIA = '" & Replace(TransformeCStr(drSmartphone("ID_ZALVINIA"), False, True), "'", "''") & "'")
                         End If

@@ -419,7 +419,7 @@ Public Class AccountIdentification4Choice
     End Sub
     
     Public Sub MakeSchemaCompliant()
-        Me.Othr.MakeSchemaCompliant()
+        If __IBAN Is Nothing Then Me.Othr.MakeSchemaCompliant()
     End Sub
 End Class
 
@@ -754,8 +754,12 @@ Public Class Party12Choice
     End Sub
     
     Public Sub MakeSchemaCompliant()
-        Me.Pty.MakeSchemaCompliant()
-        Me.Agt.MakeSchemaCompliant()
+        If __Agt Is Nothing OrElse __Pty IsNot Nothing Then
+            Me.Pty.MakeSchemaCompliant()
+        End If
+        If __Agt IsNot Nothing Then
+            Me.Agt.MakeSchemaCompliant()
+        End If
     End Sub
 End Class
 

@@ -513,12 +513,12 @@ Namespace acmt_022_001_02
 	Public Class Party11Choice
 
 		''' <summary>
-		''' This goes through the getters, which create OrgId and PrvtId when they are absent. After
-		''' this call both fields are non-null and both elements are written.
+		''' This reads the fields directly, so it does not create OrgId or PrvtId when they are
+		''' absent. Only a branch that is already non-null is made compliant and written.
 		''' </summary>
 		Public Sub MakeSchemaCompliant()
-			OrgId.MakeSchemaCompliant()
-			PrvtId.MakeSchemaCompliant()
+			If __OrgId IsNot Nothing Then __OrgId.MakeSchemaCompliant()
+			If __PrvtId IsNot Nothing Then __PrvtId.MakeSchemaCompliant()
 		End Sub
 
 		''' <summary>

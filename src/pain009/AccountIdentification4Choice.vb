@@ -44,9 +44,9 @@ Namespace pain009
 		End Property
 		
 		Public Sub MakeSchemaCompliant() 
-			' Reading Othr creates it when missing, so after this call __Othr is never Nothing and
-			' an Othr element is written.
-			Othr.MakeSchemaCompliant
+			' Reading Othr creates it when missing, so when IBAN is Nothing, after this call __Othr is
+			' never Nothing and an Othr element is written.
+			If __IBAN Is Nothing Then Othr.MakeSchemaCompliant
 		End Sub 
 	End Class 
 End Namespace

@@ -69,12 +69,12 @@ Public Class Party6Choice
     End Sub
 
     ''' <summary>
-    ''' Both calls go through the getters, so after this method both __OrgId and __PrvtId are
-    ''' non-Nothing and both will be written.
+    ''' Only an alternative that is already set is visited, and the getters are not used, so this
+    ''' method creates neither __OrgId nor __PrvtId.
     ''' </summary>
     Public Sub MakeSchemaCompliant()
-        Me.OrgId.MakeSchemaCompliant()
-        Me.PrvtId.MakeSchemaCompliant()
+        If __OrgId IsNot Nothing Then __OrgId.MakeSchemaCompliant()
+        If __PrvtId IsNot Nothing Then __PrvtId.MakeSchemaCompliant()
     End Sub
 End Class
 

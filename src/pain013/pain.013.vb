@@ -724,8 +724,11 @@ Namespace pain013
         End Sub
 
         Public Sub MakeSchemaCompliant()
-            OrgId.MakeSchemaCompliant()
-            PrvtId.MakeSchemaCompliant()
+            If (Me.__PrvtId Is Nothing) Then
+                OrgId.MakeSchemaCompliant()
+            Else
+                PrvtId.MakeSchemaCompliant()
+            End If
         End Sub
 
 #End Region
@@ -788,8 +791,11 @@ Namespace pain013
         End Sub
 
         Public Sub MakeSchemaCompliant()
-            InstdAmt.MakeSchemaCompliant()
-            EqvtAmt.MakeSchemaCompliant()
+            If (Me.__EqvtAmt Is Nothing) Then
+                InstdAmt.MakeSchemaCompliant()
+            Else
+                EqvtAmt.MakeSchemaCompliant()
+            End If
         End Sub
 
 #End Region

@@ -125,9 +125,11 @@ Namespace pain014
         
         Public Sub MakeSchemaCompliant()
             ' Reading Othr through the property creates an empty GenericAccountIdentification1
-            ' when none is set. After this call __Othr is therefore never Nothing, and an Othr
-            ' element is written even when only IBAN was filled in.
-            Me.Othr.MakeSchemaCompliant()
+            ' when none is set. That happens only when IBAN is not set either, so an account
+            ' identified by IBAN alone gets no Othr element.
+            If (__Othr IsNot Nothing OrElse __IBAN Is Nothing) Then
+                Me.Othr.MakeSchemaCompliant()
+            End If
         End Sub
     End Class
     

@@ -47,10 +47,10 @@ Partial Public Class Party11Choice
     Public Sub New()
     End Sub
     Public Sub MakeSchemaCompliant()
-        ' These calls go through the getters, so a missing OrgId or PrvtId is created empty first.
-        ' After this method both fields are non-null and both elements are written.
-        OrgId.MakeSchemaCompliant()
-        PrvtId.MakeSchemaCompliant()
+        ' These calls use the fields directly, so a missing OrgId or PrvtId is not created.
+        ' After this method only the fields that were already set are written.
+        If __OrgId IsNot Nothing Then __OrgId.MakeSchemaCompliant()
+        If __PrvtId IsNot Nothing Then __PrvtId.MakeSchemaCompliant()
     End Sub 'MakeSchemaCompliant
 End Class
 End Namespace

@@ -115,16 +115,16 @@ Public Class ReferredDocumentAmount1Choice
 
 
     ''' <summary>
-    ''' This goes through the property getters, not the fields. Each missing child is created before
-    ''' its own MakeSchemaCompliant is called, so no call here can hit Nothing.
+    ''' This reads the fields, not the property getters. Only branches that are already set are
+    ''' normalized, so no missing child is created here.
     ''' </summary>
     Public Sub MakeSchemaCompliant()
 
-        DuePyblAmt.MakeSchemaCompliant()
-        DscntApldAmt.MakeSchemaCompliant()
-        RmtdAmt.MakeSchemaCompliant()
-        CdtNoteAmt.MakeSchemaCompliant()
-        TaxAmt.MakeSchemaCompliant()
+        If __DuePyblAmt IsNot Nothing Then __DuePyblAmt.MakeSchemaCompliant()
+        If __DscntApldAmt IsNot Nothing Then __DscntApldAmt.MakeSchemaCompliant()
+        If __RmtdAmt IsNot Nothing Then __RmtdAmt.MakeSchemaCompliant()
+        If __CdtNoteAmt IsNot Nothing Then __CdtNoteAmt.MakeSchemaCompliant()
+        If __TaxAmt IsNot Nothing Then __TaxAmt.MakeSchemaCompliant()
 
     End Sub
 
@@ -319,14 +319,14 @@ Public Class FinancialInstitutionIdentification5Choice
 
 
     ''' <summary>
-    ''' This creates and normalizes the four complex branches through their getters.
+    ''' This normalizes only those of the four complex branches that are already set.
     ''' </summary>
     Public Sub MakeSchemaCompliant()
 
-        ClrSysMmbId.MakeSchemaCompliant()
-        NmAndAdr.MakeSchemaCompliant()
-        PrtryId.MakeSchemaCompliant()
-        CmbndId.MakeSchemaCompliant()
+        If __ClrSysMmbId IsNot Nothing Then __ClrSysMmbId.MakeSchemaCompliant()
+        If __NmAndAdr IsNot Nothing Then __NmAndAdr.MakeSchemaCompliant()
+        If __PrtryId IsNot Nothing Then __PrtryId.MakeSchemaCompliant()
+        If __CmbndId IsNot Nothing Then __CmbndId.MakeSchemaCompliant()
 
     End Sub
 

@@ -621,9 +621,9 @@ Public Class AccountIdentification3Choice
 	End Sub
 
 	Public Sub MakeSchemaCompliant()
-		' The getter creates PrtryAcct when it is Nothing. After this call __PrtryAcct is always
-		' set and a PrtryAcct element is serialized.
-		PrtryAcct.MakeSchemaCompliant()
+		' The getter creates PrtryAcct when it is Nothing. It is only read here when no IBAN, BBAN
+		' or UPIC is set, so a PrtryAcct element is added only when no other member is present.
+		If __IBAN Is Nothing AndAlso __BBAN Is Nothing AndAlso __UPIC Is Nothing Then PrtryAcct.MakeSchemaCompliant()
 	End Sub
 End Class
 
@@ -751,10 +751,10 @@ Public Class AmountType2Choice
 	End Sub
 
 	Public Sub MakeSchemaCompliant()
-		' Both getters create their object when missing. After this call __InstdAmt and __EqvtAmt
-		' are both non-null, and both elements are serialized.
-		InstdAmt.MakeSchemaCompliant()
-		EqvtAmt.MakeSchemaCompliant()
+		' Both getters create their object when missing. Only a form that is already set is read,
+		' except that InstdAmt is created when neither form is set.
+		If __InstdAmt IsNot Nothing OrElse __EqvtAmt Is Nothing Then InstdAmt.MakeSchemaCompliant()
+		If __EqvtAmt IsNot Nothing Then EqvtAmt.MakeSchemaCompliant()
 	End Sub
 End Class
 

@@ -441,19 +441,15 @@ Public Class Party2Choice
 	End Property
 	
 	''' <summary>
-	''' After this call, OrgId and at least one PrvtId are both present. The OrgId getter always
-	''' creates one, and the collection is never left empty.
+	''' After this call, one branch of the choice is present. Existing PrvtId entries are kept and
+	''' filled when no OrgId is set; otherwise OrgId is created if needed and filled.
 	''' </summary>
 	Public Sub MakeSchemaCompliant() 
-	    Me.OrgId.MakeSchemaCompliant
 	    Dim ChoiceItem As PersonIdentification3
-	    ' An empty collection gets one new PersonIdentification3, filled in place. Otherwise every
-	    ' existing entry is filled and none are added.
-	    If (Me.PrvtIdCollection.Count = 0) Then
-	        ' The parameterless Add returns the added item, so it can be filled after it is
-	        ' already in the collection.
-	        ChoiceItem = Me.PrvtIdCollection.Add
-	        ChoiceItem.MakeSchemaCompliant
+	    ' With an OrgId set, or no PrvtId entries, only OrgId is filled. Otherwise every existing
+	    ' PrvtId entry is filled and none are added.
+	    If (Me.__OrgId IsNot Nothing) OrElse (Me.__PrvtIdCollection Is Nothing) OrElse (Me.__PrvtIdCollection.Count = 0) Then
+	        Me.OrgId.MakeSchemaCompliant
 	    Else
 	        ' The items' MakeSchemaCompliant must not add to or remove from this collection. If it
 	        ' does, MoveNext throws InvalidOperationException.

@@ -729,9 +729,9 @@ Namespace SEPAMAIL
         '************************************************************************
         Public Sub New()
             ' Local time with no offset or fractional seconds. HH is the 24-hour clock, and the T
-            ' is copied literally. In a custom format the ':' is the current culture's time
-            ' separator, so the text depends on the machine's culture.
-            __DatTim = System.DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss")
+            ' is copied literally. The invariant culture keeps ':' as the time separator,
+            ' whatever the machine's culture.
+            __DatTim = System.DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         End Sub
 
         '************************************************************************
@@ -744,9 +744,10 @@ Namespace SEPAMAIL
             Dim M As New SEPAMAIL_Fichier
             M = SEPAMAIL_RUBIS.Deserialiser_smr_missive_file(StrFilePath, ExMessage)
 
-            ' Only these five values are taken over; MsgNmId stays Nothing, so a later Serialize
-            ' picks it from the first missive's body. The list and Partner are the same objects as
+            ' Only these six values are taken over; a MsgNmId that is Nothing is later picked by
+            ' Serialize from the first missive's body. The list and Partner are the same objects as
             ' in M, not copies.
+            MsgNmId = M.MsgNmId
             MsgId = M.MsgId
             DatTim = M.DatTim
             Me.MsvCollection = M.MsvCollection
@@ -807,9 +808,10 @@ Namespace SEPAMAIL
                 Dim Writer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(SEPAMAIL_Fichier))
                 ' False overwrites an existing file. Encoding.UTF8 writes a byte-order mark before
                 ' the XML.
-                Dim file As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
-                Writer.Serialize(file, Me, xsn)
-                file.Close()
+                Using file As New System.IO.StreamWriter(strfichierXMLCible, False, System.Text.Encoding.UTF8)
+                    Writer.Serialize(file, Me, xsn)
+                    file.Close()
+                End Using
 
             Catch ex As Exception
                 MsgBox("erreur serialize : " & ex.Message)

@@ -113,8 +113,8 @@ Public Class Party11Choice
 		
 	End Sub
 	Public Sub MakeSchemaCompliant()
-		Me.OrgId.MakeSchemaCompliant()
-		Me.PrvtId.MakeSchemaCompliant()
+		If Me.__OrgId IsNot Nothing Then Me.__OrgId.MakeSchemaCompliant()
+		If Me.__PrvtId IsNot Nothing Then Me.__PrvtId.MakeSchemaCompliant()
 	End Sub
 End Class
 
@@ -482,7 +482,7 @@ Public Class AccountIdentification4Choice
 		
 	End Sub
 	Public Sub MakeSchemaCompliant()
-		Me.Othr.MakeSchemaCompliant()
+		If Me.__IBAN Is Nothing Then Me.Othr.MakeSchemaCompliant()
 	End Sub
 End Class
 
@@ -799,8 +799,8 @@ Public Class Party12Choice
 		
 	End Sub
 	Public Sub MakeSchemaCompliant()
-		Me.Pty.MakeSchemaCompliant()
-		Me.Agt.MakeSchemaCompliant()
+		If Me.__Agt Is Nothing OrElse Me.__Pty IsNot Nothing Then Me.Pty.MakeSchemaCompliant()
+		If Me.__Agt IsNot Nothing Then Me.Agt.MakeSchemaCompliant()
 	End Sub
 End Class
 End Namespace

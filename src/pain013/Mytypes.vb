@@ -474,9 +474,9 @@ Namespace pain013
         End Sub
         
         Public Sub MakeSchemaCompliant()
-            ' PrtryAcct is read through the property, so __PrtryAcct is never Nothing after this
-            ' call and is always serialized.
-            Me.PrtryAcct.MakeSchemaCompliant
+            ' PrtryAcct is read through the property, and so created, only when no IBAN, BBAN or
+            ' UPIC is set.
+            If Me.__IBAN Is Nothing AndAlso Me.__BBAN Is Nothing AndAlso Me.__UPIC Is Nothing Then Me.PrtryAcct.MakeSchemaCompliant
         End Sub
     End Class
     

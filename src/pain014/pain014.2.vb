@@ -690,12 +690,15 @@ Namespace pain014
         End Sub
 
         ''' <summary>
-        ''' This reads both children through their getters, so each exists after this call and is
-        ''' written out. Each child's own MakeSchemaCompliant is applied afterwards.
+        ''' Only one child is read through its getter: EqvtAmt when it is set, else InstdAmt, which
+        ''' then exists after this call and is written out.
         ''' </summary>
         Public Sub MakeSchemaCompliant()
-            InstdAmt.MakeSchemaCompliant()
-            EqvtAmt.MakeSchemaCompliant()
+            If (Me.__EqvtAmt Is Nothing) Then
+                InstdAmt.MakeSchemaCompliant()
+            Else
+                EqvtAmt.MakeSchemaCompliant()
+            End If
         End Sub
 
     End Class

@@ -184,4 +184,17 @@ Public Class AlertesTests
         Assert.Empty(Societes.GetIcsFromSociete(intSoc + 1))
     End Sub
 
+    ''' <summary>A1 : une limite de pièce jointe de 1000 octets s'annonce 1 Ko, non 0 Mo.</summary>
+    <Fact>
+    Public Sub LaLimiteDePieceJointeDeMilleOctetsSAnnonceUnKo()
+        Demarrer()
+        Dim intAvant = ZALVINIA.gintTailleMaxPieceJointe
+        Try
+            ZALVINIA.gintTailleMaxPieceJointe = 1000
+            Assert.Equal("La taille des pièces jointes est limitée à 1 Ko", Alerte1.GetMessageErreur(89692))
+        Finally
+            ZALVINIA.gintTailleMaxPieceJointe = intAvant
+        End Try
+    End Sub
+
 End Class

@@ -141,4 +141,23 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
+    ''' <summary>S2 : une configuration partagée sans profil _DEFAULT_ est déclarée incomplète, pas correcte.</summary>
+    <Fact>
+    Public Sub UneConfigurationPartageeIncompleteNEstPasCorrecte()
+        Demarrer()
+        Dim configAvant = GestionFichierXML.ConfigXMLSe
+        Dim strPartage = Path.Combine(DossierDonnees, "ConfigPartagee.XML")
+        Try
+            configAvant.PARTAGE_CONFIG = General.Crypter("oui")
+            configAvant.CONFIG_PATH = strPartage
+            configAvant.Serialize(Nothing, True)
+            File.WriteAllText(strPartage, File.ReadAllText(configAvant.FichierConfig).Replace("_DEFAULT_", "Autre"))
+            Assert.Equal(LanceurGeneral.PresenceValiditeConfigXML.DonneesManquantes, LanceurGeneral.LanceurGeneralTestPresenceConfigXML(True))
+        Finally
+            File.Delete(strPartage)
+            configAvant.CONFIG_PATH = Nothing
+            RestaurerConfiguration(configAvant)
+        End Try
+    End Sub
+
 End Class

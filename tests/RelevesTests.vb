@@ -128,6 +128,35 @@ Public Class RelevesTests
         Assert.Equal({"06 04/03/2024 -1", "05 08/03/2024 -1"}, Lignes(Rel, "SELECT ECR_CODEOPE, ECR_DATEVAL, ECR_PREV FROM ECRITURE WHERE ECR_05 = 0 AND DOS_CODE = " & d & " ORDER BY ECR_NUM"))
     End Sub
 
+    ''' <summary>Un décalage en jours ouvrés avance d'un jour à la fois et saute samedis, dimanches et jours fériés.</summary>
+    <Fact>
+    Public Sub LeDecalageEnJoursOuvresSauteWeekEndsEtJoursFeries()
+        Dim d = CStr(Compte("FR7630004000010007777777714", "BANQUE OUVREE"))
+        BaseDeDonnees.ExecuterRequete("INSERT INTO DECALAGE_INTEGRATION_PREV (DOS_BANQUE, ECR_CODEOPE, NB_J_DECALAGE, MODE_CALCUL) VALUES ('BANQUE OUVREE', '5', 1, 'Ouvre')", Rel)
+        BaseDeDonnees.ExecuterRequete("INSERT INTO DECALAGE_INTEGRATION_PREV (DOS_BANQUE, ECR_CODEOPE, NB_J_DECALAGE, MODE_CALCUL) VALUES ('BANQUE OUVREE', '6', 0, 'Ouvre')", Rel)
+        Try
+            Releve.dvListeDecalage = Nothing
+            ' vendredi, 14 juillet, Assomption, Noël, lundis de Pâques et de Pentecôte ; un décalage nul garde la date
+            Assert.Equal({#7/15/2019#, #7/15/2020#, #8/16/2019#, #12/26/2019#, #4/23/2019#, #6/10/2014#, #7/12/2019#},
+                         {Releve.ReleveDecalerDate(#7/12/2019#, "05", d), Releve.ReleveDecalerDate(#7/13/2020#, "05", d), Releve.ReleveDecalerDate(#8/14/2019#, "05", d),
+                          Releve.ReleveDecalerDate(#12/24/2019#, "05", d), Releve.ReleveDecalerDate(#4/19/2019#, "05", d), Releve.ReleveDecalerDate(#6/6/2014#, "05", d),
+                          Releve.ReleveDecalerDate(#7/12/2019#, "06", d)})
+        Finally
+            BaseDeDonnees.ExecuterRequete("DELETE FROM DECALAGE_INTEGRATION_PREV WHERE DOS_BANQUE = 'BANQUE OUVREE'", Rel)
+            Releve.dvListeDecalage = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>Une table PARAM_DIVERS vide des relevés reçoit les réglages par défaut, qui restent en base.</summary>
+    <Fact>
+    Public Sub LesReglagesParDefautDesRelevesSontGardes()
+        Demarrer()
+        BaseDeDonnees.ExecuterRequete("DELETE FROM PARAM_DIVERS", Rel)
+        Assert.Equal("1", Releve.GetModeIntegrationRemise())
+        Dim objInfo As New General.Chaine(Rel, "PARAM_DIVERS", "PARAM_DIVERS", False)
+        Assert.Equal({"10000", "90", "0"}, {objInfo.GetValeur("NB_ITERATION"), objInfo.GetValeur("PROFONDEUR_ANALYSE_ECRITURE"), objInfo.GetValeur("REGROUPEMENT_CHEQUES")})
+    End Sub
+
     ''' <summary>camt.054 : le virement reçu paie la demande de règlement SEPAmail de sa référence, le virement SEPA retourné et
     ''' le prélèvement B2B impayé sont régénérés en attente dans leur module.</summary>
     <Fact>

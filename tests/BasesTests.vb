@@ -161,4 +161,17 @@ Public Class BasesTests
         End Try
     End Sub
 
+    ''' <summary>D1 : la copie en mémoire des références de mandat se libère par son propre nom.</summary>
+    <Fact>
+    Public Sub LaCopieEnMemoireDesReferencesDeMandatSeLibereParSonNom()
+        Demarrer()
+        Dim strSdd = AccesModules.ListeModule.ModuleSEPADebitDirect.BDD()
+        BaseDeDonnees.ExecuterRequete("DELETE FROM MANDAT WHERE OLD_DEST_BIC = 'D1MANREF'", strSdd)
+        Dim intAvant = BaseDeDonnees.RecupererDonneesBaseMemoire(Nothing, Nothing, ListeBDDMemoire.SDD_MANDAT_REF).Length
+        BaseDeDonnees.ExecuterRequete("INSERT INTO MANDAT (DOD_CODE, OLD_DEST_BIC) VALUES (0, 'D1MANREF')", strSdd, True, Nothing, False)
+        BaseDeDonnees.PurgeBddMemoire(ListeBDDMemoire.SDD_MANDAT_REF)
+        Assert.Equal(intAvant + 1, BaseDeDonnees.RecupererDonneesBaseMemoire(Nothing, Nothing, ListeBDDMemoire.SDD_MANDAT_REF).Length)
+        BaseDeDonnees.ExecuterRequete("DELETE FROM MANDAT WHERE OLD_DEST_BIC = 'D1MANREF'", strSdd)
+    End Sub
+
 End Class

@@ -133,6 +133,23 @@ Public Class BasesTests
         BaseDeDonnees.ExecuterRequete("UPDATE VERSION SET NUM_VERSION = 6", strSoc)
     End Sub
 
+    ''' <summary>D2 : une base COFACERATING plus récente que le logiciel demande sa mise à jour, comme les autres bases.</summary>
+    <Fact>
+    Public Sub UneBaseCofaceRatingPlusRecenteDemandeLaMiseAJourDuLogiciel()
+        Demarrer()
+        Dim strCoface = ListeBDD.COFACERATING
+        Assert.Equal(MiseAJourBases.NUM_VERSION_COFACERATING, MiseAJourBases.RecupererNumVersion(strCoface, Nothing, Nothing))
+        Try
+            BaseDeDonnees.ExecuterRequete("UPDATE VERSION SET NUM_VERSION = 2", strCoface)
+            Dim blnMajLogiciel As Boolean = False
+            MiseAJourBases.MiseAJourBasesDeDonnees(blnMajLogiciel)
+            Assert.True(blnMajLogiciel)
+            Assert.Equal(2, MiseAJourBases.RecupererNumVersion(strCoface, Nothing, Nothing))
+        Finally
+            BaseDeDonnees.ExecuterRequete("UPDATE VERSION SET NUM_VERSION = 1", strCoface)
+        End Try
+    End Sub
+
     ''' <summary>D2 : test, sauvegarde et restauration d'une base tenue sur SQL Server : ni copie ni restauration de fichier.</summary>
     <Fact>
     Public Sub TesterBDDSurLeCheminSqlNeRestaurePasDeFichier()

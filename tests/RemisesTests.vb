@@ -264,6 +264,34 @@ Public Class RemisesTests
     End Sub
 
     <Fact>
+    Public Sub LesZonesFacultativesAbsentesDesXMLSEPANeFontPasRejeterLeFichier()
+        Preparer()
+        ' Motif structuré seul (référence créancier), déclaration sans détail, motif absent : les opérations sont chargées, sans motif
+        Dim dt = Conformite(Copier("SCT_V2.XML", "STRD_V2.XML", "<RmtInf><Ustrd>FACTURE 1</Ustrd></RmtInf>", "<RgltryRptg><DbtCdtRptgInd>DEBT</DbtCdtRptgInd></RgltryRptg><RmtInf><Strd><CdtrRefInf><CdtrRef>RF18539007547034</CdtrRef></CdtrRefInf></Strd></RmtInf>"),
+                            Copier("SCT_V3.XML", "STRD_V3.XML", "<RmtInf><Ustrd>FACTURE 3</Ustrd></RmtInf>", "<RmtInf><Strd><CdtrRefInf><Ref>RF18539007547034</Ref></CdtrRefInf></Strd></RmtInf>"),
+                            Copier("SDD_V2.XML", "SANSMOTIF.XML", "<RmtInf><Ustrd>ABONNEMENT</Ustrd></RmtInf>", ""))
+        Assert.Equal("PII;; / CTTI;SCTV2-OP-1; / CTTI;SCTV2-OP-2;FACTURE 2", Lignes(dt, "STRD_V2.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
+        Assert.Equal("PII;; / CTTI;SCTV3-OP-1; / CTTI;SCTV3-OP-2;FACTURE 4", Lignes(dt, "STRD_V3.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
+        Assert.Equal("PII;; / DDTI;SDDV2-OP-1; / DDTI;SDDV2-OP-2;", Lignes(dt, "SANSMOTIF.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
+    End Sub
+
+    <Fact>
+    Public Sub LaVilleDuBeneficiaireCFONB400SuitSonCodePostal()
+        Dim dt = Conformite(Preparer("VCOM400.VCO"))
+        Assert.StartsWith("03;; / 04;75001;PARIS", Lignes(dt, "VCOM400.VCO", "CODE_ENREGISTREMENT", "CODE_POSTAL_OPERANT", "VILLE_OPERANT"))
+    End Sub
+
+    <Fact>
+    Public Sub LaBarreObliqueDUnVirementSEPAV2EstCorrigeeQuandUnePartieEstIdentifieeParSonBIC()
+        Preparer()
+        Dim strXml = Copier("SCT_V2.XML", "FILTRE_V2.XML", "<Cdtr><Nm>FOURNISSEUR A</Nm></Cdtr>", "<Cdtr><Nm>FOURNISSEUR A</Nm><Id><OrgId><BIC>CCBPFRPP</BIC></OrgId></Id></Cdtr>", "SCTV2-OP-1<", "SCTV2-OP-1/<")
+        Assert.True(Transmission.Filtrage_Fichier_SEPA(strXml))
+        Dim ns As XNamespace = "urn:iso:std:iso:20022:tech:xsd:pain.001.001.02"
+        Dim xDoc = XDocument.Load(strXml)
+        Assert.Equal("SCTV2-OP-1. CCBPFRPP", xDoc.Descendants(ns + "EndToEndId").First.Value & " " & xDoc.Descendants(ns + "Cdtr").First.Descendants(ns + "BIC").First.Value)
+    End Sub
+
+    <Fact>
     Public Sub LesEnregistrementsCFONBSontControlesSurLeurLongueurEtLeurEnchainement()
         Preparer()
         Dim fichiers = {Variante("VMO240.VMO", "CODE.VMO", 2, Function(l) "06" & l.Substring(2)),

@@ -164,7 +164,8 @@ Public Class RemisesTests
             Assert.Equal("VIR02.VIR 2 200,75", objFlux.Nom_Fichier & " " & objFlux.Nb_Operations_Fichier & " " & objFlux.Montant_Total_Fichier)
             Assert.True(cVir.IntegrationEnPrevisionnel())
             Assert.False(cVir.IntegrationEnPrevisionnel())
-            Assert.Equal("-200,75 Remise de 2 opérations", String.Join(" ", Requete("SELECT ECR_MONTANT_TRANSMIS, ECR_LIBELLE FROM ECRITURE WHERE ECR_PREV = 1 AND DOS_CODE = " & strDosCode, strRel).Rows(0).ItemArray))
+            ' Sans option [TRESORERIE] ChoixIntegrationEcriture (défaut 1) : une écriture prévisionnelle par opération
+            Assert.Equal({"-125,5 FACTURE", "-75,25 FACTURE"}, Requete("SELECT ECR_MONTANT_TRANSMIS, ECR_LIBELLE FROM ECRITURE WHERE ECR_PREV = 1 AND DOS_CODE = " & strDosCode & " ORDER BY ECR_MONTANT_TRANSMIS", strRel).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
         Finally
             BaseDeDonnees.ExecuterRequete("DELETE FROM ECRITURE WHERE DOS_CODE = " & strDosCode, strRel)
             BaseDeDonnees.ExecuterRequete("DELETE FROM DOMICILIATION_SOCIETE WHERE DOS_CODE = " & strDosCode, strSoc)
@@ -243,6 +244,18 @@ Public Class RemisesTests
         ' Le contrôle de conformité charge un message par opération : la société est le donneur d'ordre, l'opérant le bénéficiaire
         Assert.Equal("1;EDI-OP-1;1500;SOCIETE TEST;FOURNISSEUR A;10107 00001 00098765432 41;30004;43 / 2;EDI-OP-2;320,5;SOCIETE TEST;FOURNISSEUR B;20041 01005 00011122233 84;30004;43",
                      Lignes(Conformite(f), "PAYMUL.EDI", "ID_REMISE", "REF_OPERATION", "MONTANT_OPERATION", "RAISON_SOCIALE", "NOM_OPERANT", "RIB_OPERANT", "DOS_CB", "DOS_CLERIB"))
+    End Sub
+
+    <Fact>
+    Public Sub UnMontantEdifactSansDeviseNArretePasLeChargementNiLAnalyse()
+        Preparer()
+        Dim f = Copier("PAYMUL.EDI", "SANSDEVISE.EDI", "MOA+9:320.50:EUR", "MOA+9:320.50")
+        Dim dtEntete As DataTable = Nothing, dtDetail As DataTable = Nothing
+        Edifact.LoadEdifactPourEdition(f, dtEntete, dtDetail)
+        Assert.Equal({"1500,00;EUR", "320,50;"}, dtDetail.Rows.Cast(Of DataRow).Select(Function(r) r("VIR_MONTANT").ToString & ";" & r("VIR_DEVISE").ToString))
+        Assert.Equal("1;1500 / 2;320,5", Lignes(Conformite(f), "SANSDEVISE.EDI", "ID_REMISE", "MONTANT_OPERATION"))
+        Assert.StartsWith("VCOM | 2x1820,50 | 1820,50 ", Contenu(New CLSContenuFichier(f)))
+        Assert.Equal({"FOURNISSEUR A 1500,00", "FOURNISSEUR B 320,50"}, New CLSContenuFichier(f, True).RemiseCollection(0).Operations.Select(Function(o) o.Nom_Operant & " " & o.Montant))
     End Sub
 
     <Fact>

@@ -25,6 +25,20 @@ Public Class RelevesTests
         Assert.Equal(3, Lignes(Rel, "SELECT ECR_NUM FROM ECRITURE WHERE DOS_CODE = " & d).Length)
     End Sub
 
+    ''' <summary>Un fichier CFONB 120 dont le second relevé rompt la continuité n'est pas archivé comme intégré ; le premier relevé, complet, reste.</summary>
+    <Fact>
+    Public Sub LeFichierCfonb120AuSecondReleveEnRuptureNEstPasArchive()
+        Dim a = Compte("FR7630004000010007777777714"), b = Compte("FR7630004000010008888888852"), strReleve = File.ReadAllText(Donnee("releves/cfonb.EXT"))
+        BaseDeDonnees.ExecuterRequete("UPDATE DOMICILIATION_SOCIETE SET DOS_DATE_DERN_RLV = '2024-02-15', DOS_SOLDE_DERN_RLV = 500 WHERE DOS_CODE = " & b, Soc)
+        Deposer()
+        File.WriteAllText(Path.Combine(DossierAfb, "cfonb_2.EXT"), strReleve.Replace("00012345678", "00077777777") & strReleve.Replace("00012345678", "00088888888"))
+        Assert.False(Releve.RelevesGestionFichiersExtraits(False))
+        Assert.True(File.Exists(Path.Combine(DossierAfb, "cfonb_2.EXT")) AndAlso Not File.Exists(Path.Combine(DossierAfb, "cfonb_2.BAK")))
+        Assert.Equal({"1000 869,5"}, Lignes(Rel, "SELECT REL_SOLDE_DEBUT, REL_SOLDE_FIN FROM RELEVE WHERE DOS_CODE = " & a))
+        Assert.Equal(3, Lignes(Rel, "SELECT ECR_NUM FROM ECRITURE WHERE DOS_CODE = " & a).Length)
+        Assert.Empty(Lignes(Rel, "SELECT REL_NUM FROM RELEVE WHERE DOS_CODE = " & b))
+    End Sub
+
     <Fact>
     Public Sub LeReleveCamt053EstIntegreAvecLesCodesOperationCfonb()
         Dim d = Compte("FR7630004000010008765432102")

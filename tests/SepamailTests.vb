@@ -24,6 +24,15 @@ Public Class SepamailTests
         Assert.Equal("TEST_001", SEPAMAIL_RUBIS.Deserialiser_smr(p).sepamail_missive_001.MsvId)
     End Sub
 
+    <Fact>
+    Public Sub LeTotalDeControleDuFichierP13EstLaSommeDesMontants()
+        Demarrer()
+        Dim pain013 = SEPAMAIL_RUBIS.GenererFichierP13().MsvCollection.Single().sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationRequest.sepamail_message_payment_activation_request_001.ReqCompl.Request
+        Dim dSomme As Decimal = 0
+        For Each p In pain013.PmtInfCollection : For Each t In p.CdtTrfTxCollection : dSomme += t.Amt.InstdAmt.Value : Next : Next
+        Assert.Equal(dSomme, pain013.GrpHdr.CtrlSum)
+    End Sub
+
     ''' <summary>Le Case "SEPAMAIL" : un compte rendu P14, un acquittement et un statut pain.002 rapprochés de leurs demandes de
     ''' règlement ; un compte rendu qui ne correspond à aucune demande est refusé.</summary>
     <Fact>

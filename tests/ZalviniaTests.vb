@@ -125,6 +125,38 @@ Public Class ZalviniaTests
     End Sub
 
     <Fact>
+    Public Sub UnFluxEnvoyeADeuxSmartphonesDuMemeProfilNAQuUnListeurPourCeProfil()
+        PreparerSuite()
+        Executer("INSERT INTO SMARTPHONES (OTP, ID_ZALVINIA, PROFIL_SE, STATE) VALUES ('OTA-1', 'SEM00000000000A', 'TRESORIER', 'OK')",
+                 "INSERT INTO SMARTPHONES (OTP, ID_ZALVINIA, PROFIL_SE, STATE) VALUES ('OTA-2', 'SEM00000000000B', 'TRESORIER', 'OK')",
+                 "INSERT INTO SYNC_FILE_ZALVINIA (HASH_B64, NOM_FICHIER) VALUES ('HASH-DEUX', 'DEUX.txt')")
+        BaseDeDonnees.PurgeBddMemoire()
+        ZALVINIA.gstrId = ID_SUITE
+        ZALVINIA.SaveFichierEnvoye(New ZALVINIA.Zalvinia_Xml With {.Type_Order_Data = ZALVINIA.Type_Message_ZALVINIA.ENVOI_FLUX, .Messages = New List(Of ZALVINIA.Message) From {
+            New ZALVINIA.Message With {.Destinataire_Ids = "SEM00000000000A;SEM00000000000B", .orderDataClair = New ZALVINIA.Flux With {.Hash_Fichier = "HASH-DEUX", .Nom_Fichier = "DEUX.txt"}}}})
+        Dim strId As String = Lignes("SELECT ID FROM SYNC_FILE_ZALVINIA WHERE HASH_B64 = 'HASH-DEUX'")(0)(0).ToString
+        Assert.Equal(2, Lignes("SELECT ID_SMARTPHONE FROM DESTINATAIRE_FILE_ZALVINIA WHERE ID_DONNEE = " & strId).Count)
+        Assert.Equal(1, Lignes("SELECT ID FROM LISTEUR_FILE_ZALVINIA WHERE PROFIL_SE = 'TRESORIER' AND ID_DONNEE = " & strId).Count)
+    End Sub
+
+    <Fact>
+    Public Sub UnSmartphoneValideParLeServeurNAPasDeDateDInvalidation()
+        PreparerSuite("<Sems><Sem><Id_Sem>SEM000000000001</Id_Sem><Date_Valide>2024-03-01T10:00:00</Date_Valide><Public_Key Type=""XML_KEY"">CLE</Public_Key>" &
+                      "<Ota>OTA-1</Ota><Version_Sem>2.1;OAEP=1;ZIP=1</Version_Sem><Os>Android</Os></Sem></Sems>")
+        Executer("INSERT INTO SMARTPHONES (OTP, PROFIL_SE, STATE) VALUES ('OTA-1', 'TRESORIER', 'WAITING')")
+        ZALVINIA.gstrId = ZALVINIA.RecupererID()
+        Dim requete As New ZALVINIA.Zalvinia_Xml(ZALVINIA.Type_Message_ZALVINIA.SYNC_SEM)
+        Dim reponse As ZALVINIA.Zalvinia_Xml
+        Using flux = Internet.PostDonnee(ZALVINIA.gstrServeurZALVINIA, requete.Serialize.ToArray).GetResponseStream
+            reponse = New XmlSerializer(GetType(ZALVINIA.Zalvinia_Xml)).Deserialize(flux)
+        End Using
+        Assert.True(ZALVINIA.TraiterReponseSynchronisationSEM(reponse, requete.Nouvelle_Date_De_Reference))
+        Dim sm = Lignes("SELECT STATE, DATE_INVALIDE FROM SMARTPHONES WHERE OTP = 'OTA-1'")(0)
+        Assert.Equal("OK", sm("STATE"))
+        Assert.True(IsDBNull(sm("DATE_INVALIDE")))
+    End Sub
+
+    <Fact>
     Public Sub LesReglesDesFluxPremiereActionRefusAntiFraudeEtSignatures()
         PreparerSuite()
         Dim strDossier = Path.Combine(Racine, "ZALVINIA_REGLES")

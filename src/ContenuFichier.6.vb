@@ -322,7 +322,7 @@ Partial Public Module ContenuFichier
                             Op.Reference = CctTRf.PmtId.EndToEndId
                             ' Only the first unstructured remittance line is kept as the
                             ' label.
-                            If Not IsNothing(CctTRf.RmtInf) AndAlso CctTRf.RmtInf.UstrdCollection.Count > 0 Then
+                            If Not IsNothing(CctTRf.RmtInf) AndAlso Not IsNothing(CctTRf.RmtInf.UstrdCollection) AndAlso CctTRf.RmtInf.UstrdCollection.Count > 0 Then
                                 Op.Libelle = CctTRf.RmtInf.UstrdCollection(0)
                             End If
                             Op.Devise_Operation = CctTRf.Amt.InstdAmt.Ccy

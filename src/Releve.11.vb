@@ -185,7 +185,7 @@ Partial Public Module Releve
                     End If
                 End If
 
-                Dim Raison As String = releve.Acct.Ownr.Nm
+                Dim Raison As String = If(releve.Acct.Ownr IsNot Nothing, releve.Acct.Ownr.Nm, Nothing)
                 Dim Intitule As String = String.Empty
                 Dim NomBanque As String = releve.Acct.Svcr.FinInstnId.Nm
                 Dim AgenceBanque As String = String.Empty

@@ -253,7 +253,7 @@ Partial Public Module ZALVINIA
 
         Public Sub New(ByVal typeFichier As Type_Message_ZALVINIA, Optional ByVal strText As String = Nothing, Optional ByVal strDestinataires As String = Nothing, Optional ByRef dtData As DataTable = Nothing, Optional ByVal strDosCodes As String = Nothing, Optional ByVal drData As DataRow() = Nothing, Optional ByVal strCheminFichier As String = Nothing, Optional ByVal strOrderId As String = Nothing, Optional ByVal strAction As String = Nothing, Optional ByVal dtDateAction As DateTime = Nothing, Optional ByVal strProfilAction As String = Nothing, Optional ByVal strB64H As String = Nothing, Optional ByVal strOTA As String = Nothing, Optional ByVal btClef As Byte() = Nothing, Optional ByVal btSign As Byte() = Nothing, Optional ByRef strProfilSE As String = Nothing, Optional ByVal strIdSmartphone As String = Nothing, Optional ByVal strSignatures As String = Nothing, Optional ByVal blnZip As Boolean = False)
             Dim blnSigner As Boolean
-            Timestamp = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK")
+            Timestamp = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK", System.Globalization.CultureInfo.InvariantCulture)
             Id_Emetteur = gstrId
             Type_Order_Data = typeFichier
             ' Every new message resets the shared current AES key.
@@ -277,7 +277,7 @@ Partial Public Module ZALVINIA
                         Ancienne_Date_De_Reference = TransformeCStr(RecupererDonneeChamp(AccesModules.ListeModule.ModuleZALVINIA.BDD, "AUTH_SEV2", "DATE_REFERENCE", "", "", Nothing, Nothing), True, True)
                     End If
                     If Ancienne_Date_De_Reference Is Nothing Then Ancienne_Date_De_Reference = "FIRST_LAUNCH"
-                    Nouvelle_Date_De_Reference = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK")
+                    Nouvelle_Date_De_Reference = Now.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK", System.Globalization.CultureInfo.InvariantCulture)
                     Messages.Add(New Message(typeFichier, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False, DateTime.MinValue))
                 Case Type_Message_ZALVINIA.RECEPTION_RELEVE
                     Messages = Nothing
@@ -293,7 +293,7 @@ Partial Public Module ZALVINIA
                 Case Type_Message_ZALVINIA.ENVOI_FLUX
                     Dim dtDateEnvoi As DateTime = DateTime.MinValue
                     Messages.Add(New Message(typeFichier, Nothing, strDestinataires, strCheminFichier, Nothing, Nothing, strB64H, Nothing, Nothing, Nothing, Nothing, blnZip, dtDateEnvoi))
-                    If Messages.Count > 0 Then Timestamp = dtDateEnvoi.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK")
+                    If Messages.Count > 0 Then Timestamp = dtDateEnvoi.ToString("yyyy-MM-ddTHH:mm:ss.fffffffK", System.Globalization.CultureInfo.InvariantCulture)
                 Case Type_Message_ZALVINIA.RECEPTION_FLUX
                     Messages = Nothing
                     Order_Id = strOrderId

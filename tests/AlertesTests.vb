@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-''' <summary>Alertes (A1), journal des actions (A2) et droits des modules (A5).</summary>
+''' <summary>Alertes, journal des actions et droits des modules.</summary>
 Public Class AlertesTests
 
     ''' <summary>
@@ -184,7 +184,7 @@ Public Class AlertesTests
         Assert.Empty(Societes.GetIcsFromSociete(intSoc + 1))
     End Sub
 
-    ''' <summary>A1 : une limite de pièce jointe de 1000 octets s'annonce 1 Ko, non 0 Mo.</summary>
+    ''' <summary>Une limite de pièce jointe de 1000 octets s'annonce 1 Ko, non 0 Mo.</summary>
     <Fact>
     Public Sub LaLimiteDePieceJointeDeMilleOctetsSAnnonceUnKo()
         Demarrer()

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-''' <summary>Bases de données de module sur le chemin SQL Server (D1) ; présence et mise à jour des bases (D2).</summary>
+''' <summary>Bases de données de module sur le chemin SQL Server ; présence et mise à jour des bases.</summary>
 Public Class BasesTests
 
     Private ReadOnly strSoc As String = AccesModules.ListeModule.ModuleSociete.BDD()
@@ -9,7 +9,7 @@ Public Class BasesTests
         Return CInt(BaseDeDonnees.RecupererDonneesBase("SELECT COUNT(*) AS N FROM " & strTable & " WHERE " & strCondition, strBase).Rows(0)("N"))
     End Function
 
-    ''' <summary>D1 : lecture, écriture (CLSRequeteInsert / CLSRequeteUpdate) et transaction sur la base d'un module.</summary>
+    ''' <summary>Lecture, écriture (CLSRequeteInsert / CLSRequeteUpdate) et transaction sur la base d'un module.</summary>
     <Fact>
     Public Sub LesBasesSeLisentEtSEcriventSurLeCheminSql()
         Demarrer()
@@ -106,7 +106,7 @@ Public Class BasesTests
         Assert.Null(General.GetDosCodeFromRibIbanMemoire("FR1420041010050500013M02606"))
     End Sub
 
-    ''' <summary>D2 : présence des bases et mises à jour qui s'arrêtent à la version cible.</summary>
+    ''' <summary>Présence des bases et mises à jour qui s'arrêtent à la version cible.</summary>
     <Fact>
     Public Sub LesMisesAJourSArretentALaVersionCible()
         Demarrer()
@@ -133,7 +133,7 @@ Public Class BasesTests
         BaseDeDonnees.ExecuterRequete("UPDATE VERSION SET NUM_VERSION = 6", strSoc)
     End Sub
 
-    ''' <summary>D2 : une base COFACERATING plus récente que le logiciel demande sa mise à jour, comme les autres bases.</summary>
+    ''' <summary>Une base COFACERATING plus récente que le logiciel demande sa mise à jour, comme les autres bases.</summary>
     <Fact>
     Public Sub UneBaseCofaceRatingPlusRecenteDemandeLaMiseAJourDuLogiciel()
         Demarrer()
@@ -150,7 +150,7 @@ Public Class BasesTests
         End Try
     End Sub
 
-    ''' <summary>D2 : test, sauvegarde et restauration d'une base tenue sur SQL Server : ni copie ni restauration de fichier.</summary>
+    ''' <summary>Test, sauvegarde et restauration d'une base tenue sur SQL Server : ni copie ni restauration de fichier.</summary>
     <Fact>
     Public Sub TesterBDDSurLeCheminSqlNeRestaurePasDeFichier()
         Demarrer()
@@ -178,7 +178,7 @@ Public Class BasesTests
         End Try
     End Sub
 
-    ''' <summary>D1 : la copie en mémoire des références de mandat se libère par son propre nom.</summary>
+    ''' <summary>La copie en mémoire des références de mandat se libère par son propre nom.</summary>
     <Fact>
     Public Sub LaCopieEnMemoireDesReferencesDeMandatSeLibereParSonNom()
         Demarrer()

@@ -1,7 +1,7 @@
-''' <summary>Config.XML, ses profils et sa signature (S2) ; fichiers ini (S3).</summary>
+''' <summary>Config.XML, ses profils et sa signature ; fichiers ini.</summary>
 Public Class ConfigurationTests
 
-    ''' <summary>S2 : la configuration s'écrit, se relit avec ses profils et ses paramètres SQL ; sa signature refuse un fichier modifié.</summary>
+    ''' <summary>La configuration s'écrit, se relit avec ses profils et ses paramètres SQL ; sa signature refuse un fichier modifié.</summary>
     <Fact>
     Public Sub LaConfigurationSeRelitParProfilEtSaSignatureLaProtege()
         Demarrer()
@@ -47,7 +47,7 @@ Public Class ConfigurationTests
         Assert.True(BaseDeDonnees.IsFullSQL())
     End Sub
 
-    ''' <summary>S2 : le dossier accentué d'un profil se relit inchangé de Config.XML (locale fr_FR.UTF-8 du poste).</summary>
+    ''' <summary>Le dossier accentué d'un profil se relit inchangé de Config.XML (locale fr_FR.UTF-8 du poste).</summary>
     <Fact>
     Public Sub LeDossierAccentueDUnProfilSeRelitInchange()
         Demarrer()
@@ -67,7 +67,7 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
-    ''' <summary>S2 : une configuration sécurisée garde son hash dans la table SECURITE, qui refuse ensuite un fichier modifié.</summary>
+    ''' <summary>Une configuration sécurisée garde son hash dans la table SECURITE, qui refuse ensuite un fichier modifié.</summary>
     <Fact>
     Public Sub UneConfigurationSecuriseeGardeSonHashDansSECURITE()
         Demarrer()
@@ -94,7 +94,7 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
-    ''' <summary>S3 : lecture et écriture des fichiers ini (chemins Windows, noms et clés sans casse), BPEuro.ini complété ou créé.</summary>
+    ''' <summary>Lecture et écriture des fichiers ini (chemins Windows, noms et clés sans casse), BPEuro.ini complété ou créé.</summary>
     <Fact>
     Public Sub LesFichiersIniSeLisentSEcriventEtSeCompletent()
         Directory.CreateDirectory(Path.Combine(Racine, "INI"))
@@ -141,7 +141,7 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
-    ''' <summary>S2 : une configuration partagée sans profil _DEFAULT_ est déclarée incomplète, pas correcte.</summary>
+    ''' <summary>Une configuration partagée sans profil _DEFAULT_ est déclarée incomplète, pas correcte.</summary>
     <Fact>
     Public Sub UneConfigurationPartageeIncompleteNEstPasCorrecte()
         Demarrer()

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Relevés (jobs B1 à B6) : les fichiers de tests/donnees/releves, déposés dans le dossier des relevés du profil (CHEMINAFB),
+''' Relevés : les fichiers de tests/donnees/releves, déposés dans le dossier des relevés du profil (CHEMINAFB),
 ''' passent par ce qu'appelle le Case "RELEVES" de Sub Main ; chaque test a ses comptes, sur le chemin SQL.
 ''' </summary>
 Public Class RelevesTests

@@ -1,7 +1,7 @@
 Imports System.Xml.Linq
 
 ''' <summary>
-''' Fichiers de remise (jobs R1 à R7) : contrôle de conformité, reconnaissance et nettoyage des fichiers, analyse du
+''' Fichiers de remise : contrôle de conformité, reconnaissance et nettoyage des fichiers, analyse du
 ''' contenu, limites de l'abonnement, envoi, EDIFACT, lecture des XML SEPA. Les fichiers d'essai (un de chaque sorte et
 ''' un mal formé) sont dans tests/donnees/remises et sont copiés dans le dossier de remises du profil.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' SEPAmail (jobs M1 et M2) : écriture et relecture des fichiers de missives, intégration des missives reçues
+''' SEPAmail : écriture et relecture des fichiers de missives, intégration des missives reçues
 ''' (tests/donnees/sepamail) déposées dans le dossier des relevés du profil, comme le Case "SEPAMAIL" de Sub Main.
 ''' </summary>
 Public Class SepamailTests

@@ -1,6 +1,6 @@
 Imports System.Net
 
-''' <summary>Statistiques (A3), page d'accueil du serveur et échanges HTTP (A4) avec le stand-in web de tests/run.</summary>
+''' <summary>Statistiques, page d'accueil du serveur et échanges HTTP avec le stand-in web de tests/run.</summary>
 Public Class WebTests
 
     Private ReadOnly strServeur As String = "http://127.0.0.1:" & PortWeb

@@ -106,7 +106,7 @@ Public Class CLSRequeteInsert
             Exit Sub
         End If
         dicPaireClesValeurs.Add(strNomChamp, CStr(dblValeur))
-        dicPaireClesValeursBrutes.Add(strNomChamp, CStr(strValeurChampInteger))
+        dicPaireClesValeursBrutes.Add(strNomChamp, strValeurChampInteger)
     End Sub
 
     Public Sub addInteger(ByVal strNomChamp As String, ByVal strValeurChampInteger As String, ByVal strValeurParDefaut As String)
@@ -118,7 +118,7 @@ Public Class CLSRequeteInsert
             Exit Sub
         End If
         dicPaireClesValeurs.Add(strNomChamp, CStr(dblValeur))
-        dicPaireClesValeursBrutes.Add(strNomChamp, CStr(strValeurChampInteger))
+        dicPaireClesValeursBrutes.Add(strNomChamp, strValeurChampInteger)
     End Sub
     ''' <summary>
     ''' DEPRECATED : prfrer l'utilisation de addDate

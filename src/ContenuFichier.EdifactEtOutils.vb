@@ -69,7 +69,7 @@ Partial Public Module ContenuFichier
                             Dim subSplitline As String() = SplitEdifact(SplitLine(k), CChar("+"))
                             Select Case subSplitline(0)
                                 Case "DTM"
-                                    Dim SubSubSplitLine As String() = subSplitline(1).Split(CStr(":"))
+                                    Dim SubSubSplitLine As String() = subSplitline(1).Split(":")
                                     Select Case SubSubSplitLine(0)
                                         Case "203"
                                             operation.Date_Valeur = GetDateTimeEdifact(SubSubSplitLine(1))
@@ -219,7 +219,7 @@ Partial Public Module ContenuFichier
                             Dim subSplitline As String() = SplitEdifact(SplitLine(k), CChar("+"))
                             Select Case subSplitline(0)
                                 Case "DTM"
-                                    Dim SubSubSplitLine As String() = subSplitline(1).Split(CStr(":"))
+                                    Dim SubSubSplitLine As String() = subSplitline(1).Split(":")
                                     Select Case SubSubSplitLine(0)
                                         Case "203"
                                             ' Nothing is the default Date here, so only the first

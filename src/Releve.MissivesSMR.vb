@@ -168,7 +168,7 @@ Partial Public Module Releve
 
                 ' The agreed settlement date falls back to the reply date, so DATE_ACCEPTE is
                 ' always written with a real date in the accepting branches.
-                If CDate(dtDateReglementConvenue) = Date.MinValue Then 'Si on a pas la date de règlement convenue on la prends par defaut
+                If dtDateReglementConvenue = Date.MinValue Then 'Si on a pas la date de règlement convenue on la prends par defaut
                     dtDateReglementConvenue = dtNouvelleDateLastChange
                 End If
 

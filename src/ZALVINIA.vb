@@ -413,7 +413,7 @@ Partial Public Module ZALVINIA
             If SQLHelper.IsBaseSQL(AccesModules.ListeModule.ModuleZALVINIA.BDD()) Then
                 ExecuterRequete("UPDATE AUTH_SEV2 SET UPDATE_SEM = 1", AccesModules.ListeModule.ModuleZALVINIA.BDD(), True)
             Else
-                ExecuterRequete("UPDATE AUTH_SEV2 SET UPDATE_SEM = " & CBool(True), AccesModules.ListeModule.ModuleZALVINIA.BDD(), True)
+                ExecuterRequete("UPDATE AUTH_SEV2 SET UPDATE_SEM = " & True, AccesModules.ListeModule.ModuleZALVINIA.BDD(), True)
             End If
         End If
 

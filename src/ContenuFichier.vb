@@ -25,8 +25,7 @@ Partial Public Module ContenuFichier
         If drContenuFichier Is Nothing Then Return Nothing
         ' The column holds Base64 of UTF-8 XML, and invalid Base64 throws FormatException.
         Dim StructAsXml = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(CStr(drContenuFichier("Contenu_Fichier"))))
-        Dim ClSContenuFichier As CLSContenuFichier = DeserializeXMLToObject(StructAsXml, GetType(CLSContenuFichier))
-        Return ClSContenuFichier
+        Return DeserializeXMLToObject(StructAsXml, GetType(CLSContenuFichier))
     End Function
 
 End Module

@@ -408,8 +408,7 @@ Partial Public Module General
 		End If
 
 		Dim strCondition As String = String.Format("DOS_CB = '{0}' AND DOS_CG = '{1}' AND DOS_COMPTE = '{2}' AND DOS_CLERIB = '{3}'", ProtegerValeurSql(GetCodeBanqueFromRIB(strRib)), ProtegerValeurSql(GetCodeGuichetFromRIB(strRib)), ProtegerValeurSql(GetNumeroDeCompteFromRIB(strRib)), ProtegerValeurSql(GetClefRibFromRIB(strRib)))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleSociete.BDD(), "DOMICILIATION_SOCIETE", "DOS_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleSociete.BDD(), "DOMICILIATION_SOCIETE", "DOS_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -425,8 +424,7 @@ Partial Public Module General
 		strBban = strBban.Replace(" ", "")
 		' DOS_TYPE is fixed at 2 for this BBAN lookup.
 		Dim strCondition As String = String.Format("DOS_IBAN = '{0}' AND DOS_TYPE = '{1}' AND DOS_DEVISE = '{2}'", ProtegerValeurSql(strBban), 2, ProtegerValeurSql(strDevise))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleSociete.BDD(), "DOMICILIATION_SOCIETE", "DOS_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleSociete.BDD(), "DOMICILIATION_SOCIETE", "DOS_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -565,8 +563,7 @@ Partial Public Module General
 	''' <remarks></remarks>
 	Public Function GetDodCodeFromRIB(ByVal strRib As String) As String
 		Dim strCondition As String = String.Format("DOD_CB = '{0}' AND DOD_CG = '{1}' AND DOD_COMPTE = '{2}' AND DOD_CLERIB = '{3}'", ProtegerValeurSql(GetCodeBanqueFromRIB(strRib)), ProtegerValeurSql(GetCodeGuichetFromRIB(strRib)), ProtegerValeurSql(GetNumeroDeCompteFromRIB(strRib)), ProtegerValeurSql(GetClefRibFromRIB(strRib)))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModulePrelevement.BDD(), "DOMICILIATION_DESTINATAIRE", "DOD_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModulePrelevement.BDD(), "DOMICILIATION_DESTINATAIRE", "DOD_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -579,8 +576,7 @@ Partial Public Module General
 		Dim strCondition As String = String.Format("DOD_IBAN = '{0}'", ProtegerValeurSql(strIBAN))
 		' The B2B flag selects the database of the B2B direct-debit module instead of the core
 		' one.
-		Dim ReturnValue As String = RecupererDonneeChamp(If(blnIsB2B, ListeModule.ModuleSEPADebitDirectB2B, ListeModule.ModuleSEPADebitDirect).BDD(), "DOMICILIATION_DESTINATAIRE", "DOD_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(If(blnIsB2B, ListeModule.ModuleSEPADebitDirectB2B, ListeModule.ModuleSEPADebitDirect).BDD(), "DOMICILIATION_DESTINATAIRE", "DOD_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -591,8 +587,7 @@ Partial Public Module General
 	''' <remarks></remarks>
 	Public Function GetDobCodeFromRIB(ByVal strRib As String) As String
 		Dim strCondition As String = String.Format("DOB_CB = '{0}' AND DOB_CG = '{1}' AND DOB_COMPTE = '{2}' AND DOB_CLERIB = '{3}'", ProtegerValeurSql(GetCodeBanqueFromRIB(strRib)), ProtegerValeurSql(GetCodeGuichetFromRIB(strRib)), ProtegerValeurSql(GetNumeroDeCompteFromRIB(strRib)), ProtegerValeurSql(GetClefRibFromRIB(strRib)))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleVirement.BDD(), "DOMICILIATION_BENEFICIAIRE", "DOB_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleVirement.BDD(), "DOMICILIATION_BENEFICIAIRE", "DOB_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -603,8 +598,7 @@ Partial Public Module General
 	''' <remarks></remarks>
 	Public Function GetDobCodeFromIBAN(ByVal strIBAN As String) As String
 		Dim strCondition As String = String.Format("DOB_IBAN = '{0}'", ProtegerValeurSql(strIBAN))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "DOMICILIATION_BENEFICIAIRE", "DOB_CODE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "DOMICILIATION_BENEFICIAIRE", "DOB_CODE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -619,8 +613,7 @@ Partial Public Module General
 		' invariant culture, so no group separators enter the SQL text.
 		If Not Long.TryParse(strDobCode, lngDobCode) Then : Return Nothing : End If
 		Dim strCondition As String = String.Format("DOB_CODE = {0}", lngDobCode.ToString(System.Globalization.CultureInfo.InvariantCulture))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "DOMICILIATION_BENEFICIAIRE", "ID_BANQUE", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "DOMICILIATION_BENEFICIAIRE", "ID_BANQUE", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -631,8 +624,7 @@ Partial Public Module General
 	''' <remarks></remarks>
 	Public Function GetIdBenefFromBenefCodeSCT(ByVal strBenefCodeSCT As String) As String
 		Dim strCondition As String = String.Format("BENEF_CODE = '{0}'", ProtegerValeurSql(strBenefCodeSCT))
-		Dim ReturnValue As String = RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "BENEFICIAIRE", "ID_BENEF", strCondition, "", Nothing, Nothing)
-		Return ReturnValue
+		Return RecupererDonneeChamp(ListeModule.ModuleSEPACreditTransfert.BDD(), "BENEFICIAIRE", "ID_BENEF", strCondition, "", Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -739,9 +731,7 @@ Partial Public Module General
 		Dim pattern As String = "^[A-Z]{6}[A-Z2-9][A-NP-Z0-9]([A-Z0-9]{3}){0,1}\z"
 		' The pattern is anchored, so IsMatch succeeds only when the whole of Bic matches. A
 		' Nothing Bic throws ArgumentNullException.
-		Dim valid As Boolean = Regex.IsMatch(Bic, pattern)
-
-		Return valid
+		Return Regex.IsMatch(Bic, pattern)
 	End Function
 	''' <summary>Lit les chemins et les paramètres SQL Server du profil en cours</summary>
 	''' <remarks></remarks>

@@ -479,14 +479,11 @@ Ec:
     ' qu'elle vient de recevoir en paramétre
 
     Public Function FromBase64(ByVal strB64 As String) As String
-        Dim ret As String = ""
         ' Nothing or text that is not valid Base64 makes Convert.FromBase64String throw. Nothing
         ' here catches it.
         Dim data() As Byte = Convert.FromBase64String(strB64)
 
-        ret = System.Text.Encoding.UTF8.GetString(data)
-
-        Return ret
+        Return System.Text.Encoding.UTF8.GetString(data)
     End Function
     Public Function ToBase64(ByVal data() As Byte) As String
         If data Is Nothing Then

@@ -180,9 +180,7 @@ Partial Public Module General
             Dim RowLongueur() As DataRow = DtLongIban.Select(strFilter)
             If RowLongueur.Length <> 0 Then
                 ' The field is converted to Integer implicitly.
-                Dim IntLongueur As Integer = RowLongueur(0)("FOR_LONGUEUR")
-
-                Return IntLongueur
+                Return RowLongueur(0)("FOR_LONGUEUR")
             Else
                 Return -1
             End If

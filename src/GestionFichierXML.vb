@@ -1281,13 +1281,11 @@ Public Module GestionFichierXML
             ' the "_DEFAULT_" profile. A profile whose NOM is Nothing makes ToUpper throw.
             ' PROFILSCollection is never Nothing here, because its getter creates it.
             Dim UtilisateurXML As PROFILS
-            Dim intIndex As Integer
             If strNomUtilisateur Is Nothing Then strNomUtilisateur = "_DEFAULT_"
             If Not IsNothing(Me.PROFILSCollection) Then
                 For Each UtilisateurXML In Me.PROFILSCollection
                     If UtilisateurXML.NOM.ToUpper = strNomUtilisateur.ToUpper Then
-                        intIndex = Me.PROFILSCollection.IndexOf(UtilisateurXML)
-                        Return intIndex
+                        Return Me.PROFILSCollection.IndexOf(UtilisateurXML)
                     End If
                 Next
             End If

@@ -387,9 +387,7 @@ Public Module Internet
                 Dim response As Byte()
                 response = wclient.UploadValues(url, "POST", ValeursPostees)
 
-                Dim respFinal As String = (New UTF8Encoding).GetString(response)
-
-                Return respFinal
+                Return (New UTF8Encoding).GetString(response)
             End Using
 
         Catch exp As Exception

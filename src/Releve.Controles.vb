@@ -179,7 +179,6 @@ Partial Public Module Releve
     End Function
     Public Function ReleveDecalerDate(ByVal dtDateOrigine As Date, ByVal strCodeOpe As String, ByVal strDosCode As String) As Date
 
-        Dim dtRet As Date
         Dim intDecalage As Integer
         Dim strModeCalcul As String
 
@@ -218,9 +217,7 @@ Partial Public Module Releve
             intDecalage = General.DecalageDateJourOuvre(dtDateOrigine, intDecalage)
         End If
 
-        dtRet = dtDateOrigine.AddDays(intDecalage)
-
-        Return dtRet
+        Return dtDateOrigine.AddDays(intDecalage)
 
     End Function
     Public Function RelevesControlerMontant(ByVal strMontantATraiter As String, ByVal intNBDeDecimal As Integer) As Double
@@ -499,7 +496,6 @@ Partial Public Module Releve
     Public Function RecupererIdReleve(ByVal intIDCompte As Integer, ByVal DateAncienSolde As Date, ByVal strMontantAncienSolde As String, ByVal strDeviseReleve As String) As Integer
 
         Dim rs As DataTable
-        Dim intRelNum As Integer
         Dim strReq As String
 
         If SQLHelper.IsBaseSQL(ListeModule.ModuleReleve.BDD) Then
@@ -527,8 +523,7 @@ Partial Public Module Releve
         End If
 
         ' 0 means no matching statement or a failed query.
-        intRelNum = CInt(rs.Rows(0)("REL_NUM"))
-        Return intRelNum
+        Return CInt(rs.Rows(0)("REL_NUM"))
 
     End Function
 

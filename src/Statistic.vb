@@ -310,7 +310,7 @@ Public Module Statistic
                     End If
 
 
-                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(6) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(CodeActionLog.Signature) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.Transmission.NbSignatureMoisGlissant += TransformeCInt(row(0), 0D)
                     End If
@@ -350,22 +350,22 @@ Public Module Statistic
                         Me.ZALVINIA.NbSem += If(zalviniaActive, TransformeCInt(row(0), 0D), 0)
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(8) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(CodeActionLog.ValidationSEM) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.ZALVINIA.NbValidationSemMoisGlissant += If(zalviniaActive, TransformeCInt(row(0), 0D), 0)
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(9) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(CodeActionLog.RefusSEM) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.ZALVINIA.NbRefusSemMoisGlissant += If(zalviniaActive, TransformeCInt(row(0), 0D), 0)
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE (CODE_ACTION=" & CStr(11) & " OR CODE_ACTION=" & CStr(12) & ") AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE (CODE_ACTION=" & CStr(CodeActionLog.AjoutCommentaireSEM) & " OR CODE_ACTION=" & CStr(CodeActionLog.AjoutCommentaireEtPieceJointeSEM) & ") AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.ZALVINIA.NbCommentaireSemMoisGlissant += If(zalviniaActive, TransformeCInt(row(0), 0D), 0)
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE (CODE_ACTION=" & CStr(10) & " OR CODE_ACTION=" & CStr(12) & ") AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT COUNT(ID_ACTION) FROM Log WHERE (CODE_ACTION=" & CStr(CodeActionLog.AjoutPieceJointeSEM) & " OR CODE_ACTION=" & CStr(CodeActionLog.AjoutCommentaireEtPieceJointeSEM) & ") AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.ZALVINIA.NbPieceJointeSemMoisGlissant += If(zalviniaActive, TransformeCInt(row(0), 0D), 0)
                     End If
@@ -396,12 +396,12 @@ Public Module Statistic
                         Me.Conversion = New StatisticConversion()
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(19) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(CodeActionLog.ConversionSCT) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.Conversion.NbSCT += TransformeCInt(row(0), 0D)
                     End If
 
-                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(20) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
+                    row = RecupererDonneesDataRow("SELECT count(ID_ACTION) FROM Log WHERE CODE_ACTION=" & CStr(CodeActionLog.ConversionSDD) & " AND DATE_ACTION>=" & FormaterDate(Now.AddMonths(-1), False), ListeBDD.LOG, Nothing, True, -1, Nothing, Nothing)
                     If row IsNot Nothing Then
                         Me.Conversion.NbSDD += TransformeCInt(row(0), 0D)
                     End If

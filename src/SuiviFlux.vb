@@ -54,7 +54,7 @@ Public Module SuiviFlux
                                                            EchapperSql(ZALVINIA.ListeOfSignaturesToBlob(lstSig)),
                                                            EchapperSql(strProfil),
                                                            General.FormaterDate(Now, True),
-                                                           If(blnTransFromZALVINIA = True, 1, 0),
+                                                           If(blnTransFromZALVINIA = True, CInt(ModeEnvoi.ViaZALVINIA), CInt(ModeEnvoi.Manuel)),
                                                            EchapperSql(strOrderId),
                                                            EchapperSql(strHostId),
                                                            EchapperSql(strFileFormat),
@@ -80,7 +80,7 @@ Public Module SuiviFlux
                 params.Add(New SqlClient.SqlParameter("@DATE_VALIDATION", dateAction) With {.DbType = DbType.DateTime})
                 params.Add(New SqlClient.SqlParameter("@SIGNATURE", General.TransformeCStr(ZALVINIA.ListeOfSignaturesToBlob(lstSig), False, True)))
                 params.Add(New SqlClient.SqlParameter("@ENVOYEUR", General.TransformeCStr(strProfil, False, True)))
-                params.Add(New SqlClient.SqlParameter("@MODE_ENVOI", If(blnTransFromZALVINIA = True, 1, 0)) With {.DbType = DbType.Int32})
+                params.Add(New SqlClient.SqlParameter("@MODE_ENVOI", If(blnTransFromZALVINIA = True, CInt(ModeEnvoi.ViaZALVINIA), CInt(ModeEnvoi.Manuel))) With {.DbType = DbType.Int32})
                 params.Add(New SqlClient.SqlParameter("@ORDER_ID", General.TransformeCStr(strOrderId, False, True)))
                 params.Add(New SqlClient.SqlParameter("@HOST_ID", General.TransformeCStr(strHostId, False, True)))
                 params.Add(New SqlClient.SqlParameter("@FILE_FORMAT", General.TransformeCStr(strFileFormat, False, True)))

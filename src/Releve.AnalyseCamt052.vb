@@ -53,12 +53,12 @@ Partial Public Module Releve
                 Dim MontantFin As Decimal = 0
                 Dim Devise As String = ""
 
-                Dim RateLogic As Boolean = True
+                Dim blnRibDepuisIban As Boolean = True
                 Dim Rib As String = releve.Acct.Id.IBAN
                 Dim Bban As String = releve.Acct.Id.Othr.Id
                 ' The account fields are cut from the IBAN only when Othr.Id is empty. Otherwise
                 ' the BBAN given by the bank is used.
-                If Bban <> "" Then RateLogic = False
+                If Bban <> "" Then blnRibDepuisIban = False
 
                 If Not releve.FrToDt Is Nothing Then
                     ' Balance dates found below override these period dates.
@@ -207,7 +207,7 @@ Partial Public Module Releve
                 row("Code_Enregistrement") = "01"
                 row("REL_NUM") = NumeroReleve
                 row("Nom_Fichier") = IO.Path.GetFileName(strFichier)
-                If RateLogic Then
+                If blnRibDepuisIban Then
                     ' Substring(4) drops the country code and the two check digits, leaving the
                     ' BBAN part of the IBAN.
                     row("DOS_CB") = GetCodeBanqueFromRIB(Rib.Substring(4))

@@ -399,8 +399,8 @@ Partial Public Module Releve
 
                 If type = smr.MessageType.activationreportpaymentactivation Then
                     Dim rprt As SoldeLia.pain014.CreditorPaymentActivationRequestStatusReportV01 = msv.sepamail_missive_001.MsvBdy.sepamail_message_001.MsgBdy.PaymentActivationReport.sepamail_message_payment_activation_report_001.RepCompl.Report
-                    Dim xt_OldesCrdte As DateTime = rprt.OrgnlGrpInfAndSts.OrgnlCreDtTm
-                    daterefus = xt_OldesCrdte
+                    Dim xt_OrgnlCreDtTm As DateTime = rprt.OrgnlGrpInfAndSts.OrgnlCreDtTm
+                    daterefus = xt_OrgnlCreDtTm
                     ' Only the first payment and the first transaction of the report are read.
                     Dim xt_accountidentification4choice As SoldeLia.pain014.AccountIdentification4Choice = rprt.OrgnlPmtInfAndStsCollection(0).TxInfAndStsCollection(0).OrgnlTxRef.CdtrAcct.Id
                     Dim strIban As String = xt_accountidentification4choice.IBAN

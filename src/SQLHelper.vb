@@ -237,15 +237,15 @@ Public Class SQLHelper
 
                             Dim adapter As OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
 
-                            Dim StudentsDataTable As DataTable = New DataTable
+                            Dim dtTableAccess As DataTable = New DataTable
 
-                            adapter.Fill(StudentsDataTable)
+                            adapter.Fill(dtTableAccess)
 
                             ' An empty Access table is skipped entirely, so the SQL table keeps
                             ' whatever rows it already had.
-                            If StudentsDataTable IsNot Nothing AndAlso StudentsDataTable.Rows.Count > 0 Then
+                            If dtTableAccess IsNot Nothing AndAlso dtTableAccess.Rows.Count > 0 Then
 
-                                Dim NbEnregs As Integer = StudentsDataTable.Rows.Count
+                                Dim NbEnregs As Integer = dtTableAccess.Rows.Count
                                 Dim PluriEnregs As String = If(NbEnregs > 1, "s", "")
 
                                 bgw.ReportProgress(1, NbEnregs & " enregistrement" & PluriEnregs & " trouvé" & PluriEnregs)
@@ -294,11 +294,11 @@ Public Class SQLHelper
                                             ' insert triggers.
                                             Dim bulkCopy As New SqlBulkCopy(dbConnectionSQL, SqlBulkCopyOptions.KeepIdentity Or SqlBulkCopyOptions.TableLock Or SqlBulkCopyOptions.FireTriggers, dbTransaction)
                                             bulkCopy.DestinationTableName = TableName
-                                            bulkCopy.WriteToServer(StudentsDataTable)
+                                            bulkCopy.WriteToServer(dtTableAccess)
                                             dbTransaction.Commit()
                                             bgw.ReportProgress(1, "Migration terminée")
                                         End Using
-                                        Dim nbEnregistrementsInsérés As Integer = StudentsDataTable.Rows.Count
+                                        Dim nbEnregistrementsInsérés As Integer = dtTableAccess.Rows.Count
                                     Catch ex As Exception
                                         bgw.ReportProgress(1, "Erreur lors l'insertion : " & ex.Message & ex.StackTrace)
                                     End Try

@@ -169,19 +169,19 @@ Partial Public Module Transmission
 						"' AND Domiciliation_Societe.DOS_DEVISE='" & CStr(ligneFichier("DOS_DEVISE")) & _
 						"'  AND domiciliation_societe.SOC_CODE=societe.SOC_CODE;"
 
-						Dim riva As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
+						Dim dtComptesSociete As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
 
-						If riva IsNot Nothing Then
-							Select Case riva.Rows.Count
+						If dtComptesSociete IsNot Nothing Then
+							Select Case dtComptesSociete.Rows.Count
 								' This case is tested before Case 0. With several company accounts
 								' sharing the IBAN and currency, the row whose SOC_NOM equals the
 								' name in the file is chosen. The loop does not stop at the first
 								' match, so the last matching row wins.
 								Case Is >= 1
-									If riva.Rows.Count > 1 Then
+									If dtComptesSociete.Rows.Count > 1 Then
 										Dim i As Integer
-										For i = 0 To riva.Rows.Count - 1
-											If CStr(riva.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
+										For i = 0 To dtComptesSociete.Rows.Count - 1
+											If CStr(dtComptesSociete.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
 												socCode = i
 											End If
 										Next
@@ -212,48 +212,48 @@ Partial Public Module Transmission
 
 									' DBNull is replaced by an empty string, so every column
 									' copied from a matched account holds a string.
-									If riva.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_INTITULE") = riva.Rows(socCode)("DOS_INTITULE")
+									If dtComptesSociete.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_INTITULE") = dtComptesSociete.Rows(socCode)("DOS_INTITULE")
 									Else
 										ligneFichier("DOS_INTITULE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_BANQUE") = riva.Rows(socCode)("DOS_BANQUE")
+									If dtComptesSociete.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_BANQUE") = dtComptesSociete.Rows(socCode)("DOS_BANQUE")
 									Else
 										ligneFichier("DOS_BANQUE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_AGENCE") = riva.Rows(socCode)("DOS_AGENCE")
+									If dtComptesSociete.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_AGENCE") = dtComptesSociete.Rows(socCode)("DOS_AGENCE")
 									Else
 										ligneFichier("DOS_AGENCE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_NUMFAX") = riva.Rows(socCode)("DOS_NUMFAX")
+									If dtComptesSociete.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_NUMFAX") = dtComptesSociete.Rows(socCode)("DOS_NUMFAX")
 									Else
 										ligneFichier("DOS_NUMFAX") = ""
 									End If
-									If riva.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_SIEGE") = riva.Rows(socCode)("DOS_SIEGE")
+									If dtComptesSociete.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_SIEGE") = dtComptesSociete.Rows(socCode)("DOS_SIEGE")
 									Else
 										ligneFichier("DOS_SIEGE") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD1") = riva.Rows(socCode)("SOC_AD1")
+									If dtComptesSociete.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD1") = dtComptesSociete.Rows(socCode)("SOC_AD1")
 									Else
 										ligneFichier("SOC_AD1") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD2") = riva.Rows(socCode)("SOC_AD2")
+									If dtComptesSociete.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD2") = dtComptesSociete.Rows(socCode)("SOC_AD2")
 									Else
 										ligneFichier("SOC_AD2") = ""
 									End If
-									If riva.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_CP") = riva.Rows(socCode)("SOC_CP")
+									If dtComptesSociete.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_CP") = dtComptesSociete.Rows(socCode)("SOC_CP")
 									Else
 										ligneFichier("SOC_CP") = ""
 									End If
-									If riva.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_VILLE") = riva.Rows(socCode)("SOC_VILLE")
+									If dtComptesSociete.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_VILLE") = dtComptesSociete.Rows(socCode)("SOC_VILLE")
 									Else
 										ligneFichier("SOC_VILLE") = ""
 									End If
@@ -528,16 +528,16 @@ Partial Public Module Transmission
 						"' AND Domiciliation_Societe.DOS_DEVISE='" & CStr(ligneFichier("DOS_DEVISE")) & _
 						"'  AND domiciliation_societe.SOC_CODE=societe.SOC_CODE;"
 
-						Dim riva As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
+						Dim dtComptesSociete As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
 
-						If Not riva Is Nothing Then
+						If Not dtComptesSociete Is Nothing Then
 
-							Select Case riva.Rows.Count
+							Select Case dtComptesSociete.Rows.Count
 								Case Is >= 1
-									If riva.Rows.Count > 1 Then
+									If dtComptesSociete.Rows.Count > 1 Then
 										Dim i As Integer
-										For i = 0 To riva.Rows.Count - 1
-											If CStr(riva.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
+										For i = 0 To dtComptesSociete.Rows.Count - 1
+											If CStr(dtComptesSociete.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
 												socCode = i
 											End If
 										Next
@@ -559,48 +559,48 @@ Partial Public Module Transmission
 									End If
 
 
-									If riva.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_INTITULE") = riva.Rows(socCode)("DOS_INTITULE")
+									If dtComptesSociete.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_INTITULE") = dtComptesSociete.Rows(socCode)("DOS_INTITULE")
 									Else
 										ligneFichier("DOS_INTITULE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_BANQUE") = riva.Rows(socCode)("DOS_BANQUE")
+									If dtComptesSociete.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_BANQUE") = dtComptesSociete.Rows(socCode)("DOS_BANQUE")
 									Else
 										ligneFichier("DOS_BANQUE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_AGENCE") = riva.Rows(socCode)("DOS_AGENCE")
+									If dtComptesSociete.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_AGENCE") = dtComptesSociete.Rows(socCode)("DOS_AGENCE")
 									Else
 										ligneFichier("DOS_AGENCE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_NUMFAX") = riva.Rows(socCode)("DOS_NUMFAX")
+									If dtComptesSociete.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_NUMFAX") = dtComptesSociete.Rows(socCode)("DOS_NUMFAX")
 									Else
 										ligneFichier("DOS_NUMFAX") = ""
 									End If
-									If riva.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_SIEGE") = riva.Rows(socCode)("DOS_SIEGE")
+									If dtComptesSociete.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_SIEGE") = dtComptesSociete.Rows(socCode)("DOS_SIEGE")
 									Else
 										ligneFichier("DOS_SIEGE") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD1") = riva.Rows(socCode)("SOC_AD1")
+									If dtComptesSociete.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD1") = dtComptesSociete.Rows(socCode)("SOC_AD1")
 									Else
 										ligneFichier("SOC_AD1") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD2") = riva.Rows(socCode)("SOC_AD2")
+									If dtComptesSociete.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD2") = dtComptesSociete.Rows(socCode)("SOC_AD2")
 									Else
 										ligneFichier("SOC_AD2") = ""
 									End If
-									If riva.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_CP") = riva.Rows(socCode)("SOC_CP")
+									If dtComptesSociete.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_CP") = dtComptesSociete.Rows(socCode)("SOC_CP")
 									Else
 										ligneFichier("SOC_CP") = ""
 									End If
-									If riva.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_VILLE") = riva.Rows(socCode)("SOC_VILLE")
+									If dtComptesSociete.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_VILLE") = dtComptesSociete.Rows(socCode)("SOC_VILLE")
 									Else
 										ligneFichier("SOC_VILLE") = ""
 									End If
@@ -849,15 +849,15 @@ Partial Public Module Transmission
 									 "' AND Domiciliation_Societe.DOS_DEVISE='" & CStr(ligneFichier("DOS_DEVISE")) & _
 									 "'  AND domiciliation_societe.SOC_CODE=societe.SOC_CODE;"
 
-						Dim riva As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
+						Dim dtComptesSociete As System.Data.DataTable = BaseDeDonnees.RecupererDonneesBase(strRequete, AccesModules.ListeModule.ModuleSociete.BDD(), True, Nothing, -1, Nothing, Nothing)
 
-						If riva IsNot Nothing Then
-							Select Case riva.Rows.Count
+						If dtComptesSociete IsNot Nothing Then
+							Select Case dtComptesSociete.Rows.Count
 								Case Is >= 1
-									If riva.Rows.Count > 1 Then
+									If dtComptesSociete.Rows.Count > 1 Then
 										Dim i As Integer
-										For i = 0 To riva.Rows.Count - 1
-											If CStr(riva.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
+										For i = 0 To dtComptesSociete.Rows.Count - 1
+											If CStr(dtComptesSociete.Rows(i).Item("SOC_NOM")) = ligneFichier("RAISON_SOCIALE").ToString() Then
 												socCode = i
 											End If
 										Next
@@ -878,48 +878,48 @@ Partial Public Module Transmission
 										socCode = 0
 									End If
 
-									If riva.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_INTITULE") = riva.Rows(socCode)("DOS_INTITULE")
+									If dtComptesSociete.Rows(socCode)("DOS_INTITULE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_INTITULE") = dtComptesSociete.Rows(socCode)("DOS_INTITULE")
 									Else
 										ligneFichier("DOS_INTITULE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_BANQUE") = riva.Rows(socCode)("DOS_BANQUE")
+									If dtComptesSociete.Rows(socCode)("DOS_BANQUE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_BANQUE") = dtComptesSociete.Rows(socCode)("DOS_BANQUE")
 									Else
 										ligneFichier("DOS_BANQUE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_AGENCE") = riva.Rows(socCode)("DOS_AGENCE")
+									If dtComptesSociete.Rows(socCode)("DOS_AGENCE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_AGENCE") = dtComptesSociete.Rows(socCode)("DOS_AGENCE")
 									Else
 										ligneFichier("DOS_AGENCE") = ""
 									End If
-									If riva.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_NUMFAX") = riva.Rows(socCode)("DOS_NUMFAX")
+									If dtComptesSociete.Rows(socCode)("DOS_NUMFAX") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_NUMFAX") = dtComptesSociete.Rows(socCode)("DOS_NUMFAX")
 									Else
 										ligneFichier("DOS_NUMFAX") = ""
 									End If
-									If riva.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
-										ligneFichier("DOS_SIEGE") = riva.Rows(socCode)("DOS_SIEGE")
+									If dtComptesSociete.Rows(socCode)("DOS_SIEGE") IsNot System.DBNull.Value Then
+										ligneFichier("DOS_SIEGE") = dtComptesSociete.Rows(socCode)("DOS_SIEGE")
 									Else
 										ligneFichier("DOS_SIEGE") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD1") = riva.Rows(socCode)("SOC_AD1")
+									If dtComptesSociete.Rows(socCode)("SOC_AD1") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD1") = dtComptesSociete.Rows(socCode)("SOC_AD1")
 									Else
 										ligneFichier("SOC_AD1") = ""
 									End If
-									If riva.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_AD2") = riva.Rows(socCode)("SOC_AD2")
+									If dtComptesSociete.Rows(socCode)("SOC_AD2") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_AD2") = dtComptesSociete.Rows(socCode)("SOC_AD2")
 									Else
 										ligneFichier("SOC_AD2") = ""
 									End If
-									If riva.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_CP") = riva.Rows(socCode)("SOC_CP")
+									If dtComptesSociete.Rows(socCode)("SOC_CP") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_CP") = dtComptesSociete.Rows(socCode)("SOC_CP")
 									Else
 										ligneFichier("SOC_CP") = ""
 									End If
-									If riva.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
-										ligneFichier("SOC_VILLE") = riva.Rows(socCode)("SOC_VILLE")
+									If dtComptesSociete.Rows(socCode)("SOC_VILLE") IsNot System.DBNull.Value Then
+										ligneFichier("SOC_VILLE") = dtComptesSociete.Rows(socCode)("SOC_VILLE")
 									Else
 										ligneFichier("SOC_VILLE") = ""
 									End If

@@ -105,8 +105,8 @@ Partial Public Module BaseDeDonnees
             If strModule IsNot Nothing Then
                 Dim dateDerniereVerif As Date = RecupererDateDerniereVerifConnBases(strModule)
                 ' The check runs at most once per module per minute, and only when strictly more
-                ' than 60 seconds have passed since the stored date.
-                If (Now - dateDerniereVerif).TotalSeconds > 60 Then
+                ' than LIMIT_SECONDE_CHECK_CONNECTION seconds have passed since the stored date.
+                If (Now - dateDerniereVerif).TotalSeconds > LIMIT_SECONDE_CHECK_CONNECTION Then
                     ' The date is reset before testing, so a failed test forces a reopen now but
                     ' the next test still waits a full minute.
                     ResetDateDerniereVerifConnBases(strModule)
@@ -130,7 +130,7 @@ Partial Public Module BaseDeDonnees
     Function NeedToBeOpen(ByRef objConn As SqlConnection, Optional ByVal strModule As String = Nothing) As Object
         If strModule IsNot Nothing Then
             Dim dateDerniereVerif As Date = RecupererDateDerniereVerifConnBases(strModule)
-            If (Now - dateDerniereVerif).TotalSeconds > 60 Then
+            If (Now - dateDerniereVerif).TotalSeconds > LIMIT_SECONDE_CHECK_CONNECTION Then
                 ResetDateDerniereVerifConnBases(strModule)
                 If Not IsConnectionOK(strModule) Then
                     Return True

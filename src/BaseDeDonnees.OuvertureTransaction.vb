@@ -90,8 +90,7 @@ Partial Public Module BaseDeDonnees
                     End Try
                 End If
                 ' This is the only branch that retries; every other base makes a single
-                ' BeginTransaction attempt, and a failure there leaves the method with the field
-                ' set to Nothing.
+                ' BeginTransaction attempt, and a failure there leaves the method with its exception.
                 If SQLHelper.IsBaseSQL(strBase) Then
                     'Pallier le problème de connexion à la base de données en boucle dans la transaction d'une importation vers la base Tresorerie
                     Dim intNbChampsMax As Integer = 100
@@ -102,10 +101,10 @@ Partial Public Module BaseDeDonnees
                     ' intNbChampsMax at 100 the wait is capped near 100 x 100 ms = 10 seconds,
                     ' plus the time spent inside the failing calls.
                     While (blnExportREL_OK = False)
-                        ' After 100 failed attempts the loop ends without raising anything, and
-                        ' transREL stays Nothing because it was cleared above.
+                        ' After 100 failed attempts the method fails as the other bases do on their
+                        ' single attempt; transREL stays Nothing because it was cleared above.
                         If intNbChampsCourant = intNbChampsMax Then
-                            Exit While
+                            Throw New Exception("Ouverture de la transaction impossible sur la base " & strBase)
                         End If
                         ' Every exception from BeginTransaction is caught here, not only a busy
                         ' connection, so any failure is retried until the limit.
@@ -393,7 +392,7 @@ Partial Public Module BaseDeDonnees
                 Else
                     transREFBIP = objConnREFBIP.BeginTransaction
                 End If
-                intNbTransBPBICSEPA = 0
+                intNbTransREFBIP = 0
             ' The in-memory join of flow tracking and file contents is covered by the log
             ' transaction.
             Case ListeBDD.LOG, ListeBDDMemoire.LOG_SUIVI_FLUX_JOIN_CONTENU_FICHIER

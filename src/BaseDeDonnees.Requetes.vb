@@ -22,12 +22,11 @@ Partial Public Module BaseDeDonnees
     ''' <returns>un entier</returns>
     Public Function RecupererDonneeIdDernierChampInserer(ByVal strBase As String, Optional ByVal intIndiceBase As Integer = -1, Optional ByVal sqlConnection As SqlClient.SqlConnection = Nothing, Optional ByVal sqlTransaction As SqlClient.SqlTransaction = Nothing) As Integer
         Try
-            'le @@IDENTITY est traité par OleDB
-            'le Select SCOPE_IDENTITY() est traité par l'objet SQLServer
+            'le @@IDENTITY est traité par OleDB et par SQLServer (SCOPE_IDENTITY() lu dans un autre lot que l'insertion est NULL)
             Dim dtrDonnees As DataRow
 
             If SQLHelper.IsBaseSQL(strBase) = True Then
-                dtrDonnees = RecupererDonneesDataRow("SELECT SCOPE_IDENTITY()", strBase, Nothing, True, intIndiceBase, sqlConnection, sqlTransaction)
+                dtrDonnees = RecupererDonneesDataRow("SELECT @@IDENTITY", strBase, Nothing, True, intIndiceBase, sqlConnection, sqlTransaction)
                 Return General.TransformeCInt(dtrDonnees.Item(0), -1D)
             End If
 
@@ -345,7 +344,7 @@ Partial Public Module BaseDeDonnees
         If dtRetour IsNot Nothing Then
             If dtRetour.Rows.Count > 0 Then
                 For Each row As DataRow In dtRetour.Rows
-                    res.Add(CStr(row(strChampTable)))
+                    res.Add(If(row(strChampTable) Is DBNull.Value, Nothing, CStr(row(strChampTable))))
                 Next
                 Return res
             End If
@@ -512,7 +511,7 @@ Partial Public Module BaseDeDonnees
     ''' </summary>
     Public Function ExecuterRequeteAvecLogSEv2(ByVal RequeteSQL As String, ByVal strBase As String, Optional ByVal blnAfficherMessage As Boolean = True, Optional ByVal connexion As Object = Nothing, Optional ByVal blnPurgeBddConcernee As Boolean = True, Optional ByVal intIndiceBase As Integer = -1) As Integer
         Dim intRetour As Integer = 0
-        Dim objBase = RecupererObjConnBases(strBase, True, -1)
+        Dim objBase = RecupererObjConnBases(strBase, True, intIndiceBase)
 
         ' Utiliser pour connexion après Update ou Insert Update de l'enregistrement pour rafraichir la ligne modifier
         If objBase.GetType() Is GetType(System.Data.OleDb.OleDbConnection) Then

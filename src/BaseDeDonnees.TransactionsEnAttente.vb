@@ -109,6 +109,10 @@ Partial Public Module BaseDeDonnees
 
                 Return intNbTransMANDATS
 
+            Case ListeBDD.PJ_SMR
+
+                Return intNbTransPJ_SMR
+
         End Select
         ' An unlisted name gives -1, which callers can tell apart from a real count of zero.
         Return -1

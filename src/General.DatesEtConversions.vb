@@ -346,7 +346,7 @@ Partial Public Module General
                 .INTERDIRE_JOURNAL_ACTION = BooleanToCodeCrypte(TransformeCBool(drAutorisation.Item("INTERDIRE_VISU_JOURNAL_ACTION")))
 
                 'Ajout le 20/01/2011
-                If .AUTORISATIONSCollection Is Nothing Then .AUTORISATIONSCollection = New AUTORISATIONSCollection
+                If .AUTORISATIONSCollection.Count = 0 Then .AUTORISATIONSCollection.Add()
 
                 'creation de la collection d'autorisations à partir des champs de la base de données
                 For Each autorisation As AUTORISATIONS In .AUTORISATIONSCollection

@@ -387,6 +387,7 @@ Partial Public Module General
                 CorrelationChaineTableau("CHAINE", "01_RecupChaine")
 
             Catch ex As Exception
+                AddErreurSev2ToLog(String.Format("RecupChaine > Erreur > {0} {1}", ex.Message, ex.StackTrace))
                 _Chaine = ""
             End Try
         End Sub

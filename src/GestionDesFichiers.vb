@@ -664,10 +664,9 @@ Public Module GestionDesFichiersIni
                         Exit Do
                     End If
                     Try
-                        ' The length Pos - OldPos keeps each name's terminating Chr(0). For
-                        ' example, "A" Chr(0) "BC" Chr(0) Chr(0) yields "A" Chr(0) and then "BC"
-                        ' Chr(0).
-                        Retour.Add(myString.Substring(OldPos + 1, Pos - OldPos))
+                        ' The length Pos - OldPos - 1 leaves out each name's terminating Chr(0).
+                        ' For example, "A" Chr(0) "BC" Chr(0) Chr(0) yields "A" and then "BC".
+                        Retour.Add(myString.Substring(OldPos + 1, Pos - OldPos - 1))
                     Catch
                     End Try
                     OldPos = Pos

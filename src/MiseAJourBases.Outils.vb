@@ -106,8 +106,8 @@ Partial Public Module MiseAJourBases
     ''' <summary>Remplace une base par sa copie. Dans le cas où on a eu un problème dans la chaine de Patch.</summary>
     Public Sub RestaurerBackUpBDD_MDB(ByVal strBDD As String)
 
-        ' Every failure is swallowed, including an unknown strBDD or a missing .bak. The caller
-        ' gets no sign of whether the copy happened.
+        ' Every failure, including an unknown strBDD or a missing .bak, is logged and thrown to the
+        ' caller.
         Try
 
             Dim strFichier As String = Nothing
@@ -158,13 +158,14 @@ Partial Public Module MiseAJourBases
 
             ' The .bak path keeps the name up to and including the dot, so
             ' "C:\Data\SE_PtfW_BE.MDB" gives "C:\Data\SE_PtfW_BE.bak". It is copied over the live
-            ' file with overwrite on. A missing .bak throws here and is swallowed.
+            ' file with overwrite on. A missing .bak throws here.
             Dim objFileInfo As New FileInfo(strCheminFichierBak)
             objFileInfo.CopyTo(strCheminFichier, True)
             objFileInfo = Nothing
 
         Catch ex As Exception
-
+            AddErreurSev2ToLog("Erreur lors de la restauration de la base " & strBDD & " > " & ex.ToString)
+            Throw
         End Try
 
     End Sub

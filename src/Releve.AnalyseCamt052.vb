@@ -136,6 +136,7 @@ Partial Public Module Releve
                     Dim AmountNtriesDebitReel As Decimal = 0
                     Dim CountNtriesCreditReel As Integer = 0
                     Dim AmountNtriesCreditReel As Decimal = 0
+                    If releve.Ntry Is Nothing Then releve.Ntry = New camt_052_001_02.ReportEntry2() {}
                     CountNtriesReel = releve.Ntry.Length
                     If Not CountNtriesTotal = -1 Then
                         If CountNtriesReel <> CountNtriesTotal Then
@@ -248,10 +249,9 @@ Partial Public Module Releve
                 ' Starts at -1 so the first entry is numbered 0.
                 Dim NumeroLigne As Integer = -1
 
-                Dim RapportConformiteEcriture As String = ""
-
                 For Each operation As camt_052_001_02.ReportEntry2 In releve.Ntry
                     NumeroLigne += 1
+                    Dim RapportConformiteEcriture As String = ""
                     Dim AmountDC As Decimal = operation.Amt.Value
                     Dim DateValeur As Date = operation.ValDt.Dt
 

@@ -182,10 +182,9 @@ Partial Public Module Transmission
                 resultIsFiltrageSlashNecessaire = True
             Else
                 ' On the first line, iDebutBalayage is 300, so a "//" in the first 300 characters
-                ' is not counted; only the three checks above cover that span. When none of those
-                ' checks match, the first line must be at least 300 characters long, or Substring
-                ' throws ArgumentOutOfRangeException, which is not caught here.
-                If InStr(Chaine.Substring(iDebutBalayage), "//") Then
+                ' is not counted; only the three checks above cover that span. A shorter first
+                ' line leaves nothing to scan here.
+                If InStr(Mid(Chaine, iDebutBalayage + 1), "//") Then
                     resultIsFiltrageSlashNecessaire = True
                 End If
             End If

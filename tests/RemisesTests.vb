@@ -305,6 +305,16 @@ Public Class RemisesTests
     End Sub
 
     <Fact>
+    Public Sub UnXMLDeMoinsDe300CaracteresSansBarreObliqueEstFiltre()
+        Preparer()
+        ' Le premier bloc lu est plus court que les 300 caractères que le contrôle des barres obliques saute
+        Dim strXml = Path.Combine(DossierRemises, "COURT.XML")
+        File.WriteAllText(strXml, "<?xml version=""1.0"" encoding=""UTF-8""?><Document><Nm>SOCIÉTÉ TEST</Nm></Document>")
+        Assert.True(Transmission.Filtrage_Fichier_SEPA(strXml))
+        Assert.Equal("<?xml version=""1.0"" encoding=""UTF-8""?><Document><Nm>SOCIETE TEST</Nm></Document>", File.ReadAllText(strXml))
+    End Sub
+
+    <Fact>
     Public Sub LesEnregistrementsCFONBSontControlesSurLeurLongueurEtLeurEnchainement()
         Preparer()
         Dim fichiers = {Variante("VMO240.VMO", "CODE.VMO", 2, Function(l) "06" & l.Substring(2)),

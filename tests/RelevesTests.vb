@@ -71,6 +71,30 @@ Public Class RelevesTests
         Assert.Equal({"01 Le solde de début additionné au montant des opérations est différent du solde de fin"}, Releve.TableDetailFichierAIntegrer.Select("Nom_Fichier = 'camt052_faux.EXJ'").Select(Function(r) r("Code_Enregistrement") & " " & r("RAPPORT_CONFORMITE_EXTRAIT").ToString))
     End Sub
 
+    ''' <summary>Un camt.052 dont le second rapport n'a aucune écriture est intégré : le rapport vide ne fait pas échouer l'analyse du fichier.</summary>
+    <Fact>
+    Public Sub LeFichierCamt052AvecUnRapportSansEcritureEstIntegre()
+        Dim d = Compte("FR7630004000020003333333341"), s = File.ReadAllText(Donnee("releves/camt052.EXJ")).Replace("FR7630004000020001111222227", "FR7630004000020003333333341")
+        Dim strVide = s.Substring(s.IndexOf("<Rpt>"), s.IndexOf("<TxsSummry>") - s.IndexOf("<Rpt>")).Replace("RPT-C-1", "RPT-C-2").Replace("200.00", "250.00") & "</Rpt>"
+        Deposer()
+        File.WriteAllText(Path.Combine(DossierAfb, "camt052_vide.EXJ"), s.Replace("</Rpt>", "</Rpt>" & strVide))
+        Assert.True(Releve.RelevesGestionFichiersExtraits(False))
+        Assert.Equal({"05 50"}, Lignes(Rel, "SELECT ECR_CODEOPE, ECR_MONTANT_TRANSMIS FROM ECRITURE WHERE ECR_05 = 0 AND DOS_CODE = " & d))
+        Assert.True(File.Exists(Path.Combine(DossierAfb, "camt052_vide.BAK")))
+    End Sub
+
+    ''' <summary>Une écriture camt.052 sans texte de remise ni référence de lot a une ECR_REF vide, pas celle de l'écriture précédente.</summary>
+    <Fact>
+    Public Sub LEcritureCamt052SansRemiseNeReprendPasLaReferenceDeLaPrecedente()
+        Dim s = File.ReadAllText(Donnee("releves/camt052.EXJ")).Replace("250.00", "300.00").Replace("<NbOfNtries>1</NbOfNtries><Sum>50.00</Sum>", "<NbOfNtries>2</NbOfNtries><Sum>100.00</Sum>")
+        Dim strSansDetail = s.Substring(s.IndexOf("<Ntry>"), s.IndexOf("<NtryDtls>") - s.IndexOf("<Ntry>")) & "</Ntry>" ' seconde écriture : sa seule référence est AcctSvcrRef
+        Deposer()
+        Dim f = Path.Combine(DossierAfb, "camt052_ref.EXJ")
+        File.WriteAllText(f, s.Replace("<Refs>", "<Refs><InstrId>VIR-5</InstrId>").Replace("</Ntry>", "</Ntry>" & strSansDetail))
+        Assert.Equal("", Releve.RelevesControleConformiteFichiersExtraits(f))
+        Assert.Equal({"VIR-5 ACOMPTE", " "}, Releve.TableDetailFichierAIntegrer.Select("Nom_Fichier = 'camt052_ref.EXJ' AND Code_Enregistrement = '04'", "ECR_NUM").Select(Function(r) r("ECR_LIBELLE") & " " & r("ECR_REF").ToString))
+    End Sub
+
     <Fact>
     Public Sub LImpayeCamt054RegenereLePrelevementEnAttente()
         Compte("FR7630004000020001111222227")

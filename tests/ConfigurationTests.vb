@@ -141,6 +141,33 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
+    ''' <summary>Les sections d'un fichier ini se listent par leurs noms, sans leur terminateur.</summary>
+    <Fact>
+    Public Sub LesSectionsDUnFichierIniSeListentParLeurNom()
+        Directory.CreateDirectory(Path.Combine(Racine, "INI"))
+        File.WriteAllText(Path.Combine(Racine, "INI", "Sections.ini"), "[General]" & vbCrLf & "Historique=120" & vbCrLf & "[SQL]" & vbCrLf & "ListeBdd=SE_SOCW" & vbCrLf)
+        Dim ini As New GestionDesFichiersIni.GestionFichierIni(Racine & "\INI\Sections.ini")
+        ' comparaison ordinale, comme le "=" du programme (la comparaison par culture ignore un Chr(0))
+        Assert.Equal({"General", "SQL"}, ini.SectionsINI().Cast(Of String)(), StringComparer.Ordinal)
+    End Sub
+
+    ''' <summary>Un profil absent de Config.XML se charge de PROFILS_SE avec ses droits d'accès.</summary>
+    <Fact>
+    Public Sub UnProfilLuEnBaseGardeSesDroitsDAcces()
+        Demarrer()
+        Dim strSoc = AccesModules.ListeModule.ModuleSociete.BDD()
+        Try
+            Assert.Equal(1, BaseDeDonnees.ExecuterRequete("INSERT INTO PROFILS_SE (PROFIL_SE, RESTRICTION_COMPTE, ACCES_REL, ACCES_VIR) VALUES ('TRESORIER BASE', 0, 1, 0)", strSoc))
+            Dim profil = General.LoadProfilXmlFromBase("TRESORIER BASE")
+            Assert.NotNull(profil)
+            Dim autorisation = Assert.Single(profil.AUTORISATIONSCollection.Cast(Of GestionFichierXML.AUTORISATIONS)())
+            Assert.Equal(General.BooleanToCodeCrypte(True), autorisation.ACCES_REL)
+            Assert.Equal(General.BooleanToCodeCrypte(False), autorisation.ACCES_VIR)
+        Finally
+            BaseDeDonnees.ExecuterRequete("DELETE FROM PROFILS_SE WHERE PROFIL_SE = 'TRESORIER BASE'", strSoc)
+        End Try
+    End Sub
+
     ''' <summary>Une configuration partagée sans profil _DEFAULT_ est déclarée incomplète, pas correcte.</summary>
     <Fact>
     Public Sub UneConfigurationPartageeIncompleteNEstPasCorrecte()

@@ -191,4 +191,64 @@ Public Class BasesTests
         BaseDeDonnees.ExecuterRequete("DELETE FROM MANDAT WHERE OLD_DEST_BIC = 'D1MANREF'", strSdd)
     End Sub
 
+    ''' <summary>Une requête ajoutée à la transaction de la base des pièces jointes SEPAmail est comptée en attente.</summary>
+    <Fact>
+    Public Sub UneRequeteAjouteeALaTransactionDesPiecesJointesSepamailEstComptee()
+        Demarrer()
+        BaseDeDonnees.OuvrirTransaction(ListeBDD.PJ_SMR)
+        Try
+            Assert.True(BaseDeDonnees.AddRequeteTransaction("UPDATE VERSION SET NUM_VERSION = NUM_VERSION", ListeBDD.PJ_SMR))
+            Assert.Equal(1, BaseDeDonnees.RecupererNbTransactionAttente(ListeBDD.PJ_SMR))
+        Finally
+            BaseDeDonnees.RecupererTransaction(ListeBDD.PJ_SMR).Rollback()
+            BaseDeDonnees.FermerTransaction(ListeBDD.PJ_SMR)
+        End Try
+    End Sub
+
+    ''' <summary>Une transaction des relevés qui ne peut s'ouvrir sur SQL Server est signalée à l'appelant.</summary>
+    <Fact>
+    Public Sub UneTransactionDesRelevesImpossibleAOuvrirEstSignalee()
+        Demarrer()
+        Dim strRel = AccesModules.ListeModule.ModuleReleve.BDD()
+        Assert.True(SQLHelper.IsBaseSQL(strRel))
+        BaseDeDonnees.OuvrirTransaction(strRel)
+        ' FermerTransaction lâche la référence sans terminer la transaction, qui reste ouverte sur la connexion
+        Dim transLachee = BaseDeDonnees.RecupererTransaction(strRel)
+        BaseDeDonnees.FermerTransaction(strRel)
+        Try
+            Assert.Throws(Of Exception)(Sub() BaseDeDonnees.OuvrirTransaction(strRel))
+            Assert.Null(BaseDeDonnees.RecupererTransaction(strRel))
+        Finally
+            transLachee.Rollback()
+        End Try
+    End Sub
+
+    ''' <summary>Un champ NULL d'un enregistrement donne Nothing dans la liste récupérée.</summary>
+    <Fact>
+    Public Sub UnChampNulDonneNothingDansLaListeRecuperee()
+        Demarrer()
+        BaseDeDonnees.ExecuterRequete("DELETE FROM SOCIETE WHERE SOC_VILLE = 'D22 Lyon'", strSoc)
+        BaseDeDonnees.ExecuterRequete("INSERT INTO SOCIETE (SOC_NOM, SOC_VILLE, SOC_AD1) VALUES ('D22 A', 'D22 Lyon', '1 rue Neuve')", strSoc)
+        BaseDeDonnees.ExecuterRequete("INSERT INTO SOCIETE (SOC_NOM, SOC_VILLE, SOC_AD1) VALUES ('D22 B', 'D22 Lyon', NULL)", strSoc)
+        Try
+            Assert.Equal(New List(Of String) From {"1 rue Neuve", Nothing}, BaseDeDonnees.RecupererDonneeListe(strSoc, "SOCIETE", "SOC_AD1", "SOC_VILLE = 'D22 Lyon'", "SOC_NOM"))
+        Finally
+            BaseDeDonnees.ExecuterRequete("DELETE FROM SOCIETE WHERE SOC_VILLE = 'D22 Lyon'", strSoc)
+        End Try
+    End Sub
+
+    ''' <summary>La restauration d'une base dont la copie .bak manque échoue au lieu de se taire.</summary>
+    <Fact>
+    Public Sub LaRestaurationDUneBaseSansCopieBakEchoue()
+        Demarrer()
+        Dim strFichier = Path.Combine(BaseDeDonnees.gstrCheminDonnees, "SE_socw_BE.MDB")
+        File.WriteAllText(strFichier, "")
+        Try
+            Assert.False(File.Exists(Path.Combine(BaseDeDonnees.gstrCheminDonnees, "SE_socw_BE.bak")))
+            Assert.ThrowsAny(Of IOException)(Sub() MiseAJourBases.RestaurerBackUpBDD_MDB(strSoc))
+        Finally
+            File.Delete(strFichier)
+        End Try
+    End Sub
+
 End Class

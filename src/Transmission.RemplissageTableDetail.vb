@@ -763,7 +763,7 @@ Partial Public Module Transmission
 					' DOS_IBAN, RAISON_SOCIALE and the address come from Cdtr and CdtrAcct, and
 					' the account lookup uses the creditor IBAN. DATE_REMISE comes from the
 					' requested collection date instead of the execution date. NUM_EMETTEUR takes
-					' the first private identifier of the creditor scheme.
+					' the first private identifier of the creditor scheme, of the batch or else of its first transaction.
 					Dim XMLDoc As SDD.Document = CType(objXMLDocument, SDD.Document)
 
 					strCodeEnregistrement = "SDD"
@@ -793,7 +793,8 @@ Partial Public Module Transmission
 						'TYPE_IBAN
 						ligneFichier("TYPE_IBAN") = "1"
 
-						'NUM_EMETTEUR
+						'NUM_EMETTEUR (given by the first transaction when the batch holds none)
+						If PymtInfrmtn.Obj_CdtrSchmeId Is Nothing Then PymtInfrmtn.CdtrSchmeId = PymtInfrmtn.DrctDbtTxInfCollection(0).DrctDbtTx.CdtrSchmeId
 						ligneFichier("NUM_EMETTEUR") = PymtInfrmtn.CdtrSchmeId.Id.PrvtId.OthrCollection(0).Id
 
 						'DOS_DEVISE

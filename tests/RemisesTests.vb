@@ -282,10 +282,14 @@ Public Class RemisesTests
         ' Motif structuré seul (référence créancier), déclaration sans détail, motif absent : les opérations sont chargées, sans motif
         Dim dt = Conformite(Copier("SCT_V2.XML", "STRD_V2.XML", "<RmtInf><Ustrd>FACTURE 1</Ustrd></RmtInf>", "<RgltryRptg><DbtCdtRptgInd>DEBT</DbtCdtRptgInd></RgltryRptg><RmtInf><Strd><CdtrRefInf><CdtrRef>RF18539007547034</CdtrRef></CdtrRefInf></Strd></RmtInf>"),
                             Copier("SCT_V3.XML", "STRD_V3.XML", "<RmtInf><Ustrd>FACTURE 3</Ustrd></RmtInf>", "<RmtInf><Strd><CdtrRefInf><Ref>RF18539007547034</Ref></CdtrRefInf></Strd></RmtInf>"),
-                            Copier("SDD_V2.XML", "SANSMOTIF.XML", "<RmtInf><Ustrd>ABONNEMENT</Ustrd></RmtInf>", ""))
+                            Copier("SDD_V2.XML", "SANSMOTIF.XML", "<RmtInf><Ustrd>ABONNEMENT</Ustrd></RmtInf>", ""),
+                            Copier("SDD_V2.XML", "ICS_OPE.XML", "<CdtrSchmeId><Id><PrvtId><Othr><Id>FR12ZZZ123456</Id><SchmeNm><Prtry>SEPA</Prtry></SchmeNm></Othr></PrvtId></Id></CdtrSchmeId>", "",
+                                   "</MndtRltdInf>", "</MndtRltdInf><CdtrSchmeId><Id><PrvtId><Othr><Id>FR12ZZZ123456</Id><SchmeNm><Prtry>SEPA</Prtry></SchmeNm></Othr></PrvtId></Id></CdtrSchmeId>"))
         Assert.Equal("PII;; / CTTI;SCTV2-OP-1; / CTTI;SCTV2-OP-2;FACTURE 2", Lignes(dt, "STRD_V2.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
         Assert.Equal("PII;; / CTTI;SCTV3-OP-1; / CTTI;SCTV3-OP-2;FACTURE 4", Lignes(dt, "STRD_V3.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
         Assert.Equal("PII;; / DDTI;SDDV2-OP-1; / DDTI;SDDV2-OP-2;", Lignes(dt, "SANSMOTIF.XML", "CODE_ENREGISTREMENT", "REF_OPERATION", "VIR_MOTIF1"))
+        ' Identifiant créancier donné par opération et non par lot
+        Assert.Equal("PII;FR12ZZZ123456 / DDTI; / DDTI;", Lignes(dt, "ICS_OPE.XML", "CODE_ENREGISTREMENT", "NUM_EMETTEUR"))
     End Sub
 
     <Fact>
